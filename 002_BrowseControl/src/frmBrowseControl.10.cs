@@ -15,7 +15,6 @@ using System.Xml.XPath;
 using System.Diagnostics;
 using System.Management;
 using System.Runtime.InteropServices;
-using WinNTAD;
 using BrowseControl.comn;
 using BrowseControl.cls;
 

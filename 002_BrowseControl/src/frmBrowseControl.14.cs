@@ -42,25 +42,6 @@ namespace BrowseControl
 		#endregion
 
         #region Funzioni
-        /// <summary>
-        /// Fields mirror the Win32 LVBKIMAGE list-view background-image structure in order, so
-        /// reordering them would break its native layout.
-        /// </summary>
-        private struct LVBKIMAGE 
-        {
-			
-			public int ulFlags;
-
-			public System.IntPtr hbm;
-			
-			public string pszImage;
-			
-			public int cchImageMax;
-			
-			public int xOffsetPercent;
-			
-			public int yOffsetPercent;
-		}
         #endregion
 	}
 }

@@ -15,9 +15,6 @@ using System.DirectoryServices;
 using System.Management;
 using System.Runtime.InteropServices;
 using System.Windows.Forms;
-using BrowseControl.comn.Client;
-using BrowseControl.comn.Common;
-using BrowseControl.comn.Server;
 
 
 

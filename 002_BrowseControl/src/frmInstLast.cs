@@ -146,7 +146,7 @@ namespace BrowseControl
         /// Starts explorer.exe with the given string as its argument and lets the shell open it.
         /// Errors are logged and passed on to the caller.
         /// </summary>
-        private void getAppBC(string strProcessName)
+        internal static void getAppBC(string strProcessName)
         {
 
             ProcessStartInfo processStartInfo = null;

@@ -12,7 +12,6 @@ using System.Windows.Forms;
 using BrowseControl.comn;
 using BrowseControl.cls;
 using bcData = BrowseControl.cls.dataProcess;
-using bcGUI = BrowseControl.GUI;
 using FirebirdSql.Data.FirebirdClient;
 
 

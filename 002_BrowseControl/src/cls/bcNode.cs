@@ -14,7 +14,6 @@ using System.Data;
 using System.Diagnostics;
 using System.ServiceProcess;
 using System.Runtime.InteropServices;
-using System.Data.SqlClient;
 using System.Management;
 using System.Security.Principal;
 using BrowseControl.conn;
@@ -2710,6 +2709,15 @@ namespace BrowseControl.cls
             {
                 return false;
             }
+        }
+
+        /// <summary>
+        /// Server mode as held in config.g_INTBCMODE (SETTINGS_TABLE.BC_SERVERMODE): 1 means the
+        /// leaves are users.
+        /// </summary>
+        public enum OPMODE
+        {
+            bc_CLIENT = 1
         }
     }
 }

@@ -311,5 +311,13 @@ namespace BrowseControl.cls
         {
             Normal = 17,
         }
+
+        /// <summary>
+        /// Server mode as held in config.g_INTBCMODE: 1 means the leaves are users.
+        /// </summary>
+        public enum bcMode
+        {
+            bcUserMode = 1
+        }
 	}
 }

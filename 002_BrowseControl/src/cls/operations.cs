@@ -892,9 +892,123 @@ namespace BrowseControl.cls
             return blnResult;
         } 
 
+        /// <summary>
+        /// Operation numbers are positions in the operator's 32-character permission string, the
+        /// same numbers as comn.config.Operation (frmOperations lists them with their captions).
+        /// </summary>
+        public enum UserOperation
+        {
+            SERVICECONTROL = 1,
+            DROPFILES = 2,
+            INTERNETOPERATION = 3,
+            SYSTEMSTARTSHUTDOWN = 4,
+            SYSTEMLOCK = 5,
+            ROOT = 6,
+            GENERALSETTINGS = 7,
+            REGISTRATION = 8,
+            USERMANAGEMENT = 9,
+            URLFILTER = 10,
+            URLLIST_ADD = 11,
+            URLLIST_DELETE = 12,
+            URLLIST_IMPORT = 13,
+            URLLIST_EXPORT = 14,
+            APPFILTER = 16,
+            APPLIST_ADD = 17,
+            APPLIST_DELETE = 18,
+            APPLIST_IMPORT = 19,
+            APPLIST_EXPORT = 20,
+            APPSCHEDULER = 22,
+            GROUPSETTINGS = 23,
+            CLIENTSETTINGS = 24,
+            INHERITSETTINGS = 25,
+            IMPORTUSERS = 27,
+            REMOTEINSTALL = 28,
+            REDIRECTUSER = 29,
+            EDITOWNPASSWORD = 30,
+            SHUTDOWN = 31
+        }
 
+        /// <summary>
+        /// Operation numbers behind the toolbar buttons; each is the number that showMenuItems
+        /// tests for the menu item of the same job (the add-group test is the root access one).
+        /// </summary>
+        public enum operationList
+        {
+            opnBrowseControlInternetScheduler = 3,
+            opnBrowseControlAddGroup = 6,
+            opnBrowseControlOptions = 10,
+            opnBrowseControlAppBlock = 16,
+            opnBrowseControlAppScheduler = 22,
+            opnBrowseControlGroupSettings = 23,
+            opnBrowseControlClientSettings = 24,
+            opnBrowseControlCopy = 25,
+            opnBrowseControlShutdownScheduler = 31
+        }
 
+        /// <summary>
+        /// Values of config.g_INTUSERROLE as stored in OPERATOR_PERMISSIONS: 0 administrator,
+        /// 1 restricted operator.
+        /// </summary>
+        public enum USERROLE
+        {
+            ADMINISTRAOR = 0,
+            SUPERVISOR = 1
+        }
 
+        /// <summary>
+        /// Operation numbers of the tree edits: create/edit/delete groups, drag and drop, root
+        /// access.
+        /// </summary>
+        public enum OPERATIONS
+        {
+            OP_MODIFY = 0,
+            OP_MOVE = 2,
+            OP_ALL = 6
+        }
+
+        /// <summary>
+        /// The same numbers as plain integers, for callers that pass them to allowOperation
+        /// without a cast.
+        /// </summary>
+        public static class g_BConsoleOps
+        {
+            public const int isModify = 0;
+            public const int isMove = 2;
+        }
+
+        /// <summary>
+        /// Adding under the base group needs root access; adding under another group needs the
+        /// create/edit/delete operation.
+        /// </summary>
+        public enum enumOperations
+        {
+            rsUPDATE = 0,
+            rsADD = 6
+        }
     }
  
+}
+
+namespace BrowseControl.bcObj
+{
+    /// <summary>
+    /// Operation numbers that getOperatorSettings tests when it enables the main menu; each is the
+    /// number showMenuItems uses for the same item.
+    /// </summary>
+    public enum operationid
+    {
+        gADDCLIENT = 0,
+        gSCHEDULER = 3,
+        gREGISTRATION = 8,
+        gOPERATORS = 9,
+        gFORBIDDENURL = 10,
+        gAPPBLOCKER = 16,
+        gAPSCHEDULER = 22,
+        gSETTINGS = 23,
+        gCLIENTSETTINGS = 24,
+        gCOPYSETTINGS = 25,
+        gIMPORT = 27,
+        gADVFAVORITES = 28,
+        gCONSOLESETTINGS = 29
+    }
 }

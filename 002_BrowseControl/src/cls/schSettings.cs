@@ -1181,6 +1181,14 @@ namespace BrowseControl.cls
 		public short m_cINTDAILYSCH = 1;
 		public short m_cINTWEEKLYSCH = 2;
 		public short m_cINTMONTHLYSCH = 3;
+
+		/// <summary>
+		/// What checkCurScheduleStatus returns when a schedule covers the current time.
+		/// </summary>
+		public enum schedulerType
+		{
+			schON = 1
+		}
 		#endregion
 	}
 }

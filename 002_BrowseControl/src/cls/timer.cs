@@ -203,5 +203,24 @@ namespace BrowseControl.cls
                 param4 = null;
             }
         }
+
+        /// <summary>
+        /// SCHEDULE_TYPE of a group or computer: 1 as new groups are stored, 2 as the internet
+        /// scheduler writes it, 3 for a running timer.
+        /// </summary>
+        public enum timerType
+        {
+            tmrNormal = 1,
+            tmrScheduler = 2,
+            tmrXTender = 3
+        }
+
+        /// <summary>
+        /// TIMER_TYPE as Apply stores it: 0 for an OFF timer.
+        /// </summary>
+        public enum timerMode
+        {
+            tmrOff = 0
+        }
     }
 }

@@ -38,7 +38,7 @@ namespace BrowseControl.comn
 		/// <param name="strData">string.</param>
 		/// <param name="intLogType">type of string type</param> ///<param name="blnLogTime">to Log time or not </param>
 
-		public static void WriteFile(string strData, LOGTYPE intLogType, bool blnLogTime)
+		public static void WriteFile(string strData, LOGTYPE intLogType, bool blnLogTime = true)
 		{
 			System.IO.FileInfo objFInfo;
 			System.IO.FileInfo objFInfoBak;

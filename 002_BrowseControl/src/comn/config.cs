@@ -209,6 +209,32 @@ namespace BrowseControl.comn
 			ShutdownScheduler31
 		}
 
+		/// <summary>
+		/// Codes stored in DISABLE_APP_MESSAGE and DISABLE_URL_MESSAGE, which the clients read.
+		/// </summary>
+		public enum MESSAGES
+		{
+			None = 0,
+			Message_WebPopup = 1,
+			Message_WebDisplay = 2,
+			Message_MessageBox = 3,
+			Message_AppMessageBox = 3,
+			Message_WebSpecificPage = 4
+		}
+
+		/// <summary>
+		/// Tags of the filter option nodes in the group settings; they are not stored.
+		/// </summary>
+		public enum FILTER_OPTIONS
+		{
+			Filter_DisableImage = 1,
+			Filter_DisableLayout = 2,
+			Filter_DisableDownload = 3,
+			Filter_DisableVideoDownload = 4,
+			Filter_DisableAudioDownload = 5,
+			Filter_AlwaysBlockPort = 6
+		}
+
 		public static int g_intselectedSoftwareIndex = 0;
 		public static int g_intNMin = 0;
 		public static int g_intNSec = 0;
