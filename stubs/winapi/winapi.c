@@ -1,0 +1,159 @@
+/*
+ * Stand-in for the Windows DLLs that the console (002) and the updater (004) call through
+ * DllImport/Declare, for running them under Mono on Linux. The <dllmap> entries in
+ * BrowseControl.exe.config and DBUpdater.exe.config point ZLIB1.DLL, user32, imagehlp, kernel32
+ * and mpr at this library (libwinapi.so), which the build compiles with gcc and copies beside
+ * the programs. Each function takes the arguments in the form the code declares them.
+ *
+ * Local work is done for real: compress2/uncompress hand on to the machine's zlib (the code
+ * passes 32-bit lengths, Linux zlib takes 64-bit ones), MapFileAndCheckSumA computes the PE
+ * image checksum, GetTickCount counts milliseconds since boot. Without Win32 windows there is
+ * no input waiting, no window to find and no icon to free. WNetAddConnection2A stands in for
+ * another machine's share: it writes what was asked to remote-pc.log beside this library and
+ * answers success.
+ */
+#define _GNU_SOURCE
+#include <dlfcn.h>
+#include <stdint.h>
+#include <stdio.h>
+#include <string.h>
+#include <time.h>
+
+/* ZLIB1.DLL */
+
+typedef int (*zcompress2_t)(unsigned char *, unsigned long *, const unsigned char *, unsigned long, int);
+typedef int (*zuncompress_t)(unsigned char *, unsigned long *, const unsigned char *, unsigned long);
+
+/* The machine's zlib exports the same names as this library, so it is opened by its own name. */
+static void *zlib(const char *name)
+{
+    static void *lib;
+    if (!lib)
+        lib = dlopen("libz.so.1", RTLD_NOW | RTLD_LOCAL);
+    return lib ? dlsym(lib, name) : NULL;
+}
+
+int compress2(unsigned char *dest, int32_t *destLen, const unsigned char *source, int32_t sourceLen, int level)
+{
+    zcompress2_t z = (zcompress2_t)zlib("compress2");
+    unsigned long len = (unsigned long)(uint32_t)*destLen;
+    int ret;
+    if (!z)
+        return -6; /* Z_VERSION_ERROR */
+    ret = z(dest, &len, source, (unsigned long)(uint32_t)sourceLen, level);
+    *destLen = (int32_t)len;
+    return ret;
+}
+
+int uncompress(unsigned char *dest, int32_t *destLen, const unsigned char *source, int32_t sourceLen)
+{
+    zuncompress_t z = (zuncompress_t)zlib("uncompress");
+    unsigned long len = (unsigned long)(uint32_t)*destLen;
+    int ret;
+    if (!z)
+        return -6;
+    ret = z(dest, &len, source, (unsigned long)(uint32_t)sourceLen);
+    *destLen = (int32_t)len;
+    return ret;
+}
+
+/* user32 */
+
+int GetInputState(void)
+{
+    return 0;
+}
+
+int DestroyIcon(void *hIcon)
+{
+    return 1;
+}
+
+void *FindWindow(const char *lpClassName, const char *lpWindowName)
+{
+    return NULL;
+}
+
+/* imagehlp: the codes that the callers name CHECKSUM_SUCCESS, _OPEN_FAILURE and _MAP_FAILURE. */
+
+int MapFileAndCheckSumA(const char *Filename, int64_t *HeaderSum, int64_t *CheckSum)
+{
+    FILE *f = fopen(Filename, "rb");
+    unsigned char buf[65536];
+    uint32_t sum = 0, len = 0, pe = 0, stored = 0, skip = UINT32_MAX;
+    size_t n, i;
+    if (!f)
+        return 1;
+    /* The header checksum sits 0x58 bytes after the PE signature that e_lfanew points at. */
+    n = fread(buf, 1, 0x40, f);
+    if (n == 0x40 && buf[0] == 'M' && buf[1] == 'Z')
+    {
+        memcpy(&pe, buf + 0x3c, 4);
+        if (fseek(f, pe, SEEK_SET) == 0 && fread(buf, 1, 0x5c, f) == 0x5c && memcmp(buf, "PE\0\0", 4) == 0)
+        {
+            memcpy(&stored, buf + 0x58, 4);
+            skip = pe + 0x58;
+        }
+    }
+    rewind(f);
+    /* Sum of the file's 16-bit little-endian words with the carries folded back in, the
+       checksum field counted as zero, plus the file length. */
+    while ((n = fread(buf, 1, sizeof buf, f)) > 0)
+    {
+        if (n % 2)
+            buf[n++] = 0;
+        for (i = 0; i < n; i += 2, len += 2)
+        {
+            if (len >= skip && len < skip + 4)
+                continue;
+            sum += buf[i] | (buf[i + 1] << 8);
+            sum = (sum & 0xffff) + (sum >> 16);
+        }
+    }
+    len = (uint32_t)ftell(f);
+    fclose(f);
+    if (len == 0)
+        return 2;
+    *HeaderSum = stored;
+    *CheckSum = (uint32_t)(sum + len);
+    return 0;
+}
+
+/* kernel32 */
+
+int GetTickCount(void)
+{
+    struct timespec ts;
+    clock_gettime(CLOCK_BOOTTIME, &ts);
+    return (int)(uint32_t)((uint64_t)ts.tv_sec * 1000 + ts.tv_nsec / 1000000);
+}
+
+/* mpr: the NETRESOURCE record as the console lays it out. */
+
+typedef struct
+{
+    int32_t dwScope, dwType, dwDisplayType, dwUsage;
+    const char *lpLocalName, *lpRemoteName, *lpComment, *lpProvider;
+} NETRESOURCEA;
+
+int WNetAddConnection2A(NETRESOURCEA *lpNetResource, const char *lpPassword, const char *lpUserName, int dwFlags)
+{
+    Dl_info info;
+    char path[4096] = "remote-pc.log";
+    char *slash;
+    time_t now = time(NULL);
+    char stamp[32];
+    FILE *log;
+    if (dladdr((void *)WNetAddConnection2A, &info) && info.dli_fname && (slash = strrchr(info.dli_fname, '/')))
+        snprintf(path, sizeof path, "%.*s/remote-pc.log", (int)(slash - info.dli_fname), info.dli_fname);
+    strftime(stamp, sizeof stamp, "%Y-%m-%d %H:%M:%S", localtime(&now));
+    if ((log = fopen(path, "a")))
+    {
+        fprintf(log, "%s WNetAddConnection2 remote=%s local=%s user=%s password=%s flags=%d\n", stamp,
+                lpNetResource->lpRemoteName ? lpNetResource->lpRemoteName : "",
+                lpNetResource->lpLocalName ? lpNetResource->lpLocalName : "",
+                lpUserName ? lpUserName : "", lpPassword ? "(given)" : "(none)", dwFlags);
+        fclose(log);
+    }
+    return 0;
+}
