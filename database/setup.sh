@@ -87,6 +87,6 @@ if [ -f "$FB_ETC/SYSDBA.password" ]; then
 fi
 
 sed -i '/^[[:space:]]*CWBCFBDB[[:space:]]*=/d' "$FB_ETC/databases.conf"
-echo "CWBCFBDB = $DB_FILE" >> "$FB_ETC/databases.conf"
+echo "CWBCFBDB=$DB_FILE" >> "$FB_ETC/databases.conf"
 
 echo "CWBCFBDB = $DB_FILE ready"

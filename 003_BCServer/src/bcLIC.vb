@@ -1547,7 +1547,7 @@ L0:
                     For lngJ = 0 To 3
                         lngAddrOf = VarPtr(lngKey)
 
-                        lngAddress = lngAddrOf.ToInt32() + 1
+                        lngAddress = IntPtr.Add(lngAddrOf, 1)
                         bytTemp = System.BitConverter.GetBytes(lngKey)
                         Marshal.Copy(bytTemp, 0, lngAddress, 3)
 

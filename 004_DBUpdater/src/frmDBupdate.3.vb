@@ -14,10 +14,10 @@ Partial Public Class frmDBupdate
     Private Sub UpdateGroupTable(Optional ByVal blnUserMode As Boolean = False)
         'Group Details
         Dim rdrGroup As FbDataReader = Nothing
-        ' One FbParameter object is kept per group column. Each instance is added to both
-        ' gNewComnd and gUdgComnd below, so assigning its Value once per reader row feeds
-        ' whichever of the two procedures runs for that row. The two follow-up UPDATE commands
-        ' also read their values back from these same objects.
+        ' One FbParameter object is kept per group column and added to gNewComnd below, so
+        ' assigning its Value once per reader row feeds the insert. A parameter can belong to one
+        ' command only, so gUdgComnd holds copies that take this row's values before it runs. The
+        ' two follow-up UPDATE commands also read their values back from these same objects.
         Dim fbParamGroupID, fbParamGroupKey, fbParamGroupName As FbParameter
         Dim fbParamBlockInternet As FbParameter
         Dim fbParamTimerStartTime, fbParamTimerPeriod As FbParameter
@@ -169,9 +169,9 @@ Partial Public Class frmDBupdate
                   " AVOID_IMAGE_FILTER, DISABLE_APP_MESSAGE, DISABLE_URL_MESSAGE, " & _
                   "ENABLE_SHT_SCH, GROUP_SHT_MESSAGE, GROUP_SHT_TIME, GROUP_DISPLAY_URL" & _
                   " FROM " & g_strGroupTable & " ORDER BY PARENT_ID ASC"
-                ' 3.2 is the newest source handled here. Its 39 columns cover every setting, so
-                ' its loop branch assigns no defaults.
-                Case "3.2"
+                ' 3.2 and 3.3 are the newest sources handled here. Their 39 columns cover every
+                ' setting, so their loop branch assigns no defaults.
+                Case "3.2", "3.3"
                     'Mod-USERGROUP PER-PC 11 JULY 2014
                     If blnUserMode = True Then
                         g_strGroupTable = "USERGROUP_TABLE"   ''3.0 Version
@@ -238,7 +238,7 @@ Partial Public Class frmDBupdate
             ' touches the old database.
             gComnd.CommandType = CommandType.Text
 
-            ' The update procedure receives the same parameter objects as the insert except
+            ' The update procedure receives copies of the insert's parameter objects except
             ' GROUP_ID, so the reader's GROUP_ID never reaches it. It runs only for the row whose
             ' GROUP_ID is 1.
             gUdgComnd.CommandType = CommandType.StoredProcedure
@@ -341,49 +341,49 @@ Partial Public Class frmDBupdate
 
             '-------For Update---------------
 
-            gUdgComnd.Parameters.Add(fbParamGroupKey)
+            gUdgComnd.Parameters.Add(CType(fbParamGroupKey, ICloneable).Clone())
             ' This list begins with GROUP_KEY, added just above, and has no GROUP_ID. Unlike the
             ' insert list, it includes DISABLE_APP_MESSAGE and DISABLE_URL_MESSAGE, so group 1
             ' receives those values directly through the procedure.
-            gUdgComnd.Parameters.Add(fbParamGroupName)
-            gUdgComnd.Parameters.Add(fbParamBlockInternet)
-            gUdgComnd.Parameters.Add(fbParamTimerStartTime)
-            gUdgComnd.Parameters.Add(fbParamTimerPeriod)
-            gUdgComnd.Parameters.Add(fbParamApplyGroupwiseSettings)
-            gUdgComnd.Parameters.Add(fbParamBlankScreen)
-            gUdgComnd.Parameters.Add(fbParamOwnerID)
-            gUdgComnd.Parameters.Add(fbParamParentID)
-            gUdgComnd.Parameters.Add(fbParamGroupTime)
-            gUdgComnd.Parameters.Add(fbParamPrevScheduleType)
-            gUdgComnd.Parameters.Add(fbParamAppBlockerMsg)
-            gUdgComnd.Parameters.Add(fbParamOnInternet)
-            gUdgComnd.Parameters.Add(fbParamScheduleType)
-            gUdgComnd.Parameters.Add(fbParamTimerType)
-            gUdgComnd.Parameters.Add(fbParamRunAtStartup)
-            gUdgComnd.Parameters.Add(fbParamShowSystemTray)
-            gUdgComnd.Parameters.Add(fbParamSetInternetOn)
-            gUdgComnd.Parameters.Add(fbParamProtectClient)
-            gUdgComnd.Parameters.Add(fbParamClientPassword)
-            gUdgComnd.Parameters.Add(fbParamEnableAppBlocker)
-            gUdgComnd.Parameters.Add(fbParamBlockedURLMsg)
-            gUdgComnd.Parameters.Add(fbParamDeviceLock)
-            gUdgComnd.Parameters.Add(fbParamEnableUrlFilter)
-            gUdgComnd.Parameters.Add(fbParamEnableAppFilter)
-            gUdgComnd.Parameters.Add(fbParamEnableAppSch)
-            gUdgComnd.Parameters.Add(fbParamBlockDownloads)
-            gUdgComnd.Parameters.Add(fbParamAudioDownloads)
-            gUdgComnd.Parameters.Add(fbParamVideoDownloads)
-            gUdgComnd.Parameters.Add(fbParamAlwaysBlockPort)
-            gUdgComnd.Parameters.Add(fbParamAvoid_Image_Filter)
-            gUdgComnd.Parameters.Add(fbParamDisableStyleFilter)
+            gUdgComnd.Parameters.Add(CType(fbParamGroupName, ICloneable).Clone())
+            gUdgComnd.Parameters.Add(CType(fbParamBlockInternet, ICloneable).Clone())
+            gUdgComnd.Parameters.Add(CType(fbParamTimerStartTime, ICloneable).Clone())
+            gUdgComnd.Parameters.Add(CType(fbParamTimerPeriod, ICloneable).Clone())
+            gUdgComnd.Parameters.Add(CType(fbParamApplyGroupwiseSettings, ICloneable).Clone())
+            gUdgComnd.Parameters.Add(CType(fbParamBlankScreen, ICloneable).Clone())
+            gUdgComnd.Parameters.Add(CType(fbParamOwnerID, ICloneable).Clone())
+            gUdgComnd.Parameters.Add(CType(fbParamParentID, ICloneable).Clone())
+            gUdgComnd.Parameters.Add(CType(fbParamGroupTime, ICloneable).Clone())
+            gUdgComnd.Parameters.Add(CType(fbParamPrevScheduleType, ICloneable).Clone())
+            gUdgComnd.Parameters.Add(CType(fbParamAppBlockerMsg, ICloneable).Clone())
+            gUdgComnd.Parameters.Add(CType(fbParamOnInternet, ICloneable).Clone())
+            gUdgComnd.Parameters.Add(CType(fbParamScheduleType, ICloneable).Clone())
+            gUdgComnd.Parameters.Add(CType(fbParamTimerType, ICloneable).Clone())
+            gUdgComnd.Parameters.Add(CType(fbParamRunAtStartup, ICloneable).Clone())
+            gUdgComnd.Parameters.Add(CType(fbParamShowSystemTray, ICloneable).Clone())
+            gUdgComnd.Parameters.Add(CType(fbParamSetInternetOn, ICloneable).Clone())
+            gUdgComnd.Parameters.Add(CType(fbParamProtectClient, ICloneable).Clone())
+            gUdgComnd.Parameters.Add(CType(fbParamClientPassword, ICloneable).Clone())
+            gUdgComnd.Parameters.Add(CType(fbParamEnableAppBlocker, ICloneable).Clone())
+            gUdgComnd.Parameters.Add(CType(fbParamBlockedURLMsg, ICloneable).Clone())
+            gUdgComnd.Parameters.Add(CType(fbParamDeviceLock, ICloneable).Clone())
+            gUdgComnd.Parameters.Add(CType(fbParamEnableUrlFilter, ICloneable).Clone())
+            gUdgComnd.Parameters.Add(CType(fbParamEnableAppFilter, ICloneable).Clone())
+            gUdgComnd.Parameters.Add(CType(fbParamEnableAppSch, ICloneable).Clone())
+            gUdgComnd.Parameters.Add(CType(fbParamBlockDownloads, ICloneable).Clone())
+            gUdgComnd.Parameters.Add(CType(fbParamAudioDownloads, ICloneable).Clone())
+            gUdgComnd.Parameters.Add(CType(fbParamVideoDownloads, ICloneable).Clone())
+            gUdgComnd.Parameters.Add(CType(fbParamAlwaysBlockPort, ICloneable).Clone())
+            gUdgComnd.Parameters.Add(CType(fbParamAvoid_Image_Filter, ICloneable).Clone())
+            gUdgComnd.Parameters.Add(CType(fbParamDisableStyleFilter, ICloneable).Clone())
             ' These two are passed only to the update procedure; inserted groups get them from the
             ' first follow-up UPDATE instead.
             gUdgComnd.Parameters.Add(fbParamDisableAppMsg)
             gUdgComnd.Parameters.Add(fbParamDisableURLMsg)
-            gUdgComnd.Parameters.Add(fbParamEnableShutdownSchedule)
-            gUdgComnd.Parameters.Add(fbParamShutdownMsg)
-            gUdgComnd.Parameters.Add(fbParamShutdownTimer)
-            gUdgComnd.Parameters.Add(fbParamDisplayURL)
+            gUdgComnd.Parameters.Add(CType(fbParamEnableShutdownSchedule, ICloneable).Clone())
+            gUdgComnd.Parameters.Add(CType(fbParamShutdownMsg, ICloneable).Clone())
+            gUdgComnd.Parameters.Add(CType(fbParamShutdownTimer, ICloneable).Clone())
+            gUdgComnd.Parameters.Add(CType(fbParamDisplayURL, ICloneable).Clone())
 
             ' The reader keeps g_ConOld in use for the whole loop while every write goes through
             ' g_ConNew. Both connections must already be open when this method is called.
@@ -524,7 +524,7 @@ Partial Public Class frmDBupdate
                         fbParamAudioDownloads.Value = 0
                         fbParamVideoDownloads.Value = 0
                         fbParamDisableStyleFilter.Value = 1
-                    Case "3.2"
+                    Case "3.2", "3.3"
                         ' Every setting comes from the reader, so a 3.2 source leaves no default
                         ' values in the new row.
                         fbParamEnableUrlFilter.Value = rdrGroup("ENABLE_URL_FILTER")
@@ -569,6 +569,9 @@ Partial Public Class frmDBupdate
                 ' update procedure and skips both follow-up UPDATEs. Every other group is inserted
                 ' and then patched.
                 If fbParamGroupID.Value = 1 Then
+                    For Each fbParamCopy As FbParameter In gUdgComnd.Parameters
+                        If gNewComnd.Parameters.Contains(fbParamCopy.ParameterName) Then fbParamCopy.Value = gNewComnd.Parameters(fbParamCopy.ParameterName).Value
+                    Next
                     gUdgComnd.ExecuteNonQuery()
                 Else
                     ' Runs INSERT_ALL_GROUP or INSERT_ALL_USERGROUP with every parameter set for

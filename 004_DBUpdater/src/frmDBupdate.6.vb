@@ -580,6 +580,8 @@ Partial Public Class frmDBupdate
                     ElseIf g_strOldVersion = "3.2" Then
                         replaceCharByInverse(strTemp, 2)
                         fbParamOperations.Value = strTemp
+                    ElseIf g_strOldVersion >= "3.3" Then
+                        fbParamOperations.Value = strTemp
                     Else
                         refineOperationString(strTemp)
                         replaceCharByInverse(strTemp, 2)

@@ -486,6 +486,8 @@ Partial Public Class frmDBupdate
                         updateBCMode()
                         PbrUpdate.Value = PbrUpdate.Maximum
                         closeDBnew()
+                    Else
+                        Throw New Exception("The new database could not be opened.")
                     End If
                     PbrUpdate.Value = PbrUpdate.Maximum
 
@@ -530,18 +532,21 @@ Partial Public Class frmDBupdate
             lblInfo.Text = "Initialize Updating... " & Math.Round(PbrUpdate.Value / PbrUpdate.Maximum * 100) & "%"
             Application.DoEvents()
             ' The new database is opened and its mode updated first. Data is copied only when both
-            ' databases opened. The closing step below runs in every case.
-            If openDBnew() Then
+            ' databases opened. A failed open or version read is reported as an error.
+            blnResult = openDBnew()
+            If blnResult Then
                 lblInfo.Text = "Updating Server Mode... " & Math.Round(PbrUpdate.Value / PbrUpdate.Maximum * 100) & "%"
                 Application.DoEvents()
                 updateBCMode()
                 PbrUpdate.Value += 1
-                If openDBold() Then
+                blnResult = openDBold()
+                If blnResult Then
                     PbrUpdate.Value += 1
-                    UpdateDatabases()
+                    blnResult = UpdateDatabases()
                 End If
 
             End If
+            If blnResult = False Then Throw New Exception("The databases could not be opened or the old database version could not be read.")
 
             ' Both connections are closed here, before DeleteAndRenameDB deletes and moves the
             ' database files.
