@@ -966,10 +966,10 @@ namespace BrowseControl
                 // The link is marked visited before the launch, so it shows as visited even if
                 // Process.Start fails.
                 Linksupport.LinkVisited = true;
-                // A mailto: string is opened through the shell by the default mail handler; unlike
-                // the other link handlers, a failure here shows the stack trace in the message
-                // box.
-                System.Diagnostics.Process.Start("mailto:support@dorvavik.example");
+                // A mailto: string is handed to explorer.exe like the web links, which passes it to
+                // the default mail handler; unlike the other link handlers, a failure here shows
+                // the stack trace in the message box.
+                getAppBC("mailto:support@dorvavik.example");
             }
             catch (Exception ex)
             {
@@ -1048,9 +1048,9 @@ namespace BrowseControl
             try
             {
                 LinkInfo.LinkVisited = true;
-                // Opens the general information mail address through the shell, with the same
+                // Opens the general information mail address through explorer.exe, with the same
                 // error handling as LinkSpt_LinkClicked.
-                System.Diagnostics.Process.Start("mailto:info@dorvavik.example");
+                getAppBC("mailto:info@dorvavik.example");
             }
             catch (Exception ex)
             {
@@ -1067,7 +1067,7 @@ namespace BrowseControl
             try
             {
                 LinkSpt.LinkVisited = true;
-                System.Diagnostics.Process.Start("mailto:support@dorvavik.example");
+                getAppBC("mailto:support@dorvavik.example");
             }
             catch (Exception ex)
             {
