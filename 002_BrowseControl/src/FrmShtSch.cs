@@ -431,7 +431,7 @@ namespace BrowseControl
                             m_objSch.updateShtScheduler(m_intSchGroup, 0);
                         }
                         //Send the shutdown settings for processing
-                        comn.func.Send(comn.config.g_sktConsole, dataProcess.getAppScheduleData(m_intSchGroup.ToString(), 0));
+                        comn.func.Send(comn.config.g_sktConsole, dataProcess.getShtScheduleData(m_intSchGroup.ToString()));
                     }
                 }
                 //Set the apply button and enable button state based on settings

@@ -944,7 +944,7 @@ namespace BrowseControl
 
         /// <summary>
         /// Moves every selected catalogue item into the blocked view only; nothing is saved until
-        /// Apply. Before each move it checks the cap against the group's count from getEXEcount.
+        /// Apply. Before each move it checks the cap against the blocked view, which Apply stores.
         /// The first refusal shows the limit message and stops the loop, leaving the remaining
         /// selected items where they were.
         /// </summary>
@@ -957,14 +957,18 @@ namespace BrowseControl
                 {
                     foreach (ListViewItem objItems in lvwApp.SelectedItems)
                     {
-                        if (m_objApp.getEXEcount(m_intAppGroup) < m_cEXECOUNT)
+                        if (lvwBlockedapp.Items.Count < m_cEXECOUNT)
                         {
                             objItem = objItems;
                             objItems.Remove();
                             // Image 1 shows the blocked icon; the item keeps its Tag id and its
                             // description sub-item.
                             objItem.ImageIndex = 1;
+                            // Mono fails to add an item that is still selected; it is selected
+                            // again once it is in the blocked list.
+                            objItem.Selected = false;
                             lvwBlockedapp.Items.Add(objItem);
+                            objItem.Selected = true;
                             // A pending move enables Apply and disables Import and Export.
                             // btnApply_Click restores those two according to operations 19 and 20.
                             btnApply.Enabled = true;
@@ -1879,7 +1883,7 @@ namespace BrowseControl
 
                             if ((strEXE == null) || (strEXE.Trim() == ""))
                             {
-                                strEXE = getCheckSum(strEXEFileName);
+                                strEXE = getCheckSum(strFile);
                             }
                             //If checksum fails
                             if (strEXE == null || strEXE.Trim() == "")

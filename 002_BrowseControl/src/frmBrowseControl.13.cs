@@ -744,7 +744,7 @@ namespace BrowseControl
             this.mnuToolsBlockUSB.Image = global::BrowseControl.Properties.Resources.usbdrive16;
             this.mnuToolsBlockUSB.Name = "mnuToolsBlockUSB";
             this.mnuToolsBlockUSB.Size = new System.Drawing.Size(185, 22);
-            this.mnuToolsBlockUSB.Text = "Block USB drive";
+            this.mnuToolsBlockUSB.Text = "Block USB Drive";
             this.mnuToolsBlockUSB.Click += new System.EventHandler(this.mnuToolsBlockUSB_Click);
             // 
             // mnuToolsLock
@@ -1725,7 +1725,7 @@ namespace BrowseControl
             this.mnuBlockUSB.Image = global::BrowseControl.Properties.Resources.usbdrive16;
             this.mnuBlockUSB.Name = "mnuBlockUSB";
             this.mnuBlockUSB.Size = new System.Drawing.Size(185, 22);
-            this.mnuBlockUSB.Text = "Block USB drive";
+            this.mnuBlockUSB.Text = "Block USB Drive";
             this.mnuBlockUSB.Click += new System.EventHandler(this.mnuBlockUSB_Click);
             // 
             // mnuLock

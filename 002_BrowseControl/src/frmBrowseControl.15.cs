@@ -16,7 +16,7 @@ namespace BrowseControl
     public partial class frmBrowseControl : Form
     {
         /// <summary>
-        /// Builds the tree, creates the list's column sorter (FillList takes it from
+        /// Builds the tree, creates the list's column sorter on the saved sort column (FillList takes it from
         /// lvwBC.ListViewItemSorter) and selects the operator's last node, or the root, which
         /// fills the list through AfterSelect.
         /// </summary>
@@ -25,6 +25,7 @@ namespace BrowseControl
             try
             {
                 m_lvwColumnSorter = new cls.ListViewColumnSorter();
+                m_lvwColumnSorter.SortColumn = intListSort;
                 lvwBC.ListViewItemSorter = m_lvwColumnSorter;
 
                 // In user mode the leaves are users, drawn from the user image lists.

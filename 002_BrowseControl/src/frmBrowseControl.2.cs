@@ -283,9 +283,10 @@ namespace BrowseControl
                 IntPtr handle = FindWindow(lpClassName, lpWindowName);
                 if (handle.Equals(IntPtr.Zero))
                 {
-                    // With no such window, it starts BCHelp.chm from the application folder, and
-                    // the shell opens it with the viewer registered for .chm files.
-                    Process.Start(Application.StartupPath + @"\BCHelp.chm");
+                    // With no such window, it hands BCHelp.chm from the application folder, quoted
+                    // as one argument, to explorer.exe, which opens it with the viewer registered for
+                    // .chm files.
+                    getAppBC("\"" + Application.StartupPath + @"\BCHelp.chm" + "\"");
                 }
                 else
                 {
@@ -520,7 +521,7 @@ namespace BrowseControl
                 {
                     if (Operators.CompareString(NodetoDEL.Tag.ToString(), TagName, false) == 0)
                     {
-                        if ((NodetoDEL.ImageIndex == 3) || (NodetoDEL.ImageIndex == 1))
+                        if ((NodetoDEL.ImageIndex == 0) || (NodetoDEL.ImageIndex == 1))
                         {
                             NodetoDEL.Remove();
                             return;

@@ -380,6 +380,9 @@ namespace BrowseControl
 								
 										targetNode.Nodes.Insert(objNode.getFirstSystemIndex(targetNode),sourceNode);
 										i++;
+										// Under Mono, removing the selected last node leaves no selection.
+										if (tvwBC.SelectedNode == null)
+											tvwBC.SelectedNode = sourceNode;
 										selectedView(tvwBC.SelectedNode);
 										tvwBC.Focus();
 										

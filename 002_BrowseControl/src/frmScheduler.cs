@@ -107,8 +107,8 @@ namespace BrowseControl
 				DTPStart.Value = func.getCurDate();
 				DTPStop.Value = func.getCurDate();
 
-				DTPStart.Text = Convert.ToString(func.getCurDate());
-				DTPStop.Text = Convert.ToString(func.getCurDate());
+				DTPStart.Text = Strings.Format(func.getCurDate(), config.g_strCustomHourFormat);
+				DTPStop.Text = Strings.Format(func.getCurDate(), config.g_strCustomHourFormat);
 				
 
 
@@ -720,7 +720,7 @@ namespace BrowseControl
                         MessageBoxButtons.YesNo, MessageBoxIcon.Question);
                     if (dlgResult == DialogResult.Yes)
                     {
-                        foreach (ListViewItem objListView in lvwSchedule.Items)
+                        foreach (ListViewItem objListView in new System.Collections.ArrayList(lvwSchedule.Items))
                         {
                             // Each row is removed from the server first; a row whose
                             // removeSchedule returns false stays in the list.
@@ -734,8 +734,8 @@ namespace BrowseControl
                         DTPStart.Value = func.getCurDate();
                         DTPStop.Value = func.getCurDate();
 
-                        DTPStart.Text = func.getCurDate().ToString();
-                        DTPStop.Text = func.getCurDate().ToString();
+                        DTPStart.Text = Strings.Format(func.getCurDate(), config.g_strCustomHourFormat);
+                        DTPStop.Text = Strings.Format(func.getCurDate(), config.g_strCustomHourFormat);
 
                         // The editor is emptied because it may still hold the values of a row that
                         // is now gone.
@@ -999,8 +999,8 @@ namespace BrowseControl
                     DTPStart.Value = func.getCurDate();
                     DTPStop.Value = func.getCurDate();
 
-                    DTPStart.Text = func.getCurDate().ToString();
-                    DTPStop.Text = func.getCurDate().ToString();
+                    DTPStart.Text = Strings.Format(func.getCurDate(), config.g_strCustomHourFormat);
+                    DTPStop.Text = Strings.Format(func.getCurDate(), config.g_strCustomHourFormat);
 
                     // The editor is emptied because it may have held one of the removed rows.
                     clearAllDays();
@@ -1816,8 +1816,8 @@ namespace BrowseControl
                 DTPStart.Value = func.getCurDate();
                 DTPStop.Value = func.getCurDate();
 
-                DTPStart.Text = System.Convert.ToString(func.getCurDate());
-                DTPStop.Text = System.Convert.ToString(func.getCurDate());
+                DTPStart.Text = Strings.Format(func.getCurDate(), config.g_strCustomHourFormat);
+                DTPStop.Text = Strings.Format(func.getCurDate(), config.g_strCustomHourFormat);
               
                 // Same focus rule as btnDelete_Click: a disabled scheduler draws focus to Enable;
                 // otherwise Apply is turned on and focused.

@@ -1,8 +1,10 @@
 // Part of the stand-in for System.Management (see ManagementScope.cs): WMI objects with their properties, and
 // the methods that the remote install calls. A method takes the in-parameters that Windows defines for it;
-// the call is written to remote-pc.log and answers ReturnValue 0.
+// the call is written to remote-pc.log and does its work on the computer's folder (see perform).
 using System.Collections.Generic;
+using System.IO;
 using System.Text;
+using System.Text.RegularExpressions;
 
 namespace System.Management
 {
@@ -106,8 +108,47 @@ namespace System.Management
             m_scope.log(strMethod, sbParams.ToString());
 
             ManagementBaseObject outParams = new ManagementBaseObject();
-            outParams.Properties.add("ReturnValue", 0u);
+            outParams.Properties.add("ReturnValue", perform(strMethod, inParameters));
             return outParams;
+        }
+
+        private static readonly Regex s_rgxDirCommand = new Regex(@"^cmd\.exe\s+/c\s+(md|rd)\s+(.+)$", RegexOptions.IgnoreCase);
+
+        // What the method does to the computer's folder: md and rd commands make and remove the folder, a share
+        // is a link to its folder in net/NAME (see ManagementScope), and an install reads the package and keeps
+        // it in Windows\Installer as Windows Installer does (1619 when it cannot be opened). Other work is none.
+        private uint perform(string strMethod, ManagementBaseObject inParameters)
+        {
+            switch (strMethod.ToLower())
+            {
+                case "win32_process.create":
+                    Match mtcCommand = s_rgxDirCommand.Match(Convert.ToString(inParameters["CommandLine"]).Trim());
+                    if (mtcCommand.Success && mtcCommand.Groups[1].Value.ToLower() == "md")
+                        Directory.CreateDirectory(m_scope.LocalPath(mtcCommand.Groups[2].Value));
+                    else if (mtcCommand.Success && Directory.Exists(m_scope.LocalPath(mtcCommand.Groups[2].Value)))
+                        Directory.Delete(m_scope.LocalPath(mtcCommand.Groups[2].Value));
+                    return 0;
+                case "win32_share.create":
+                    m_scope.share(Convert.ToString(inParameters["Name"]), Convert.ToString(inParameters["Path"]));
+                    return 0;
+                case "win32_share.delete":
+                    m_scope.share(m_path.Key.Substring(m_path.Key.IndexOf('=') + 1).Trim('\'', '"'), null);
+                    return 0;
+                case "win32_product.install":
+                    string strPackage = Convert.ToString(inParameters["PackageLocation"]);
+                    string strCache = m_scope.LocalPath(@"C:\Windows\Installer");
+                    try
+                    {
+                        Directory.CreateDirectory(strCache);
+                        File.Copy(strPackage, Path.Combine(strCache, strPackage.Substring(strPackage.LastIndexOf('\\') + 1)), true);
+                    }
+                    catch (IOException)
+                    {
+                        return 1619;
+                    }
+                    return 0;
+            }
+            return 0;
         }
 
         internal static string[] methodParameters(string strMethod)

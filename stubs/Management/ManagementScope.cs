@@ -10,9 +10,14 @@
 //                set in directory.txt, by default "pcs" in the program folder).
 //   queries      Win32_OperatingSystem answers the Version written in directory.txt and C:\Windows;
 //                Win32_LogicalDisk answers drive C: with the free space of the disk that holds NAME's folder.
-//   methods      Win32_Process.Create, Win32_Share.Create/Delete and Win32_Product.Install run nothing: each
-//                call is written with its parameters to remote-pc.log in the program folder (the log of the
-//                share-connection stand-in, stubs/winapi) and answers ReturnValue 0.
+//   shares       net/NAME in the program folder holds one link per share of NAME to the folder that it shares:
+//                C$ and Admin$ from the first connection, others from Win32_Share.Create. The share-connection
+//                stand-in (stubs/winapi) makes \\NAME\<share> lead there.
+//   methods      each call of Win32_Process.Create, Win32_Share.Create/Delete and Win32_Product.Install is
+//                written with its parameters to remote-pc.log in the program folder (the log of the
+//                share-connection stand-in) and answers ReturnValue 0. Only "cmd.exe /c md|rd <folder>" runs
+//                (on NAME's folder), a share is made or removed, and an install opens the package and keeps it
+//                in C:\Windows\Installer as Windows Installer does, answering 1619 when it cannot.
 using System.DirectoryServices;
 using System.IO;
 using System.Runtime.InteropServices;
@@ -65,6 +70,33 @@ namespace System.Management
             m_strFolder = Path.Combine(dir.PcFolder, comp.Name);
             Directory.CreateDirectory(m_strFolder);
             m_comp = comp;
+            share("C$", @"C:\");
+            share("Admin$", @"C:\Windows");
+        }
+
+        // The folder that stands for a path of drive C: on the computer.
+        internal string LocalPath(string strWindowsPath)
+        {
+            string strRest = strWindowsPath.Trim().Trim('"');
+            if (strRest.Length >= 2 && strRest[1] == ':')
+                strRest = strRest.Substring(2);
+            return Path.Combine(Folder, strRest.Replace('\\', Path.DirectorySeparatorChar).TrimStart(Path.DirectorySeparatorChar));
+        }
+
+        [DllImport("libc", SetLastError = true)]
+        private static extern int symlink(string oldpath, string newpath);
+
+        // The computer's shares are links in net/NAME in the program folder, one per share, to the folder that it
+        // shares (a path of drive C:); the share-connection stand-in (stubs/winapi) makes \\NAME lead there.
+        // A null path removes the share.
+        internal void share(string strName, string strWindowsPath)
+        {
+            string strNet = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "net", Computer.Name);
+            string strLink = Path.Combine(strNet, strName);
+            Directory.CreateDirectory(strNet);
+            File.Delete(strLink);
+            if (strWindowsPath != null)
+                symlink(Path.GetFullPath(LocalPath(strWindowsPath)), strLink);
         }
 
         // The computer, connecting first where the caller has not, as WMI does.

@@ -10,14 +10,19 @@
  * image checksum, GetTickCount counts milliseconds since boot. Without Win32 windows there is
  * no input waiting, no window to find and no icon to free. WNetAddConnection2A stands in for
  * another machine's share: it writes what was asked to remote-pc.log beside this library and
- * answers success.
+ * makes \\NAME lead to net/NAME beside it, where the System.Management stand-in keeps NAME's
+ * shares as links to NAME's folder; a share that is not there fails with ERROR_BAD_NET_NAME.
  */
 #define _GNU_SOURCE
+#include <dirent.h>
 #include <dlfcn.h>
+#include <errno.h>
 #include <stdint.h>
 #include <stdio.h>
 #include <string.h>
+#include <sys/stat.h>
 #include <time.h>
+#include <unistd.h>
 
 /* ZLIB1.DLL */
 
@@ -136,16 +141,57 @@ typedef struct
     const char *lpLocalName, *lpRemoteName, *lpComment, *lpProvider;
 } NETRESOURCEA;
 
+#define ERROR_BAD_NET_NAME 67
+
+/* MONO_IOMAP=all makes \\NAME\SHARE\file the path /NAME/SHARE/file: /NAME becomes a link to
+ * net/NAME in the folder dir, if that holds the share (NAME in any case, as Windows takes it). */
+static int connect_share(const char *dir, const char *remote)
+{
+    char name[256], share[256], net[4096], target[4096], root[300], old[4096];
+    struct dirent *entry;
+    struct stat st;
+    ssize_t len;
+    DIR *d;
+    if (!remote || sscanf(remote, "\\\\%255[^\\]\\%255[^\\]", name, share) != 2)
+        return ERROR_BAD_NET_NAME;
+    snprintf(net, sizeof net, "%s/net", dir);
+    target[0] = 0;
+    if ((d = opendir(net)))
+    {
+        while ((entry = readdir(d)))
+            if (strcasecmp(entry->d_name, name) == 0)
+                snprintf(target, sizeof target, "%s/%s", net, entry->d_name);
+        closedir(d);
+    }
+    snprintf(old, sizeof old, "%s/%s", target, share);
+    if (!target[0] || stat(old, &st) != 0)
+        return ERROR_BAD_NET_NAME;
+    snprintf(root, sizeof root, "/%s", name);
+    if ((len = readlink(root, old, sizeof old - 1)) >= 0)
+    {
+        old[len] = 0;
+        if (strcmp(old, target) == 0)
+            return 0;
+        unlink(root);
+    }
+    return symlink(target, root) == 0 ? 0 : ERROR_BAD_NET_NAME;
+}
+
 int WNetAddConnection2A(NETRESOURCEA *lpNetResource, const char *lpPassword, const char *lpUserName, int dwFlags)
 {
     Dl_info info;
     char path[4096] = "remote-pc.log";
+    char dir[4096] = ".";
     char *slash;
+    int ret;
     time_t now = time(NULL);
     char stamp[32];
     FILE *log;
     if (dladdr((void *)WNetAddConnection2A, &info) && info.dli_fname && (slash = strrchr(info.dli_fname, '/')))
-        snprintf(path, sizeof path, "%.*s/remote-pc.log", (int)(slash - info.dli_fname), info.dli_fname);
+    {
+        snprintf(dir, sizeof dir, "%.*s", (int)(slash - info.dli_fname), info.dli_fname);
+        snprintf(path, sizeof path, "%s/remote-pc.log", dir);
+    }
     strftime(stamp, sizeof stamp, "%Y-%m-%d %H:%M:%S", localtime(&now));
     if ((log = fopen(path, "a")))
     {
@@ -155,5 +201,7 @@ int WNetAddConnection2A(NETRESOURCEA *lpNetResource, const char *lpPassword, con
                 lpUserName ? lpUserName : "", lpPassword ? "(given)" : "(none)", dwFlags);
         fclose(log);
     }
-    return 0;
+    if ((ret = connect_share(dir, lpNetResource->lpRemoteName)) != 0)
+        errno = ret;
+    return ret;
 }

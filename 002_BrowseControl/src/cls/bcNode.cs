@@ -680,8 +680,6 @@ namespace BrowseControl.cls
             System.Windows.Forms.TreeNode nodChild = null;
             FbParameter prmnodeId = new FbParameter("@GROUP_ID", FbDbType.Integer);
             FbParameter prmnodeIdp = new FbParameter("@OPERATOR_ID", FbDbType.Integer);
-            // The one SORTED parameter object is attached to both commands, so the single
-            // assignment below sets the sort flag for each.
             FbParameter prmsorted = new FbParameter("@SORTED", FbDbType.Integer);
 
             try
@@ -694,7 +692,7 @@ namespace BrowseControl.cls
                 sqlCmd1 = new FbCommand("GET_COMPUTERS", Con);
                 sqlCmd1.CommandType = CommandType.StoredProcedure;
                 sqlCmd1.Parameters.Add(prmnodeId);
-                sqlCmd1.Parameters.Add(prmsorted);
+                sqlCmd1.Parameters.Add("@SORTED", FbDbType.Integer).Value = blnsort ? 1 : 0;
 
 
                 prmnodeIdp.Value = intuserId;
@@ -1527,7 +1525,7 @@ namespace BrowseControl.cls
                         sqlCmd.CommandType = CommandType.StoredProcedure;
                         sqlCmd.Parameters.Add(prmParent);
                         sqlCmd.Parameters.Add(prmOperator);
-                        sqlCmd.Parameters.Add(prmSorted);
+                        sqlCmd.Parameters.Add("@SORTED", FbDbType.SmallInt).Value = 0;
 
 
                         prmParent.Value = strGroupTag.Trim();
@@ -1539,7 +1537,7 @@ namespace BrowseControl.cls
                     sqlCmd = new FbCommand("SP_GET_GROUPSOFPARENT", sqlConn);
                     sqlCmd.CommandType = CommandType.StoredProcedure;
                     sqlCmd.Parameters.Add(prmParent);
-                    sqlCmd.Parameters.Add(prmSorted);
+                    sqlCmd.Parameters.Add("@SORTED", FbDbType.SmallInt).Value = 0;
 
                     prmParent.Value = strGroupTag.Trim();
                 }
@@ -2479,9 +2477,7 @@ namespace BrowseControl.cls
                 sqlCmd1 = new FbCommand("GET_COMPUTERS", Con);
                 sqlCmd1.CommandType = CommandType.StoredProcedure;
                 sqlCmd1.Parameters.Add(prmnodeId);
-                // Both commands share prmsorted, so one assignment sets SORTED for the group query
-                // and the computer query.
-                sqlCmd1.Parameters.Add(prmsorted);
+                sqlCmd1.Parameters.Add("@SORTED", FbDbType.Integer).Value = blnSort ? 1 : 0;
 
 
                 prmnodeIdp.Value = nodMyNode.Tag;
@@ -2609,7 +2605,7 @@ namespace BrowseControl.cls
                 sqlCmd1 = new FbCommand("GET_USERS", Con);
                 sqlCmd1.CommandType = CommandType.StoredProcedure;
                 sqlCmd1.Parameters.Add(prmnodeId);
-                sqlCmd1.Parameters.Add(prmsorted);
+                sqlCmd1.Parameters.Add("@SORTED", FbDbType.Integer).Value = blnSort ? 1 : 0;
 
 
                 prmnodeIdp.Value = nodMyNode.Tag;

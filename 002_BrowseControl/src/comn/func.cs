@@ -327,6 +327,7 @@ namespace BrowseControl.comn
                 sktDB = new Socket(AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp);
                 // BeginConnect returns at once; fbConnectCallback completes the connect on a
                 // thread-pool thread and signals g_evtConnectDone when it succeeds.
+                config.g_evtConnectDone.Reset();
                 sktDB.BeginConnect(remoteEP, new AsyncCallback(fbConnectCallback), sktDB);
                 // Waits up to 10000 ms for that signal. g_evtConnectDone is the same event that
                 // consolConnect resets and waits on.
@@ -436,6 +437,8 @@ namespace BrowseControl.comn
                 config.g_evtConnectDone.Reset();
                 config.g_sktConsole = null;
                 config.g_sktConsole = new Socket(AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp);
+                // Each new socket greets the server again, also after a logout.
+                config.g_blnInformSend = false;
                 // ConnectCallback finishes the connect on a thread-pool thread, sets the connected
                 // flag and the event, and sends the console's greeting.
                 config.g_sktConsole.BeginConnect(remoteEP, new AsyncCallback(ConnectCallback), config.g_sktConsole);
@@ -482,9 +485,8 @@ namespace BrowseControl.comn
                 //Send ConsoleStatus
                 if (config.g_blnInformSend == false)
                 {
-                    // The CON greeting from getConsoleInformation goes out once per process:
-                    // g_blnInformSend stays true after the first successful connect, so a
-                    // reconnect does not send it again.
+                    // The CON greeting from getConsoleInformation goes out once per connection:
+                    // consolConnect clears g_blnInformSend for each new socket.
                     func.Send(config.g_sktConsole, getConsoleInformation());
                     config.g_blnInformSend = true;
                 }
@@ -2053,10 +2055,10 @@ namespace BrowseControl.comn
                         config.g_frmBC.mnuAdvUsers.Visible = false;
                     }
 
-                    // TREE_SORT feeds both blnTreeSort, as a boolean, and intListSort, as a
-                    // number.
+                    // TREE_SORT feeds blnTreeSort, as a boolean, and LIST_SORT (the list's sort
+                    // column) intListSort, as a number.
                     config.g_frmBC.blnTreeSort = System.Convert.ToBoolean(rsDetails["TREE_SORT"]);
-                    config.g_frmBC.intListSort = System.Convert.ToInt16(rsDetails["TREE_SORT"]);
+                    config.g_frmBC.intListSort = System.Convert.ToInt16(rsDetails["LIST_SORT"]);
 
                     // Import is offered only in mode 1; for role 1 the gIMPORT permission decides
                     // it again further down.

@@ -1,0 +1,126 @@
+/*
+ * Use: `using (var s = new ConsoleSession()) { s.Connect(); var frm = s.OpenMainWindow(); ... }` does Program.Main's start, registration check left out;
+ * the registry Server value points at this machine (BC_SERVER, else localhost) until Dispose. Wrap steps that may show a message box or a dialog
+ * in ConsoleSession.Closing(() => ..., typeof(frmX)): it closes them as they open and returns the message texts. Needs database/setup.sh run first.
+ */
+using System;
+using System.Collections.Generic;
+using System.Linq;
+using System.Reflection;
+using System.Windows.Forms;
+using BrowseControl.comn;
+using FirebirdSql.Data.FirebirdClient;
+using Microsoft.Win32;
+using Xunit;
+
+// The console keeps its state in static fields (comn.config), so tests run one at a time.
+[assembly: CollectionBehavior(DisableTestParallelization = true)]
+
+namespace BrowseControl.Tests
+{
+    public sealed class ConsoleSession : IDisposable
+    {
+        private const string RegPath = @"SOFTWARE\Dorvavik\BrowseControl\BCConsole";
+        private readonly object m_objOldServer;
+
+        public ConsoleSession()
+        {
+            using (RegistryKey key = Registry.LocalMachine.CreateSubKey(RegPath))
+            {
+                m_objOldServer = key.GetValue("Server");
+                key.SetValue("Server", Environment.GetEnvironmentVariable("BC_SERVER") ?? "localhost");
+            }
+            config.g_cLOCALCULTURE = Application.CurrentCulture;
+            func.setDateTimeFormat();
+        }
+
+        /// <summary>Program.Main's pass up to the registration check: true when the database opens and its version matches.</summary>
+        public bool Connect()
+        {
+            config.g_evtConnectDone.Reset();
+            if (!func.fbConnect() || !func.openDB())
+                return false;
+            func.getCultureInfo();
+            config.g_blnRegFlag = false;
+            config.g_blnConnectedCon = false;
+            if (!config.g_objReg.checkVersion())
+                return false;
+            config.g_blnConnectedCon = func.consolConnect();
+            return true;
+        }
+
+        /// <summary>Program.Main after the check: the mode, the main form with the operator's settings (0: no login, default settings), shown so Load runs.</summary>
+        public frmBrowseControl OpenMainWindow(int intOperator = 0)
+        {
+            config.g_INTBCMODE = func.getBCSERVERmode();
+            config.g_blndisConnect = false;
+            config.g_frmBC = new frmBrowseControl();
+            if (intOperator > 0)
+            {
+                config.g_INTOPERATOR = intOperator;
+                config.g_INTUSERROLE = config.g_objUser.userAdmin(intOperator);
+                func.getOperatorSettings(intOperator);
+            }
+            else
+            {
+                func.GetDefaultOperatorSettings();
+                config.g_INTUSERROLE = -1;
+            }
+            config.g_frmBC.Show();
+            return config.g_frmBC;
+        }
+
+        /// <summary>Runs act while each message box and each form of the given types is closed as it opens; returns the message texts.</summary>
+        public static List<string> Closing(Action act, params Type[] dialogs)
+        {
+            var lstTexts = new List<string>();
+            using (var tmr = new Timer { Interval = 100 })
+            {
+                tmr.Tick += (s, e) =>
+                {
+                    foreach (Form frm in Application.OpenForms.Cast<Form>().ToList())
+                    {
+                        if (frm.GetType().Name == "MessageBoxForm")
+                            lstTexts.Add((string)frm.GetType().GetField("msgbox_text", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(frm));
+                        else if (!dialogs.Contains(frm.GetType()) || !frm.Visible)
+                            continue;
+                        frm.Close();
+                    }
+                };
+                tmr.Start();
+                act();
+            }
+            return lstTexts;
+        }
+
+        /// <summary>Runs SQL with parameters p0, p1, ... on the console's database and returns the first value.</summary>
+        public static object Sql(string strSql, params object[] aobjValues)
+        {
+            using (var con = new FbConnection(conn.bConnection.connectionString))
+            using (var cmd = new FbCommand(strSql, con))
+            {
+                con.Open();
+                for (int i = 0; i < aobjValues.Length; i++)
+                    cmd.Parameters.AddWithValue("@p" + i, aobjValues[i]);
+                return cmd.ExecuteScalar();
+            }
+        }
+
+        public void Dispose()
+        {
+            if (config.g_frmBC != null && !config.g_frmBC.IsDisposed)
+                config.g_frmBC.Close();
+            config.g_frmBC = null;
+            config.g_blndisConnect = true;
+            if (config.g_sktConsole != null && config.g_sktConsole.Connected)
+                config.g_sktConsole.Close();
+            using (RegistryKey key = Registry.LocalMachine.CreateSubKey(RegPath))
+            {
+                if (m_objOldServer == null)
+                    key.DeleteValue("Server", false);
+                else
+                    key.SetValue("Server", m_objOldServer);
+            }
+        }
+    }
+}
