@@ -114,19 +114,21 @@ namespace System.Management
 
         private static readonly Regex s_rgxDirCommand = new Regex(@"^cmd\.exe\s+/c\s+(md|rd)\s+(.+)$", RegexOptions.IgnoreCase);
 
-        // What the method does to the computer's folder: md and rd commands make and remove the folder, a share
-        // is a link to its folder in net/NAME (see ManagementScope), and an install reads the package and keeps
-        // it in Windows\Installer as Windows Installer does (1619 when it cannot be opened). Other work is none.
+        // What the method does to the computer's folder: md and rd commands make and remove the folder (rd only an
+        // empty one, as without /s), a share is a link to its folder in net/NAME (see ManagementScope), and an
+        // install reads the package and keeps it in Windows\Installer as Windows Installer does (1619 when it
+        // cannot be opened). Other work is none.
         private uint perform(string strMethod, ManagementBaseObject inParameters)
         {
             switch (strMethod.ToLower())
             {
                 case "win32_process.create":
                     Match mtcCommand = s_rgxDirCommand.Match(Convert.ToString(inParameters["CommandLine"]).Trim());
-                    if (mtcCommand.Success && mtcCommand.Groups[1].Value.ToLower() == "md")
-                        Directory.CreateDirectory(m_scope.LocalPath(mtcCommand.Groups[2].Value));
-                    else if (mtcCommand.Success && Directory.Exists(m_scope.LocalPath(mtcCommand.Groups[2].Value)))
-                        Directory.Delete(m_scope.LocalPath(mtcCommand.Groups[2].Value));
+                    string strFolder = mtcCommand.Success ? m_scope.LocalPath(mtcCommand.Groups[2].Value) : null;
+                    if (strFolder != null && mtcCommand.Groups[1].Value.ToLower() == "md")
+                        Directory.CreateDirectory(strFolder);
+                    else if (strFolder != null && Directory.Exists(strFolder) && Directory.GetFileSystemEntries(strFolder).Length == 0)
+                        Directory.Delete(strFolder);
                     return 0;
                 case "win32_share.create":
                     m_scope.share(Convert.ToString(inParameters["Name"]), Convert.ToString(inParameters["Path"]));
