@@ -3,6 +3,7 @@
  * registration checks, the main window's Load, and the operator login.
  */
 using System;
+using System.Collections.Generic;
 using System.Linq;
 using System.Threading;
 using System.Windows.Forms;
@@ -33,16 +34,23 @@ namespace BrowseControl.Tests
                 Registry.LocalMachine.OpenSubKey(RegPath, true).SetValue("Server", "no-such-server.invalid");
                 Assert.False(s.Connect());
 
-                var dlg = new frmConsoleConnect { m_blnConnection = true };
-                Assert.Contains("no-such-server.invalid", ConsoleSession.Closing(() => dlg.Show()).Single());
-                find(dlg, "txtServer").Text = strServer;
-                find(dlg, "txtConsolePort").Text = strPort;
-                ConsoleSession.Closing(() => ((Button)find(dlg, "btnOK")).PerformClick());
-                // The connecting splash that btnOK_Click starts is closed once it shows.
-                for (int i = 0; i < 100 && config.g_frmCon != null && !(config.g_frmCon.Visible && config.g_frmCon.IsHandleCreated); i++)
-                    Thread.Sleep(50);
-                func.endConnectionProcess();
+                // The dialog runs on a thread of its own, as Program.Main's [STAThread] does.
+                frmConsoleConnect dlg = null;
+                List<string> lstTexts = null;
+                var thr = new Thread(() =>
+                {
+                    dlg = new frmConsoleConnect { m_blnConnection = true };
+                    lstTexts = ConsoleSession.Closing(() => dlg.Show());
+                    find(dlg, "txtServer").Text = strServer;
+                    find(dlg, "txtConsolePort").Text = strPort;
+                    ConsoleSession.Closing(() => ((Button)find(dlg, "btnOK")).PerformClick());
+                    func.endConnectionProcess();
+                }) { IsBackground = true };
+                thr.SetApartmentState(ApartmentState.STA);
+                thr.Start();
+                Assert.True(thr.Join(30000));
 
+                Assert.Contains("no-such-server.invalid", lstTexts.Single());
                 Assert.Equal(DialogResult.Yes, dlg.DialogResult);
                 Assert.Equal(strServer, Registry.LocalMachine.OpenSubKey(RegPath).GetValue("Server"));
                 Assert.True(func.fbConnect() && func.openDB());
@@ -100,6 +108,8 @@ namespace BrowseControl.Tests
             using (var s = new ConsoleSession())
             {
                 Assert.True(s.Connect());
+                object objMode = ConsoleSession.Sql("SELECT BC_SERVERMODE FROM SETTINGS_TABLE WHERE SETTINGS_ID = 1");
+                ConsoleSession.Sql("UPDATE SETTINGS_TABLE SET BC_SERVERMODE = 0 WHERE SETTINGS_ID = 1");
                 ConsoleSession.Sql("INSERT INTO GROUP_TABLE (GROUP_ID, GROUP_NAME, PARENT_ID) VALUES (9701, @p0, 1)", "Test Lab");
                 ConsoleSession.Sql("INSERT INTO COMPUTER_TABLE (COMPUTER_ID, GROUP_ID, COMPUTER_NAME, CONNECTION_STATUS) VALUES (9701, 1, @p0, 1)", "TEST-PC1");
                 ConsoleSession.Sql("INSERT INTO COMPUTER_TABLE (COMPUTER_ID, GROUP_ID, COMPUTER_NAME, CONNECTION_STATUS) VALUES (9702, 9701, @p0, 0)", "TEST-PC2");
@@ -123,6 +133,7 @@ namespace BrowseControl.Tests
                 {
                     ConsoleSession.Sql("DELETE FROM COMPUTER_TABLE WHERE COMPUTER_ID IN (9701, 9702)");
                     ConsoleSession.Sql("DELETE FROM GROUP_TABLE WHERE GROUP_ID = 9701");
+                    ConsoleSession.Sql("UPDATE SETTINGS_TABLE SET BC_SERVERMODE = @p0 WHERE SETTINGS_ID = 1", objMode);
                 }
             }
         }
@@ -133,8 +144,9 @@ namespace BrowseControl.Tests
             using (new ConsoleSession())
             {
                 Assert.True(func.openDB());
-                Assert.True(config.g_objUser.addUser("testop", "right", 1));
-                Assert.True(config.g_objUser.updateSecurity(1));
+                ConsoleSession.Sql("INSERT INTO OPERATOR_TABLE (OPERATOR_ID, OPERATOR_NAME, OPERATOR_PASSWORD) VALUES (9701, @p0, @p1)", "startop", BrowseControl.cls.crypto.EncryptString("right"));
+                object objSecurity = ConsoleSession.Sql("SELECT ENABLE_PASSWORD FROM SETTINGS_TABLE WHERE SETTINGS_ID = 1");
+                ConsoleSession.Sql("UPDATE SETTINGS_TABLE SET ENABLE_PASSWORD = 1 WHERE SETTINGS_ID = 1");
                 try
                 {
                     Assert.True(config.g_objUser.getSecurity());
@@ -142,7 +154,7 @@ namespace BrowseControl.Tests
                     config.g_blndisConnect = false;
                     var frm = new frmLogin();
                     frm.Show();
-                    find(frm, "txtuserName").Text = "testop";
+                    find(frm, "txtuserName").Text = "startop";
                     find(frm, "txtPassword").Text = "wrong";
                     var btnOK = (Button)find(frm, "btnOK");
 
@@ -156,9 +168,8 @@ namespace BrowseControl.Tests
                 }
                 finally
                 {
-                    Assert.True(func.openDB());
-                    config.g_objUser.updateSecurity(0);
-                    config.g_objUser.delUser(config.g_objUser.getUserId("testop"));
+                    ConsoleSession.Sql("UPDATE SETTINGS_TABLE SET ENABLE_PASSWORD = @p0 WHERE SETTINGS_ID = 1", objSecurity);
+                    ConsoleSession.Sql("DELETE FROM OPERATOR_TABLE WHERE OPERATOR_ID = 9701");
                 }
             }
         }
