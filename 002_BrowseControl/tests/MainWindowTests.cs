@@ -122,11 +122,11 @@ namespace BrowseControl.Tests
             m_frm.tvwBC.SelectedNode = nod;
         }
 
-        private ListViewItem Row(string strTag)
+        private ListViewItem Row(string strTag, bool blnGroup = false)
         {
             m_frm.lvwBC.Focus();
             m_frm.ActiveControl = m_frm.lvwBC;
-            ListViewItem item = m_frm.lvwBC.Items.Cast<ListViewItem>().Single(i => i.Tag.ToString() == strTag);
+            ListViewItem item = m_frm.lvwBC.Items.Cast<ListViewItem>().Single(i => i.Tag.ToString() == strTag && (i.ImageIndex == 1) == blnGroup);
             m_frm.lvwBC.SelectedItems.Clear();
             item.Selected = true;
             item.Focused = true;
@@ -164,6 +164,7 @@ namespace BrowseControl.Tests
 
         private DragEventArgs Drop(object objData, TreeNode nodTarget)
         {
+            nodTarget.EnsureVisible();
             Point pt = m_frm.tvwBC.PointToScreen(new Point(nodTarget.Bounds.Left + 2, nodTarget.Bounds.Top + nodTarget.Bounds.Height / 2));
             return new DragEventArgs(objData as IDataObject ?? new DataObject(objData), 0, pt.X, pt.Y, DragDropEffects.Move, DragDropEffects.Move);
         }
@@ -193,12 +194,10 @@ namespace BrowseControl.Tests
             Assert.Equal(0, m_frm.tvwBC.SelectedNode.ImageIndex);
 
             Select(Node(intGroup.ToString(), true));
-            var lstRows = m_frm.lvwBC.Items.Cast<ListViewItem>().ToList();
-            Assert.Equal(new[] { intSub.ToString(), intOff.ToString(), intOn.ToString() }, lstRows.Select(i => i.Tag.ToString()).OrderBy(t => t == intSub.ToString() ? 0 : 1).ToArray());
-            Assert.Equal(new[] { 1, 4, 3 }, lstRows.Select(i => i.ImageIndex).OrderBy(i => i == 1 ? 0 : 1).ToArray());
+            Assert.Equal(new[] { "1:" + intSub, "3:" + intOn, "4:" + intOff }, m_frm.lvwBC.Items.Cast<ListViewItem>().Select(i => i.ImageIndex + ":" + i.Tag).OrderBy(t => t));
 
             // Enter on a group row opens it: the tree selects it and the list shows its (no) children.
-            Row(intSub.ToString());
+            Row(intSub.ToString(), true);
             Call("lvwBC_KeyPress", m_frm.lvwBC, new KeyPressEventArgs('\r'));
             Assert.Equal(intSub.ToString(), m_frm.tvwBC.SelectedNode.Tag.ToString());
             Assert.Empty(m_frm.lvwBC.Items);
@@ -290,7 +289,7 @@ namespace BrowseControl.Tests
 
             // A rename in the list is stored and copied to the tree.
             Select(nodGroup);
-            ListViewItem item = Row(nodNew.Tag.ToString());
+            ListViewItem item = Row(nodNew.Tag.ToString(), true);
             Call("lvwBC_AfterLabelEdit", m_frm.lvwBC, new LabelEditEventArgs(item.Index, "mwListed" + intMode));
             Assert.Equal("mwListed" + intMode, nodNew.Text);
             Assert.Equal("mwListed" + intMode, ConsoleSession.Sql("SELECT GROUP_NAME FROM " + (intMode == 1 ? "USERGROUP_TABLE" : "GROUP_TABLE") + " WHERE GROUP_ID = @p0", Convert.ToInt32(nodNew.Tag)));
@@ -325,7 +324,7 @@ namespace BrowseControl.Tests
                 Assert.True(args.CancelEdit);
             }
             Select(Node("1", true));
-            ListViewItem item = Row(intGroup.ToString());
+            ListViewItem item = Row(intGroup.ToString(), true);
             var argsList = new LabelEditEventArgs(item.Index, "mw" + config.g_anyOfGroup.Last());
             Assert.Contains("not allowed", Answering(() => Call("lvwBC_AfterLabelEdit", m_frm.lvwBC, argsList), DialogResult.OK).Single());
             Assert.True(argsList.CancelEdit);
@@ -359,7 +358,7 @@ namespace BrowseControl.Tests
             Assert.Single(Answering(() => Click("mnuDelete_Click"), DialogResult.Yes));
             Assert.Null(GroupOf(intOff, false));
             Assert.Null(Node(intOff.ToString(), false));
-            Assert.DoesNotContain(m_frm.lvwBC.Items.Cast<ListViewItem>(), i => i.Tag.ToString() == intOff.ToString());
+            Assert.DoesNotContain(m_frm.lvwBC.Items.Cast<ListViewItem>(), i => i.Tag.ToString() == intOff.ToString() && i.ImageIndex != 1);
             Assert.NotEqual(strCount, F<ToolStripItem>("statusDisconnectedClients").Text);
         }
 
@@ -396,24 +395,37 @@ namespace BrowseControl.Tests
             int intLeaf = Leaf("mwDragged" + intMode, intMoved, false);
             Open();
             TreeNode nodTarget = Node(intTarget.ToString(), true), nodMoved = Node(intMoved.ToString(), true);
+            // The moves of computers send REF to the BCServer stand-in.
+            var sktSession = config.g_sktConsole;
+            using (var standIn = new StandIn())
+            {
+                config.g_sktConsole = standIn.Socket;
+                try
+                {
+                    // A group onto its own child is refused.
+                    Select(nodMoved);
+                    Assert.Empty(DragTo(nodMoved, Node(intChild.ToString(), true)));
+                    Assert.Equal(1, Convert.ToInt32(GroupOf(intMoved, true)));
 
-            // A group onto its own child is refused.
-            Select(nodMoved);
-            Assert.Empty(DragTo(nodMoved, Node(intChild.ToString(), true)));
-            Assert.Equal(1, Convert.ToInt32(GroupOf(intMoved, true)));
+                    // A leaf from the list onto a tree group.
+                    Row(intLeaf.ToString());
+                    var data = new DataObject("System.Windows.Forms.ListViewItem()", new[] { m_frm.lvwBC.Items.Cast<ListViewItem>().Single(i => i.Tag.ToString() == intLeaf.ToString() && i.ImageIndex != 1) });
+                    Assert.Empty(DragTo(data, nodTarget));
+                    Assert.Equal(intTarget, Convert.ToInt32(GroupOf(intLeaf, false)));
+                    Assert.Same(nodTarget, Node(intLeaf.ToString(), false).Parent);
+                    Assert.True(standIn.Logged("Received |REF|" + intTarget + "|" + intLeaf + "|Normal|"));
 
-            // A leaf from the list onto a tree group.
-            Row(intLeaf.ToString());
-            var data = new DataObject("System.Windows.Forms.ListViewItem()", new[] { m_frm.lvwBC.Items.Cast<ListViewItem>().Single(i => i.Tag.ToString() == intLeaf.ToString()) });
-            Assert.Empty(DragTo(data, nodTarget));
-            Assert.Equal(intTarget, Convert.ToInt32(GroupOf(intLeaf, false)));
-            Assert.Same(nodTarget, Node(intLeaf.ToString(), false).Parent);
-
-            // A group within the tree.
-            Select(nodMoved);
-            Assert.Empty(DragTo(nodMoved, nodTarget));
-            Assert.Equal(intTarget, Convert.ToInt32(GroupOf(intMoved, true)));
-            Assert.Same(nodTarget, nodMoved.Parent);
+                    // A group within the tree.
+                    Select(nodMoved);
+                    Assert.Empty(DragTo(nodMoved, nodTarget));
+                    Assert.Equal(intTarget, Convert.ToInt32(GroupOf(intMoved, true)));
+                    Assert.Same(nodTarget, nodMoved.Parent);
+                }
+                finally
+                {
+                    config.g_sktConsole = sktSession;
+                }
+            }
         }
 
         [Fact]
@@ -504,7 +516,7 @@ namespace BrowseControl.Tests
             {
                 Assert.Equal("mwAliased", LeafName(intLeaf));
                 Assert.Equal("mwAliased", Node(intLeaf.ToString(), false).Text);
-                Assert.Equal("mwAliased", m_frm.lvwBC.Items.Cast<ListViewItem>().Single(i => i.Tag.ToString() == intLeaf.ToString()).Text);
+                Assert.Equal("mwAliased", m_frm.lvwBC.Items.Cast<ListViewItem>().Single(i => i.Tag.ToString() == intLeaf.ToString() && i.ImageIndex != 1).Text);
             }
         }
 
