@@ -22,6 +22,7 @@ namespace BrowseControl.Tests
     {
         private const string RegPath = @"SOFTWARE\Dorvavik\BrowseControl\BCConsole";
         private readonly object m_objOldServer;
+        private System.Net.Sockets.Socket m_sktOwn;
 
         public ConsoleSession()
         {
@@ -46,6 +47,7 @@ namespace BrowseControl.Tests
             if (!config.g_objReg.checkVersion())
                 return false;
             config.g_blnConnectedCon = func.consolConnect();
+            m_sktOwn = config.g_sktConsole;
             return true;
         }
 
@@ -112,8 +114,9 @@ namespace BrowseControl.Tests
                 config.g_frmBC.Close();
             config.g_frmBC = null;
             config.g_blndisConnect = true;
-            if (config.g_sktConsole != null && config.g_sktConsole.Connected)
-                config.g_sktConsole.Close();
+            // Only the socket that Connect made: a test may have put a stand-in's socket in g_sktConsole.
+            if (m_sktOwn != null && m_sktOwn.Connected)
+                m_sktOwn.Close();
             using (RegistryKey key = Registry.LocalMachine.CreateSubKey(RegPath))
             {
                 if (m_objOldServer == null)

@@ -63,6 +63,13 @@ namespace BrowseControl.Tests
             }
         }
 
+        /// <summary>The stand-in's log so far; other tests' groups of the other mode may share an id, so a test reads the part written after it began.</summary>
+        public string Log()
+        {
+            string strLog = Path.Combine(Dir, "BCServer.log");
+            return File.Exists(strLog) ? File.ReadAllText(strLog) : "";
+        }
+
         /// <summary>Waits up to 10 s for the text to appear in the stand-in's log.</summary>
         public bool Logged(string strText)
         {
@@ -241,6 +248,7 @@ namespace BrowseControl.Tests
         public void ShutdownSchedulerStoresSchedulesAndSendsThem(int intMode)
         {
             Group(intMode);
+            int intLogged = m_standIn.Log().Length;
             List<string> lstMessages = Dialog<frmShtSch>(() => func.showShtScheduler(m_intGroup, "G"), f => new Action[]
             {
                 () => Click(f, "btnAdd"),
@@ -256,7 +264,7 @@ namespace BrowseControl.Tests
             });
             Assert.Equal(new[] { "Schedule time already exists...!", "Are you sure you want to enable the Shutdown scheduler?" }, lstMessages);
             Assert.True(m_standIn.Logged("Received |SSH|" + m_intGroup + "|"));
-            Assert.False(m_standIn.Logged("Received |SHA|" + m_intGroup + "|"));
+            Assert.DoesNotContain("Received |SHA|" + m_intGroup + "|", m_standIn.Log().Substring(intLogged));
             Dialog<frmShtSch>(() => func.showShtScheduler(m_intGroup, "G"), f => new Action[]
             {
                 () =>

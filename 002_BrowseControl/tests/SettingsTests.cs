@@ -189,6 +189,7 @@ namespace BrowseControl.Tests
         public void CopySettingsMakesTheTickedTargetsEqualToTheSource(int intMode)
         {
             int intSource = Group(intMode), intFirst = Group(intMode), intSecond = Group(intMode), intOther = Group(intMode);
+            int intLogged = m_standIn.Log().Length;
             settings objSettings = new settings();
             objSettings.UpdateShutdownOptions(45, "Closing time", intSource);
             ListView lvwPorts = new ListView();
@@ -225,7 +226,7 @@ namespace BrowseControl.Tests
                 Assert.True(m_standIn.Logged("Received |CST|" + intGroup + "|0||"));
             }
             Assert.NotEqual(strSource, Sql("SELECT " + strColumns + " FROM " + Table + " G WHERE GROUP_ID = @P0", intOther));
-            Assert.DoesNotContain("|SET|" + intOther + "|", File.ReadAllText(Path.Combine(m_standIn.Dir, "BCServer.log")));
+            Assert.DoesNotContain("|SET|" + intOther + "|", m_standIn.Log().Substring(intLogged));
         }
 
         [Theory]

@@ -116,8 +116,10 @@ namespace BrowseControl.comn
                     if (config.g_frmCon != null)
                     {
                         // Until the dialog thread has shown the form, InvokeRequired is false and
-                        // Close would be skipped, leaving Join below waiting for ever.
-                        while (config.g_threadConnect.IsAlive && !(config.g_frmCon.IsHandleCreated && config.g_frmCon.Visible))
+                        // Close would be skipped, leaving Join below waiting for ever. Mono marks
+                        // the form visible and its handle created before it records the handle's
+                        // thread, so InvokeRequired itself is waited for.
+                        while (config.g_threadConnect.IsAlive && !(config.g_frmCon.InvokeRequired && config.g_frmCon.Visible))
                             Thread.Sleep(10);
                         // Close has to run on the dialog's own thread, so a call from any other
                         // thread is sent there through closeDelegate.
