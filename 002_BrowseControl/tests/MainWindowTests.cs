@@ -340,9 +340,10 @@ namespace BrowseControl.Tests
             Mode(intMode);
             int intHolder = Group("mwHolder" + intMode);
             int intGroup = Group("mwGone" + intMode);
+            // Taken from the generator before the twin below takes an id of its own choosing.
+            int intOff = Leaf("mwOff" + intMode, intHolder, false);
             // A connected computer whose id equals the group's, met first in the tree: only the group goes.
             int intTwin = intMode == 0 && ConsoleSession.Sql("SELECT 1 FROM COMPUTER_TABLE WHERE COMPUTER_ID = @p0", intGroup) == null ? Leaf("mwTwin", intHolder, true, intGroup) : 0;
-            int intOff = Leaf("mwOff" + intMode, intHolder, false);
             Open();
             string strCount = F<ToolStripItem>("statusDisconnectedClients").Text;
 
