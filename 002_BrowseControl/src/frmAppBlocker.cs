@@ -2512,13 +2512,14 @@ namespace BrowseControl
         }
 
         /// <summary>
-        /// The context menu removes items only when the catalogue list is the active control.
+        /// The context menu removes items only when the catalogue list (or, under Mono, its item
+        /// area) is the active control.
         /// </summary>
         private void mnuRemove_Click(object sender, EventArgs e)
         {
             try
             {
-                if (this.ActiveControl.Name == "lvwApp")
+                if (this.ActiveControl.Name == "lvwApp" || lvwApp.Contains(this.ActiveControl))
                 {
                     RemoveItem(ref lvwApp);
                 }

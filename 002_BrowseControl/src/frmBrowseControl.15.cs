@@ -16,6 +16,16 @@ namespace BrowseControl
     public partial class frmBrowseControl : Form
     {
         /// <summary>
+        /// The form's active control as its list-or-tree choices read it: under Mono a click on a row can leave
+        /// the focus on the list's item area or label editor (children of lvwBC), which then count as lvwBC.
+        /// </summary>
+        public new Control ActiveControl
+        {
+            get { return base.ActiveControl != null && lvwBC.Contains(base.ActiveControl) ? lvwBC : base.ActiveControl; }
+            set { base.ActiveControl = value; }
+        }
+
+        /// <summary>
         /// Builds the tree, creates the list's column sorter on the saved sort column (FillList takes it from
         /// lvwBC.ListViewItemSorter) and selects the operator's last node, or the root, which
         /// fills the list through AfterSelect.

@@ -559,9 +559,9 @@ namespace BrowseControl
 
             changeDelError = new changeError(this.chError);
 
-            // Keeps only the file name, so C:\pkgs\app.msi gives app.msi, which becomes the remote
-            // file name.
-            strLocalMSI = comn.config.g_strLocalFile.Substring((comn.config.g_strLocalFile.LastIndexOf("\\") + 1));
+            // Keeps only the file name, so C:\pkgs\app.msi (or /pkgs/app.msi from Mono's file dialog)
+            // gives app.msi, which becomes the remote file name.
+            strLocalMSI = comn.config.g_strLocalFile.Substring((comn.config.g_strLocalFile.LastIndexOfAny(new[] { '\\', '/' }) + 1));
             // Default route is the hidden share cwTemp$ created below. strRemotePath is the
             // alternative route through the C$ share, chosen after the version check.
             strRemoteDir = @"\\" + strComputer + "\\" + "cwTemp$";

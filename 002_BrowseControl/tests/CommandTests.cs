@@ -91,7 +91,7 @@ namespace BrowseControl.Tests
             SelectGroup();
             m_frm.lvwBC.Focus();
             m_frm.ActiveControl = m_frm.lvwBC;
-            ListViewItem item = m_frm.lvwBC.Items.Cast<ListViewItem>().Single(i => i.Tag.ToString() == intLeaf.ToString());
+            ListViewItem item = m_frm.lvwBC.Items.Cast<ListViewItem>().Single(i => i.Tag.ToString() == intLeaf.ToString() && i.ImageIndex != 1);
             item.Selected = true;
             item.Focused = true;
             return item;
@@ -160,13 +160,15 @@ namespace BrowseControl.Tests
         [Theory]
         [InlineData(0)]
         [InlineData(1)]
-        public void InternetOnOffStoresTheStateSendsSchAndTheCheckMarksFollow(int intMode)
+        public void InternetOnOffStoresTheStateSendsSchAndTheCheckMarksAndStatusFollow(int intMode)
         {
             Open(intMode);
             Assert.Empty(Click("mnuToolsInternetOFF_Click"));
             Assert.Equal(0, Convert.ToInt32(Group("ON_INTERNET")));
             Assert.Equal(0, Convert.ToInt32(Leaf("ON_INTERNET", m_lstLeaves[0])));
             Assert.True(m_standIn.Logged("Received |SCH|" + m_intGroup + "|0|"));
+            Assert.True(Until(() => Status() == "Internet OFF Internet OFF"));
+            Assert.Equal("Internet OFF", Leaf("INTERNET_STATUS", m_lstLeaves[1]));
             Assert.Empty(Click("toolInternet_Click"));
             Assert.True(Item<ToolStripMenuItem>("mnuToolInternetOFF").Checked);
             Assert.False(Item<ToolStripMenuItem>("mnuToolInternetON").Checked);
@@ -178,6 +180,14 @@ namespace BrowseControl.Tests
             Assert.Empty(Click("toolInternet_Click"));
             Assert.True(Item<ToolStripMenuItem>("mnuToolInternetON").Checked);
             Assert.False(Item<ToolStripMenuItem>("mnuToolInternetOFF").Checked);
+            Assert.True(Until(() => Status() == "Internet OFF Internet ON"));
+            Assert.Equal(new object[] { "Internet OFF", "Internet ON" }, m_lstLeaves.Select(l => Leaf("INTERNET_STATUS", l)));
+        }
+
+        /// <summary>The Internet Status column of the leaves' rows, in the leaves' order.</summary>
+        private string Status()
+        {
+            return string.Join(" ", m_lstLeaves.Select(l => m_frm.lvwBC.Items.Cast<ListViewItem>().Single(i => i.Tag.ToString() == l.ToString() && i.ImageIndex != 1).SubItems[5].Text));
         }
 
         [Theory]

@@ -522,6 +522,22 @@ namespace BrowseControl.Tests
         }
 
         [Fact]
+        public void ACommandGivenWhileTheListsItemAreaHasTheFocusActsOnTheRow()
+        {
+            Mode(0);
+            int intGroup = Group("mwArea");
+            int intLeaf = Leaf("mwRow", intGroup, false);
+            Open();
+            Select(Node(intGroup.ToString(), true));
+            // Under Mono a click on the selected row opens its label editor, which takes the form's focus.
+            Row(intLeaf.ToString()).BeginEdit();
+            Assert.NotSame(m_frm.lvwBC, ((Form)m_frm).ActiveControl);
+            string strShown = null;
+            Answering(() => Click("mnuFileProperties_Click"), DialogResult.OK, dlg => { strShown = ((frmProperties)dlg).SystemAlias; dlg.Close(); });
+            Assert.Equal("mwRow", strShown);
+        }
+
+        [Fact]
         public void RefreshRebuildsTheTreeAndRefreshDataSendsRef()
         {
             Mode(0);

@@ -122,11 +122,13 @@ namespace BrowseControl.Tests
             Assert.Equal("USERPARAMS=\"-pswc Admin localhost Admin Admin /QN \"", config.g_strCommand);
         }
 
-        [Fact]
-        public void InstallOnTwoPcsLeavesThePackageOnEachAndAWrongPasswordIsDenied()
+        [Theory]
+        [InlineData('\\')]
+        [InlineData('/')]   // the path as Mono's file dialog (Browse) gives it
+        public void InstallOnTwoPcsLeavesThePackageOnEachAndAWrongPasswordIsDenied(char chrSeparator)
         {
             DialogResult dlgResult;
-            firstPage(package("cwbcclient.msi"), out dlgResult);
+            firstPage(package("cwbcclient.msi").Replace('\\', chrSeparator), out dlgResult);
             foreach (string strComputer in new[] { "PC01", "PC03" })
                 if (Directory.Exists(pcFolder(strComputer, "Windows")))
                     Directory.Delete(pcFolder(strComputer, "Windows"), true);

@@ -27,6 +27,7 @@ namespace BrowseControl.Tests
     {
         public readonly string Dir = Path.Combine(Path.GetTempPath(), "bcserver-" + Guid.NewGuid().ToString("N"));
         public readonly Socket Socket = new Socket(AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp);
+        private Process m_proc;
 
         public StandIn()
         {
@@ -49,7 +50,7 @@ namespace BrowseControl.Tests
             SchedulerTests.Sql("UPDATE SETTINGS_TABLE SET CONSOLE_PORT = @P0 WHERE SETTINGS_ID = 1", intPort);
             try
             {
-                Process.Start(new ProcessStartInfo("mono", "BCServer.exe") { WorkingDirectory = Dir, UseShellExecute = false });
+                m_proc = Process.Start(new ProcessStartInfo("mono", "BCServer.exe") { WorkingDirectory = Dir, UseShellExecute = false });
                 Assert.True(Logged("Started: console port " + intPort));
             }
             finally
@@ -84,6 +85,7 @@ namespace BrowseControl.Tests
         {
             Socket.Close();
             File.WriteAllText(Path.Combine(Dir, "BCServer.stop"), "");
+            m_proc.WaitForExit(10000);   // its last database writes are done before the test's clean-up starts
         }
     }
 

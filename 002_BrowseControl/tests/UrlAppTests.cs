@@ -237,7 +237,9 @@ namespace BrowseControl.Tests
                 Move(form, "lvwBlockedapp", null, "btnMoveBack_Click", a, b, sum);
                 Call(form, "btnApply_Click");
                 Assert.Equal(Command("BPL", group), Sent());
-                Move(form, "lvwApp", null, "btnRemove_Click", a, b, sum);
+                // The context menu's Remove, with the form's active control on the list's item area, where a click under Mono can leave it.
+                typeof(ContainerControl).GetField("active_control", BindingFlags.Instance | BindingFlags.NonPublic).SetValue(form, typeof(ListView).GetField("item_control", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(form.lvwApp));
+                Move(form, "lvwApp", null, "mnuRemove_Click", a, b, sum);
                 Assert.Empty(Mine(form, "lvwApp", sum));
                 form.Close();
 

@@ -4,9 +4,11 @@
 // the simulated client PCs listed in clients.txt beside it (connected; new ones go into the ADDTOGROUP group,
 // users into ADDTOGROUP_USER), listens for consoles on CONSOLE_PORT on 127.0.0.1 and answers their commands in
 // the console's framing: GSI gets this machine's system information; SHT and TER take the target PCs offline,
-// WOL brings them online, each followed by CON|Refresh|id; UNI removes the PC and sends UNI|id. Every other
-// command is written to BCServer.log beside it. It stops when the file BCServer.stop appears beside it (the
-// ServiceProcess stand-in's Stop) or on Ctrl+C, and then marks its PCs disconnected. Nothing goes to CLIENT_PORT.
+// WOL brings them online, each followed by CON|Refresh|id; UNI removes the PC and sends UNI|id. At start and
+// after each SCH it writes each PC's internet state (users' in user mode) to INTERNET_STATUS and sends
+// sta|id|text for the connected ones. Every command is written to BCServer.log beside it. It stops when the file
+// BCServer.stop appears beside it (the ServiceProcess stand-in's Stop) or on Ctrl+C, and then marks its PCs
+// disconnected. Nothing goes to CLIENT_PORT.
 using System;
 using System.Collections.Generic;
 using System.Data;
@@ -169,6 +171,7 @@ namespace BCServer
 
         private static void registerClients(int intAddToGroup)
         {
+            List<int> lstEntries = new List<int>();
             inTransaction(tr =>
             {
                 foreach (string[] astrPC in readClients())
@@ -186,10 +189,14 @@ namespace BCServer
                             execute(tr, "INSERT INTO COMPUTER_USER_TABLE (COMPUTER_USER_ID, COMPUTER_ID, USER_ID, LOGIN_STATUS) VALUES (GEN_ID(COMPUTER_USER_ID_GEN, 1), @P0, @P1, 0)", intComputer, intUser);
                         execute(tr, "UPDATE COMPUTER_USER_TABLE SET LOGIN_STATUS = 1, LOGIN_TIME = CURRENT_TIMESTAMP WHERE COMPUTER_ID = @P0 AND USER_ID = @P1", intComputer, intUser);
                         countLogins(tr, new List<int> { intUser });
+                        lstEntries.Add(intUser);
                     }
+                    else if (!s_blnUserMode)
+                        lstEntries.Add(intComputer);
                     log("Client " + string.Join(" ", astrPC) + " connected as computer " + intComputer);
                 }
             });
+            reportInternet(lstEntries);
         }
 
         private static void disconnectClients()
@@ -233,6 +240,38 @@ namespace BCServer
         private static List<int> computersOf(FbTransaction tr, int intEntry)
         {
             return s_blnUserMode ? queryIds(tr, "SELECT COMPUTER_ID FROM COMPUTER_USER_TABLE WHERE USER_ID = @P0", intEntry) : new List<int> { intEntry };
+        }
+
+        // Internet state of each entry (computer, or user in user mode) from its own settings, or its group's while it
+        // follows the group (APPLY_COMPUTERWISE_SETTINGS / APPLY_USERWISE_SETTINGS 0), keyed as GET_ACTIVE_SCH_TYPE:
+        // SCHEDULE_TYPE 2 scheduler, 3 timer, else ON_INTERNET. Which schedule is on now and a timer running out are
+        // the real server's work. Written to INTERNET_STATUS; sta|id|text goes out for the connected entries.
+        private static void reportInternet(List<int> lstEntries)
+        {
+            List<string[]> lstStatus = new List<string[]>();
+            inTransaction(tr =>
+            {
+                foreach (int intEntry in lstEntries)
+                {
+                    object[] aobjRow = null;
+                    using (FbCommand cmd = command(s_blnUserMode
+                        ? "SELECT E.LOGIN_COUNT, E.APPLY_USERWISE_SETTINGS, E.SCHEDULE_TYPE, E.ON_INTERNET, G.SCHEDULE_TYPE, G.ON_INTERNET FROM USER_TABLE E LEFT JOIN USERGROUP_TABLE G ON G.GROUP_ID = E.GROUP_ID WHERE E.USER_ID = @P0"
+                        : "SELECT E.CONNECTION_STATUS, E.APPLY_COMPUTERWISE_SETTINGS, E.SCHEDULE_TYPE, E.ON_INTERNET, G.SCHEDULE_TYPE, G.ON_INTERNET FROM COMPUTER_TABLE E LEFT JOIN GROUP_TABLE G ON G.GROUP_ID = E.GROUP_ID WHERE E.COMPUTER_ID = @P0", tr, intEntry))
+                    using (FbDataReader rdr = cmd.ExecuteReader())
+                        if (rdr.Read())
+                            rdr.GetValues(aobjRow = new object[rdr.FieldCount]);
+                    if (aobjRow == null)
+                        continue;
+                    Func<int, int> value = i => aobjRow[i] is DBNull ? (i < 2 ? 0 : 1) : Convert.ToInt32(aobjRow[i]);   // unset: offline, follows, type 1, ON
+                    int intFrom = value(1) == 1 ? 2 : 4;
+                    string strStatus = value(intFrom) == 2 ? "Internet Scheduler" : value(intFrom) == 3 ? "Internet Timer" : value(intFrom + 1) == 0 ? "Internet OFF" : "Internet ON";
+                    execute(tr, "UPDATE " + (s_blnUserMode ? "USER_TABLE SET INTERNET_STATUS = @P0 WHERE USER_ID" : "COMPUTER_TABLE SET INTERNET_STATUS = @P0 WHERE COMPUTER_ID") + " = @P1", strStatus, intEntry);
+                    if (value(0) > 0)
+                        lstStatus.Add(new[] { intEntry.ToString(), strStatus });
+                }
+            });
+            foreach (string[] astrStatus in lstStatus)
+                sendAll("sta", astrStatus[0], astrStatus[1]);
         }
 
         // ---- consoles ----------------------------------------------------------------------------------
@@ -311,6 +350,11 @@ namespace BCServer
                         });
                         foreach (int intEntry in lstEntries)
                             sendAll("CON", "Refresh", intEntry.ToString());
+                        break;
+                    case "SCH":
+                        List<int> lstTargets = null;
+                        inTransaction(tr => lstTargets = targets(tr, astrField[2], astrField[3]));
+                        reportInternet(lstTargets);
                         break;
                     case "UNI":
                         List<int> lstRemoved = null;
