@@ -16,12 +16,17 @@ namespace BrowseControl
     public partial class frmBrowseControl : Form
     {
         /// <summary>
-        /// The form's active control as its list-or-tree choices read it: under Mono a click on a row can leave
-        /// the focus on the list's item area or label editor (children of lvwBC), which then count as lvwBC.
+        /// The form's active control as its list-or-tree choices read it: under Mono a click on a row or node can
+        /// leave the focus on the list's item area or on a label editor (children of lvwBC or tvwBC), which then
+        /// count as their list or tree.
         /// </summary>
         public new Control ActiveControl
         {
-            get { return base.ActiveControl != null && lvwBC.Contains(base.ActiveControl) ? lvwBC : base.ActiveControl; }
+            get
+            {
+                Control ctl = base.ActiveControl;
+                return ctl != null && lvwBC.Contains(ctl) ? lvwBC : ctl != null && tvwBC.Contains(ctl) ? tvwBC : ctl;
+            }
             set { base.ActiveControl = value; }
         }
 

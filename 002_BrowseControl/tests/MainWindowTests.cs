@@ -522,7 +522,7 @@ namespace BrowseControl.Tests
         }
 
         [Fact]
-        public void ACommandGivenWhileTheListsItemAreaHasTheFocusActsOnTheRow()
+        public void CommandsGivenWhileALabelEditorHasTheFocusActOnItsListOrTree()
         {
             Mode(0);
             int intGroup = Group("mwArea");
@@ -535,6 +535,12 @@ namespace BrowseControl.Tests
             string strShown = null;
             Answering(() => Click("mnuFileProperties_Click"), DialogResult.OK, dlg => { strShown = ((frmProperties)dlg).SystemAlias; dlg.Close(); });
             Assert.Equal("mwRow", strShown);
+
+            // The same for the tree: with its label editor open, the Tools menu still offers the group's commands.
+            Select(Node(intGroup.ToString(), true));
+            m_frm.tvwBC.SelectedNode.BeginEdit();
+            Call("showMenuItems", "mnuTools");
+            Assert.True(F<ToolStripMenuItem>("mnuToolsInternet").Enabled);
         }
 
         [Fact]
