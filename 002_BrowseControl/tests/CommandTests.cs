@@ -70,7 +70,7 @@ namespace BrowseControl.Tests
         /// <summary>Runs the handler, answering its message boxes; returns their texts.</summary>
         private List<string> Click(string strHandler, DialogResult dlgAnswer = DialogResult.OK)
         {
-            return Answering(() => Handler(strHandler), dlgAnswer);
+            return ConsoleSession.Answering(() => Handler(strHandler), dlgAnswer);
         }
 
         private void Handler(string strHandler)
@@ -115,35 +115,6 @@ namespace BrowseControl.Tests
         private object Group(string strColumn)
         {
             return ConsoleSession.Sql("SELECT " + strColumn + " FROM " + (m_intMode == 1 ? "USERGROUP_TABLE" : "GROUP_TABLE") + " WHERE GROUP_ID = @p0", m_intGroup);
-        }
-
-        /// <summary>Runs act while message boxes are answered with dlgAnswer and other dialogs go to onDialog (closed when null); returns the message texts.</summary>
-        private static List<string> Answering(Action act, DialogResult dlgAnswer, Action<Form> onDialog = null)
-        {
-            var lstTexts = new List<string>();
-            var lstSeen = new List<Form>();
-            using (var tmr = new System.Windows.Forms.Timer { Interval = 100 })
-            {
-                tmr.Tick += (s, e) =>
-                {
-                    foreach (Form frm in Application.OpenForms.Cast<Form>().Where(f => f.Visible && f.Modal && !lstSeen.Contains(f)).ToList())
-                    {
-                        lstSeen.Add(frm);
-                        if (frm.GetType().Name == "MessageBoxForm")
-                        {
-                            lstTexts.Add((string)frm.GetType().GetField("msgbox_text", Any).GetValue(frm));
-                            frm.DialogResult = dlgAnswer;
-                        }
-                        else if (onDialog != null)
-                            onDialog(frm);
-                        else
-                            frm.Close();
-                    }
-                };
-                tmr.Start();
-                act();
-            }
-            return lstTexts;
         }
 
         /// <summary>Keeps the window's messages moving (the stand-in's answers arrive through Invoke) until the condition holds, at most 10 s.</summary>
@@ -276,7 +247,7 @@ namespace BrowseControl.Tests
         {
             Open(0);
             Row(m_lstLeaves[0]);
-            Answering(() => Handler("mnuUninstall_Click"), DialogResult.None, f =>
+            ConsoleSession.Answering(() => Handler("mnuUninstall_Click"), DialogResult.None, f =>
             {
                 f.Controls.OfType<CheckBox>().Single().Checked = true;
                 f.Controls.OfType<Button>().Single(b => b.Text == "&Yes").PerformClick();
@@ -294,7 +265,7 @@ namespace BrowseControl.Tests
             Row(m_lstLeaves[0]);
             config.g_frmGetSystemInfo = null;
             // The reply's dialog opens modally over the active window (none under a bare Xvfb); it is closed as it opens.
-            Answering(() =>
+            ConsoleSession.Answering(() =>
             {
                 Handler("mnuGSI_Click");
                 Until(() => config.g_frmGetSystemInfo != null && config.g_frmGetSystemInfo.lvwGSI.Items.Count == 21);

@@ -1,7 +1,8 @@
 /*
  * Use: `using (var s = new ConsoleSession()) { s.Connect(); var frm = s.OpenMainWindow(); ... }` does Program.Main's start, registration check left out;
  * the registry Server value points at this machine (BC_SERVER, else localhost) until Dispose. Wrap steps that may show a message box or a dialog
- * in ConsoleSession.Closing(() => ..., typeof(frmX)): it closes them as they open and returns the message texts. Needs database/setup.sh run first.
+ * in ConsoleSession.Closing(() => ..., typeof(frmX)): it closes them as they open and returns the message texts; ConsoleSession.Answering gives the message
+ * boxes an answer and hands other dialogs to a callback. Needs database/setup.sh run first.
  */
 using System;
 using System.Collections.Generic;
@@ -87,6 +88,35 @@ namespace BrowseControl.Tests
                         else if (!dialogs.Contains(frm.GetType()) || !frm.Visible)
                             continue;
                         frm.Close();
+                    }
+                };
+                tmr.Start();
+                act();
+            }
+            return lstTexts;
+        }
+
+        /// <summary>Runs act while each message box is answered with dlgAnswer and each other modal dialog opening is handed to onDialog (closed when null); returns the message texts.</summary>
+        public static List<string> Answering(Action act, DialogResult dlgAnswer, Action<Form> onDialog = null)
+        {
+            var lstTexts = new List<string>();
+            var lstSeen = new List<Form>();
+            using (var tmr = new Timer { Interval = 100 })
+            {
+                tmr.Tick += (s, e) =>
+                {
+                    foreach (Form frm in Application.OpenForms.Cast<Form>().Where(f => f.Visible && f.Modal && !lstSeen.Contains(f)).ToList())
+                    {
+                        lstSeen.Add(frm);
+                        if (frm.GetType().Name == "MessageBoxForm")
+                        {
+                            lstTexts.Add((string)frm.GetType().GetField("msgbox_text", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(frm));
+                            frm.DialogResult = dlgAnswer;
+                        }
+                        else if (onDialog != null)
+                            onDialog(frm);
+                        else
+                            frm.Close();
                     }
                 };
                 tmr.Start();

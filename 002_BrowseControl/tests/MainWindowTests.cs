@@ -133,35 +133,6 @@ namespace BrowseControl.Tests
             return item;
         }
 
-        /// <summary>Runs act while each message box is answered with the given result and each other dialog opening is handed to onDialog (closed when null); returns the message texts.</summary>
-        private static List<string> Answering(Action act, DialogResult dlgAnswer, Action<Form> onDialog = null)
-        {
-            var lstTexts = new List<string>();
-            var lstSeen = new List<Form>();
-            using (var tmr = new Timer { Interval = 100 })
-            {
-                tmr.Tick += (s, e) =>
-                {
-                    foreach (Form frm in Application.OpenForms.Cast<Form>().Where(f => f.Visible && f.Modal && !lstSeen.Contains(f)).ToList())
-                    {
-                        lstSeen.Add(frm);
-                        if (frm.GetType().Name == "MessageBoxForm")
-                        {
-                            lstTexts.Add((string)frm.GetType().GetField("msgbox_text", Any).GetValue(frm));
-                            frm.DialogResult = dlgAnswer;
-                        }
-                        else if (onDialog != null)
-                            onDialog(frm);
-                        else
-                            frm.Close();
-                    }
-                };
-                tmr.Start();
-                act();
-            }
-            return lstTexts;
-        }
-
         private DragEventArgs Drop(object objData, TreeNode nodTarget)
         {
             nodTarget.EnsureVisible();
@@ -172,7 +143,7 @@ namespace BrowseControl.Tests
         /// <summary>A drag entering the tree, passing over the target and dropped on it; returns the messages shown.</summary>
         private List<string> DragTo(object objData, TreeNode nodTarget)
         {
-            return Answering(() =>
+            return ConsoleSession.Answering(() =>
             {
                 Call("tvwBC_DragEnter", m_frm.tvwBC, Drop(objData, nodTarget));
                 Call("tvwBC_DragOver", m_frm.tvwBC, Drop(objData, nodTarget));
@@ -319,14 +290,14 @@ namespace BrowseControl.Tests
             {
                 nodGroup.BeginEdit();
                 var args = new NodeLabelEditEventArgs(nodGroup, strLabel);
-                string strText = Answering(() => Call("tvwBC_AfterLabelEdit", m_frm.tvwBC, args), DialogResult.OK).Single();
+                string strText = ConsoleSession.Answering(() => Call("tvwBC_AfterLabelEdit", m_frm.tvwBC, args), DialogResult.OK).Single();
                 Assert.Contains(strLabel.Trim() == "" ? "valid" : strLabel.Length > 30 ? "30 characters" : "not allowed", strText);
                 Assert.True(args.CancelEdit);
             }
             Select(Node("1", true));
             ListViewItem item = Row(intGroup.ToString(), true);
             var argsList = new LabelEditEventArgs(item.Index, "mw" + config.g_anyOfGroup.Last());
-            Assert.Contains("not allowed", Answering(() => Call("lvwBC_AfterLabelEdit", m_frm.lvwBC, argsList), DialogResult.OK).Single());
+            Assert.Contains("not allowed", ConsoleSession.Answering(() => Call("lvwBC_AfterLabelEdit", m_frm.lvwBC, argsList), DialogResult.OK).Single());
             Assert.True(argsList.CancelEdit);
             Assert.Equal("mwKeep", nodGroup.Text);
             Assert.Equal("mwKeep", ConsoleSession.Sql("SELECT GROUP_NAME FROM GROUP_TABLE WHERE GROUP_ID = @p0", intGroup));
@@ -348,7 +319,7 @@ namespace BrowseControl.Tests
             string strCount = F<ToolStripItem>("statusDisconnectedClients").Text;
 
             Select(Node(intGroup.ToString(), true));
-            Assert.Single(Answering(() => Click("mnuFileDelete_Click"), DialogResult.Yes));
+            Assert.Single(ConsoleSession.Answering(() => Click("mnuFileDelete_Click"), DialogResult.Yes));
             Assert.Null(Node(intGroup.ToString(), true));
             Assert.Null(GroupOf(intGroup, true));
             if (intTwin != 0)
@@ -356,7 +327,7 @@ namespace BrowseControl.Tests
 
             Select(Node(intHolder.ToString(), true));
             Row(intOff.ToString());
-            Assert.Single(Answering(() => Click("mnuDelete_Click"), DialogResult.Yes));
+            Assert.Single(ConsoleSession.Answering(() => Click("mnuDelete_Click"), DialogResult.Yes));
             Assert.Null(GroupOf(intOff, false));
             Assert.Null(Node(intOff.ToString(), false));
             Assert.DoesNotContain(m_frm.lvwBC.Items.Cast<ListViewItem>(), i => i.Tag.ToString() == intOff.ToString() && i.ImageIndex != 1);
@@ -373,14 +344,14 @@ namespace BrowseControl.Tests
             Open();
 
             Select(m_frm.tvwBC.Nodes[0]);
-            Assert.Empty(Answering(() => Click("toolDelete_Click"), DialogResult.Yes));
+            Assert.Empty(ConsoleSession.Answering(() => Click("toolDelete_Click"), DialogResult.Yes));
             Assert.Equal(1, Convert.ToInt32(ConsoleSession.Sql("SELECT COUNT(*) FROM GROUP_TABLE WHERE GROUP_ID = 1")));
             Select(Node(intOn.ToString(), false));
-            Assert.Empty(Answering(() => Click("toolDelete_Click"), DialogResult.Yes));
+            Assert.Empty(ConsoleSession.Answering(() => Click("toolDelete_Click"), DialogResult.Yes));
             Assert.NotNull(GroupOf(intOn, false));
             Assert.NotNull(Node(intOn.ToString(), false));
             Select(Node(intOff.ToString(), false));
-            Assert.Single(Answering(() => Click("toolDelete_Click"), DialogResult.No));
+            Assert.Single(ConsoleSession.Answering(() => Click("toolDelete_Click"), DialogResult.No));
             Assert.NotNull(GroupOf(intOff, false));
         }
 
@@ -469,10 +440,10 @@ namespace BrowseControl.Tests
             Button btn = (Button)dlg.Controls.Find("btnFind", true).Single();
 
             txt.Text = "MWSOUGHT" + intMode;
-            Assert.Empty(Answering(() => btn.PerformClick(), DialogResult.OK));
+            Assert.Empty(ConsoleSession.Answering(() => btn.PerformClick(), DialogResult.OK));
             Assert.Equal(intLeaf.ToString(), m_frm.tvwBC.SelectedNode.Tag.ToString());
             txt.Text = "mwNoSuchName";
-            Assert.Contains("mwNoSuchName", Answering(() => btn.PerformClick(), DialogResult.OK).Single());
+            Assert.Contains("mwNoSuchName", ConsoleSession.Answering(() => btn.PerformClick(), DialogResult.OK).Single());
             dlg.Close();
             Assert.Null(config.g_frmFind);
         }
@@ -489,7 +460,7 @@ namespace BrowseControl.Tests
             TreeNode nodGroup = Node(intGroup.ToString(), true);
             Select(nodGroup);
             var lstSeen = new List<string>();
-            Answering(() => Click("mnuFileProperties_Click"), DialogResult.OK, dlg =>
+            ConsoleSession.Answering(() => Click("mnuFileProperties_Click"), DialogResult.OK, dlg =>
             {
                 var prop = (frmProperties)dlg;
                 lstSeen.Add(prop.GroupName + "/" + prop.childSystemno);
@@ -501,7 +472,7 @@ namespace BrowseControl.Tests
             Assert.Equal("mwPropRenamed" + intMode, ConsoleSession.Sql("SELECT GROUP_NAME FROM " + (intMode == 1 ? "USERGROUP_TABLE" : "GROUP_TABLE") + " WHERE GROUP_ID = @p0", intGroup));
 
             Row(intLeaf.ToString());
-            Answering(() => Click("mnuProperties_Click"), DialogResult.OK, dlg =>
+            ConsoleSession.Answering(() => Click("mnuProperties_Click"), DialogResult.OK, dlg =>
             {
                 var prop = (frmProperties)dlg;
                 lstSeen.Add(prop.SystemAlias + "/" + prop.GroupNameVal);
@@ -533,7 +504,7 @@ namespace BrowseControl.Tests
             Row(intLeaf.ToString()).BeginEdit();
             Assert.NotSame(m_frm.lvwBC, ((Form)m_frm).ActiveControl);
             string strShown = null;
-            Answering(() => Click("mnuFileProperties_Click"), DialogResult.OK, dlg => { strShown = ((frmProperties)dlg).SystemAlias; dlg.Close(); });
+            ConsoleSession.Answering(() => Click("mnuFileProperties_Click"), DialogResult.OK, dlg => { strShown = ((frmProperties)dlg).SystemAlias; dlg.Close(); });
             Assert.Equal("mwRow", strShown);
 
             // The same for the tree: with its label editor open, the Tools menu still offers the group's commands.

@@ -21,26 +21,6 @@ namespace BrowseControl.Tests
             return (T)frm.Controls.Find(strName, true).Single();
         }
 
-        /// <summary>Runs act while each message box is answered with dlgReply; returns the message texts.</summary>
-        private static List<string> answering(DialogResult dlgReply, Action act)
-        {
-            var lstTexts = new List<string>();
-            using (var tmr = new System.Windows.Forms.Timer { Interval = 100 })
-            {
-                tmr.Tick += (s, e) =>
-                {
-                    foreach (Form frm in Application.OpenForms.Cast<Form>().Where(f => f.GetType().Name == "MessageBoxForm").ToList())
-                    {
-                        lstTexts.Add((string)frm.GetType().GetField("msgbox_text", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).GetValue(frm));
-                        frm.DialogResult = dlgReply;
-                    }
-                };
-                tmr.Start();
-                act();
-            }
-            return lstTexts;
-        }
-
         private static void waitFor(Func<bool> blnDone)
         {
             for (int i = 0; i < 300 && !blnDone(); i++)
@@ -116,7 +96,7 @@ namespace BrowseControl.Tests
                     Assert.Equal(1, config.g_objUser.userAdmin(intId));
 
                     select(frm, "optest2");
-                    answering(DialogResult.Yes, find<Button>(frm, "btnRemove").PerformClick);
+                    ConsoleSession.Answering(find<Button>(frm, "btnRemove").PerformClick, DialogResult.Yes);
                     Assert.Equal(0, config.g_objUser.getUserId("optest2"));
                     Assert.DoesNotContain(find<ListView>(frm, "lvwUsers").Items.Cast<ListViewItem>(), i => i.Text == "optest2");
                 }
@@ -148,7 +128,7 @@ namespace BrowseControl.Tests
                     frm.Show();
                     Assert.True(find<CheckBox>(frm, "chkSecurity").Checked);
                     select(frm, "opadmin");
-                    var lstTexts = answering(DialogResult.Yes, find<Button>(frm, "btnRemove").PerformClick);
+                    var lstTexts = ConsoleSession.Answering(find<Button>(frm, "btnRemove").PerformClick, DialogResult.Yes);
                     frm.Close();
 
                     Assert.Contains("disbale the password security", lstTexts.Single());
@@ -265,7 +245,7 @@ namespace BrowseControl.Tests
                     Assert.EndsWith(" - oplogin", frm.Text);
                     frm.mnuViewList_Click(frm, EventArgs.Empty);
                     frm.tvwBC.Width = 250;
-                    answering(DialogResult.Yes, () => new func().getLogout());
+                    ConsoleSession.Answering(() => new func().getLogout(), DialogResult.Yes);
                     Assert.Equal(DialogResult.Retry, frm.DialogResult);
                     Assert.True(frm.IsDisposed || !frm.Visible);
 

@@ -21,26 +21,6 @@ namespace BrowseControl.Tests
             return (T)frm.Controls.Find(strName, true).Single();
         }
 
-        /// <summary>Runs act while each message box is answered Yes; returns the message texts.</summary>
-        private static List<string> answeringYes(Action act)
-        {
-            var lstTexts = new List<string>();
-            using (var tmr = new System.Windows.Forms.Timer { Interval = 100 })
-            {
-                tmr.Tick += (s, e) =>
-                {
-                    foreach (Form frm in Application.OpenForms.Cast<Form>().Where(f => f.GetType().Name == "MessageBoxForm").ToList())
-                    {
-                        lstTexts.Add((string)frm.GetType().GetField("msgbox_text", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).GetValue(frm));
-                        frm.DialogResult = DialogResult.Yes;
-                    }
-                };
-                tmr.Start();
-                act();
-            }
-            return lstTexts;
-        }
-
         private static string storedRegistration()
         {
             return string.Join("|", new[] { "ORGANIZATION", "NO_OF_LICENCES", "ACTIVATION_CODE", "DAYS_MORE" }
@@ -90,12 +70,12 @@ namespace BrowseControl.Tests
                     var btnYes = find<Button>(frm, "btnYes");
                     lvw.Items.Cast<ListViewItem>().Single(i => (string)i.Tag == "9711").Checked = true;
 
-                    Assert.StartsWith("Select at least 2 computer(s)", answeringYes(btnYes.PerformClick).Single());
+                    Assert.StartsWith("Select at least 2 computer(s)", ConsoleSession.Answering(btnYes.PerformClick, DialogResult.Yes).Single());
                     Assert.Equal(DialogResult.None, frm.DialogResult);
                     Assert.Equal(intLicences + 2, config.g_objReg.computerCount());
 
                     lvw.Items.Cast<ListViewItem>().Single(i => (string)i.Tag == "9712").Checked = true;
-                    Assert.StartsWith("Are you sure", answeringYes(btnYes.PerformClick).Single());
+                    Assert.StartsWith("Are you sure", ConsoleSession.Answering(btnYes.PerformClick, DialogResult.Yes).Single());
                     Assert.Equal(DialogResult.Yes, frm.DialogResult);
                     Assert.Equal(intLicences, config.g_objReg.computerCount());
                     frm.Close();
