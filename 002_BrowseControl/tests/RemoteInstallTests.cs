@@ -93,6 +93,9 @@ namespace BrowseControl.Tests
             }
             using (var frmLast = new frmInstLast())
             {
+                // Mono raises Load (which starts the page's worker) from inside the window's creation, before the form
+                // records its thread, so the worker's Invoke would run on the worker; the handle is made first.
+                Assert.NotEqual(IntPtr.Zero, frmLast.Handle);
                 frmLast.Show();
                 for (int i = 0; i < 600 && find<Button>(frmLast, "btnCancel").Text != "&Close"; i++)
                 {
