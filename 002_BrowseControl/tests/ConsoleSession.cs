@@ -140,9 +140,20 @@ namespace BrowseControl.Tests
 
         public void Dispose()
         {
-            if (config.g_frmBC != null && !config.g_frmBC.IsDisposed)
-                config.g_frmBC.Close();
-            config.g_frmBC = null;
+            // A server message being handled holds this lock while its Invoke waits for the form's thread, and Mono
+            // does not fail that Invoke when the form goes (Windows does), so the form is closed between messages.
+            while (!System.Threading.Monitor.TryEnter(typeof(BrowseControl.cls.stateObject), 50))
+                Application.DoEvents();
+            try
+            {
+                if (config.g_frmBC != null && !config.g_frmBC.IsDisposed)
+                    config.g_frmBC.Close();
+                config.g_frmBC = null;
+            }
+            finally
+            {
+                System.Threading.Monitor.Exit(typeof(BrowseControl.cls.stateObject));
+            }
             config.g_blndisConnect = true;
             // Only the socket that Connect made: a test may have put a stand-in's socket in g_sktConsole.
             if (m_sktOwn != null && m_sktOwn.Connected)
