@@ -91,7 +91,7 @@ namespace BrowseControl.Tests
             SelectGroup();
             m_frm.lvwBC.Focus();
             m_frm.ActiveControl = m_frm.lvwBC;
-            ListViewItem item = m_frm.lvwBC.Items.Cast<ListViewItem>().Single(i => i.Tag.ToString() == intLeaf.ToString() && i.ImageIndex != 1);
+            ListViewItem item = LeafRow(intLeaf);
             item.Selected = true;
             item.Focused = true;
             return item;
@@ -158,7 +158,13 @@ namespace BrowseControl.Tests
         /// <summary>The Internet Status column of the leaves' rows, in the leaves' order.</summary>
         private string Status()
         {
-            return string.Join(" ", m_lstLeaves.Select(l => m_frm.lvwBC.Items.Cast<ListViewItem>().Single(i => i.Tag.ToString() == l.ToString() && i.ImageIndex != 1).SubItems[5].Text));
+            return string.Join(" ", m_lstLeaves.Select(l => LeafRow(l).SubItems[5].Text));
+        }
+
+        /// <summary>The list row of the computer (user); a group row may carry the same id (image 1).</summary>
+        private ListViewItem LeafRow(int intLeaf)
+        {
+            return m_frm.lvwBC.Items.Cast<ListViewItem>().Single(i => i.Tag.ToString() == intLeaf.ToString() && i.ImageIndex != 1);
         }
 
         [Theory]
