@@ -2114,6 +2114,7 @@ namespace BrowseControl
             this.lvwBC.SelectedIndexChanged += new System.EventHandler(this.lvwBC_SelectedIndexChanged);
             this.lvwBC.DoubleClick += new System.EventHandler(this.lvwBC_DoubleClick);
             this.lvwBC.MouseUp += new System.Windows.Forms.MouseEventHandler(this.lvwBC_MouseUp);
+            this.lvwBC.MouseDown += new System.Windows.Forms.MouseEventHandler(this.lvwBC_MouseDown);
             this.lvwBC.Enter += new System.EventHandler(this.lvwBC_Enter);
             this.lvwBC.DragDrop += new System.Windows.Forms.DragEventHandler(this.lvwBC_DragDrop);
             this.lvwBC.ColumnClick += new System.Windows.Forms.ColumnClickEventHandler(this.lvwBC_ColumnClick);

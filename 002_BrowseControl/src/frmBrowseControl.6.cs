@@ -447,6 +447,16 @@ namespace BrowseControl
         }
 
         /// <summary>
+        /// Chooses the list's menu for a right click as lvwBC_MouseUp does (a row: cmnuContext, empty space:
+        /// cmnuLvw), before the menu opens: Mono shows ContextMenuStrip before it raises MouseUp.
+        /// </summary>
+        private void lvwBC_MouseDown(object sender, System.Windows.Forms.MouseEventArgs e)
+        {
+            if (e.Button == System.Windows.Forms.MouseButtons.Right && ActiveControl == lvwBC)
+                lvwBC.ContextMenuStrip = lvwBC.GetItemAt(e.X, e.Y) != null ? cmnuContext : cmnuLvw;
+        }
+
+        /// <summary>
         /// Keeps focus in line with the selection after a click, so context menus and commands act
         /// on a selected item. The finally block calls showToolbarItems after every click, even one
         /// that failed.

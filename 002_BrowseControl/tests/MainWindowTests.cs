@@ -133,6 +133,20 @@ namespace BrowseControl.Tests
             return item;
         }
 
+        /// <summary>A right click on the row (null: below the rows) as the item area gets one from Mono's message loop; returns the menu that opened, closed again.</summary>
+        private ContextMenuStrip RightClick(ListViewItem item)
+        {
+            var ctlArea = (Control)typeof(ListView).GetField("item_control", Any).GetValue(m_frm.lvwBC);
+            // The list reads the click's place from the pointer, so the pointer goes there first.
+            Cursor.Position = m_frm.lvwBC.PointToScreen(item != null ? item.Bounds.Location + new Size(4, 4) : new Point(4, m_frm.lvwBC.Height - 8));
+            Point pt = ctlArea.PointToClient(Cursor.Position);
+            foreach (int intMsg in new[] { 0x204, 0x205 })
+                typeof(Control).GetMethod("WndProc", Any).Invoke(ctlArea, new object[] { Message.Create(ctlArea.Handle, intMsg, (IntPtr)(intMsg == 0x204 ? 2 : 0), (IntPtr)(pt.Y << 16 | pt.X)) });
+            ContextMenuStrip cmnu = new[] { F<ContextMenuStrip>("cmnuContext"), F<ContextMenuStrip>("cmnuLvw") }.Single(c => c.Visible);
+            cmnu.Close();
+            return cmnu;
+        }
+
         private DragEventArgs Drop(object objData, TreeNode nodTarget)
         {
             nodTarget.EnsureVisible();
@@ -471,8 +485,11 @@ namespace BrowseControl.Tests
             Assert.Equal("mwPropRenamed" + intMode, nodGroup.Text);
             Assert.Equal("mwPropRenamed" + intMode, ConsoleSession.Sql("SELECT GROUP_NAME FROM " + (intMode == 1 ? "USERGROUP_TABLE" : "GROUP_TABLE") + " WHERE GROUP_ID = @p0", intGroup));
 
-            Row(intLeaf.ToString());
-            ConsoleSession.Answering(() => Click("mnuProperties_Click"), DialogResult.OK, dlg =>
+            // Right clicks: below the rows the list's menu opens, on the row the row's menu, whose Properties follows.
+            ListViewItem item = Row(intLeaf.ToString());
+            Assert.Same(F<ContextMenuStrip>("cmnuLvw"), RightClick(null));
+            Assert.Same(F<ContextMenuStrip>("cmnuContext"), RightClick(item));
+            ConsoleSession.Answering(() => F<ToolStripMenuItem>("mnuProperties").PerformClick(), DialogResult.OK, dlg =>
             {
                 var prop = (frmProperties)dlg;
                 lstSeen.Add(prop.SystemAlias + "/" + prop.GroupNameVal);
