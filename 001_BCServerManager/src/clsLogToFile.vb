@@ -25,7 +25,7 @@ Public Class clsLogToFile
     ''' </summary>
     Public Shared Sub WriteFile(ByVal strData As String, Optional ByVal intLogType As LOGTYPE = LOGTYPE.bcLogNoHeader, Optional ByVal blnLogTime As Boolean = True)
         Dim IOLogfile As FileInfo
-        Dim fsTo As FileStream
+        Dim fsTo As FileStream = Nothing
         Dim swTo As StreamWriter
         Dim IOBackupfile As FileInfo
         Dim fsTob As FileStream
@@ -71,6 +71,7 @@ Public Class clsLogToFile
         Catch ex As Exception
             strData = ""
         Finally
+            If fsTo IsNot Nothing Then fsTo.Close()
             IOLogfile = Nothing
             IOBackupfile = Nothing
         End Try
