@@ -170,13 +170,17 @@ Public Class frmServer
                 MsgBox("Current user does not have the permission to run this application!", MsgBoxStyle.Exclamation, g_cSTRMSGTITLE)
             End If
         Catch exnp As System.InvalidOperationException
-            ' An InvalidOperationException is reported as a permission failure; any other
-            ' exception is reported as a missing service.
+            ' ServiceName raises this when the service is not installed; ServiceHandle raises it,
+            ' wrapping Win32 error 5, when the user may not open the service.
             mycontroller.Close()
             mycontroller.Dispose()
             mycontroller = Nothing
-            clsLogToFile.WriteFile("No Permission!", clsLogToFile.LOGTYPE.bcLogError, True)
-            MsgBox("Current user does not have the permission to run this application!", MsgBoxStyle.Exclamation, g_cSTRMSGTITLE)
+            clsLogToFile.WriteFile(exnp.Message, clsLogToFile.LOGTYPE.bcLogError, True)
+            If TypeOf exnp.InnerException Is System.ComponentModel.Win32Exception AndAlso CType(exnp.InnerException, System.ComponentModel.Win32Exception).NativeErrorCode = 5 Then
+                MsgBox("Current user does not have the permission to run this application!", MsgBoxStyle.Exclamation, g_cSTRMSGTITLE)
+            Else
+                MsgBox("BrowseControl Server Manager cannot run without BrowseControl Server Service! Install BrowseControl Server Service.", MsgBoxStyle.Exclamation, g_cSTRMSGTITLE)
+            End If
         Catch ex As Exception
             mycontroller = Nothing
             MsgBox("BrowseControl Server Manager cannot run without BrowseControl Server Service! Install BrowseControl Server Service.", MsgBoxStyle.Exclamation, g_cSTRMSGTITLE)
@@ -189,7 +193,7 @@ Public Class frmServer
     ''' </summary>
     Private Sub loadServerSettings()
 
-        Dim dblReader As FirebirdSql.Data.FirebirdClient.FbDataReader
+        Dim dblReader As FirebirdSql.Data.FirebirdClient.FbDataReader = Nothing
 
         Try
 
@@ -231,6 +235,7 @@ Public Class frmServer
 
             
         Catch ex As Exception
+            If Not dblReader Is Nothing Then dblReader.Close()
             clsLogToFile.WriteFile(Runtime.InteropServices.Marshal.GetHRForException(ex) & ": " & ex.Message & vbCrLf & ex.StackTrace, clsLogToFile.LOGTYPE.bcLogError, True)
             Err.Raise(Err.Number, Err.Source, Err.Description)
         End Try

@@ -80,6 +80,15 @@ Public Class frmServerTests
 
     <Fact>
     Public Sub Start_and_stop_service_buttons_start_and_stop_the_stand_in()
+        ' Where the service is not installed, the manager says so.
+        Dim strSaved = Environment.GetEnvironmentVariable("STUB_SERVICES_DIR")
+        Environment.SetEnvironmentVariable("STUB_SERVICES_DIR", IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "nosvc-" & Guid.NewGuid().ToString("N"))).FullName)
+        Try
+            Dim lstTexts = answering(Sub() GetType(frmServer).GetMethod("getServiceController", ANY).Invoke(Nothing, Nothing))
+            Assert.Contains("Install BrowseControl Server Service", Assert.Single(lstTexts))
+        Finally
+            Environment.SetEnvironmentVariable("STUB_SERVICES_DIR", strSaved)
+        End Try
         Dim intPort = freePort()
         m_objServer.UpdateSettings(m_aobjSaved(0), intPort, m_aobjSaved(2))
         Dim frm = newForm()
