@@ -23,6 +23,7 @@ Public Class Registry
             Else
                 regKey.SetValue("Server", strServer)
             End If
+            regKey.Close()
             bolRetValue = True
 
         Catch ex As Exception
@@ -46,14 +47,18 @@ Public Class Registry
                 ' the fallback below. If only the value is missing, strServer becomes Nothing and
                 ' is returned unchanged.
                 strServer = regKey.GetValue("Server")
+                regKey.Close()
                 ' "LOOPBACK" is accepted as another name for the local address.
                 If Trim(strServer) = "LOOPBACK" Then
                     strServer = "127.0.0.1"
                 End If
             Catch ex As Exception
-                ' Falls back to the local machine and writes that value, so later reads find it.
+                ' Falls back to the local machine and tries to write that value, so later reads find it.
                 strServer = "127.0.0.1"
-                setRegistryEntry(strServer)
+                Try
+                    setRegistryEntry(strServer)
+                Catch
+                End Try
             End Try
 
             Return strServer
@@ -77,6 +82,7 @@ Public Class Registry
                 ' If the chosen key does not exist, regKey is Nothing, this call throws and an
                 ' empty string is returned.
                 strPath = regKey.GetValue("DefaultInstance")
+                regKey.Close()
             Catch ex As Exception
                 strPath = ""
             End Try
