@@ -282,6 +282,7 @@ Partial Public Class frmDBupdate
             ' description.
             Err.Raise(Err.Number, Err.Source, Err.Description)
         Finally
+            cmdTempCommand.Dispose()
             cmdTempCommand = Nothing
         End Try
     End Sub
