@@ -614,6 +614,7 @@ Partial Public Class frmDBupdate
                     fbComnd.Parameters.AddWithValue("@PROTECT_CLIENT", fbParamProtectClient.Value)
                     fbComnd.Parameters.AddWithValue("@GROUP_ID", fbParamGroupID.Value)
                     fbComnd.ExecuteNonQuery()
+                    fbComnd.Dispose()
 
                     ' The second follow-up statement writes the image-filter, download, port,
                     ' audio, video and style settings. Like the first, it targets the row by
@@ -638,6 +639,7 @@ Partial Public Class frmDBupdate
                     gComndBlockDwnlds.Parameters.AddWithValue("@DISABLE_STYLE_FILTER", fbParamDisableStyleFilter.Value)
                     gComndBlockDwnlds.Parameters.AddWithValue("@GROUP_ID", fbParamGroupID.Value)
                     gComndBlockDwnlds.ExecuteNonQuery()
+                    gComndBlockDwnlds.Dispose()
                     '------------------
                 End If
             End While
