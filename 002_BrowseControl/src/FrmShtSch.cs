@@ -140,9 +140,8 @@ namespace BrowseControl
         private void btnOK_Click(object sender, System.EventArgs e)
         {
 
-            // Apply disables btnApply as its first step and nothing re-enables it even when it
-            // fails, so after this call the test below passes and the form closes without the
-            // unsaved-changes prompt.
+            // Apply disables btnApply as its first step and re-enables it when the apply fails,
+            // so the test below closes the form only after a successful apply.
             if (btnApply.Enabled == true)
             {
                 btnApply_Click(sender, e);
@@ -163,7 +162,7 @@ namespace BrowseControl
             // Derives btnEnable's caption and enabled state from the stored scheduler state and
             // the current list count. btnApply_Click and btnEnable_Click compare that caption as
             // the on/off flag, so the exact strings must stay the same across these methods. When
-            // the scheduler is off and the list is empty the caption is left as it was.
+            // the scheduler is off the caption reads Enable, even when the list is empty.
             try
             {
                 //If Shutdown scheduler enabled
@@ -187,6 +186,7 @@ namespace BrowseControl
                     if (lvwSchedule.Items.Count == 0)
                     {
                         btnEnable.Enabled = false;
+                        btnEnable.Text = "Enable Sched&uler";
                     }
                     else
                     {
@@ -385,10 +385,10 @@ namespace BrowseControl
                         btnApply.Enabled = true;
                         // With nothing listed there is no scheduler to enable.
                         btnEnable.Enabled = false;
+                        // The width is reset only once the list has been cleared.
+                        lvwSchedule.Columns[3].Width = m_lstNorColnWidth;
                     }
                 }
-                // The width is reset even when the user answers No or the list was already empty.
-                lvwSchedule.Columns[3].Width = m_lstNorColnWidth;
             }
             catch (Exception exp)
             {
@@ -409,8 +409,8 @@ namespace BrowseControl
         {
             try
             {
-                // Disabled before the store call, so a failure leaves it disabled too, which lets
-                // btnOK_Click close the form afterward.
+                // Disabled before the store call; an ordinary failure re-enables it in the catch
+                // below, so the changes stay marked as unapplied.
                 btnApply.Enabled = false;
                 // Hands the whole list view, including each item's Tag mask, to the store for this
                 // group.
@@ -450,6 +450,7 @@ namespace BrowseControl
                 }
                 else
                 {
+                    btnApply.Enabled = true;
                     MessageBox.Show(exp.Message, comn.config.g_cSTRMSGTITLE, MessageBoxButtons.OK, MessageBoxIcon.Error);
                 }
             }
@@ -599,9 +600,9 @@ namespace BrowseControl
                         dtpTime.Value = DateTime.Now;
                         // Only the list changed; Apply must run to store the removal.
                         btnApply.Enabled = true;
-                        // Example: removing one of seven items leaves six, and the days column
+                        // Example: removing one of six items leaves five, and the days column
                         // returns to 316 pixels at this threshold.
-                        if (lvwSchedule.Items.Count < 7)
+                        if (lvwSchedule.Items.Count < 6)
                         {
                             lvwSchedule.Columns[3].Width = m_lstNorColnWidth;
                         }
@@ -843,8 +844,8 @@ namespace BrowseControl
                     objResult = MessageBox.Show("Are you sure you want to quit without applying the changes?", comn.config.g_cSTRMSGTITLE, MessageBoxButtons.YesNo, MessageBoxIcon.Question);
                     if (objResult == DialogResult.No)
                     {
-                        // Cancelling keeps the form open, which also stops Escape, Cancel and the
-                        // Apply-failure path of OK from closing it.
+                        // Cancelling keeps the form open, which also stops Escape and Cancel from
+                        // closing it.
                         e.Cancel = true;
                     }
                 }
@@ -888,7 +889,7 @@ namespace BrowseControl
                 ListViewItem objHitTest = objLvw.GetItemAt(objMousePos.X, objMousePos.Y);
                 if (objHitTest == null)
                 {
-                    objLvw.ContextMenu = null;
+                    objLvw.ContextMenuStrip = null;
                     if (objLvw.FocusedItem != null)
                     {
                         objLvw.FocusedItem.Focused = false;
