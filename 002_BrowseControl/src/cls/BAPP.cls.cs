@@ -67,7 +67,7 @@ public class appBlocker
 
 			 cn.Close();
 			 cn.Dispose();
-			 cm.Dispose();
+			 if (cm != null) cm.Dispose();
 
 			 cn = null;
 			 cm = null;
@@ -115,7 +115,7 @@ public class appBlocker
 		{
 			cn.Close();
 			cn.Dispose();
-			cm.Dispose();
+			if (cm != null) cm.Dispose();
 			cn = null;
 			cm = null;
 			paraCategory = null;
@@ -158,7 +158,7 @@ public class appBlocker
 		{
 			cn.Close();
 			cn.Dispose();
-			cm.Dispose();
+			if (cm != null) cm.Dispose();
 			cn = null;
 			cm = null;
 			paraGroup = null;
@@ -202,7 +202,7 @@ public class appBlocker
 
 			 cn.Close();
 			 cn.Dispose();
-			 cm.Dispose();
+			 if (cm != null) cm.Dispose();
 			 cn = null;
 			 cm = null;
 			 paraCategoryID = null;
@@ -245,7 +245,7 @@ public class appBlocker
 		 {
 			 cn.Close();
 			 cn.Dispose();
-			 cm.Dispose();
+			 if (cm != null) cm.Dispose();
 			 cn = null;
 			 cm = null;
 			 paraCat = null;
@@ -286,7 +286,7 @@ public class appBlocker
 		{
 			cn.Close();
 			cn.Dispose();
-			cm.Dispose();
+			if (cm != null) cm.Dispose();
 			cn = null;
 			paraGroup = null;
 			cm = null;
@@ -324,7 +324,7 @@ public class appBlocker
 		 {
 			 cn.Close();
 			 cn.Dispose();
-			 cm.Dispose();
+			 if (cm != null) cm.Dispose();
 			 cn = null;
 			 paraGroup = null;
 			 paraEnableAppVal = null;
@@ -396,7 +396,7 @@ public class appBlocker
 			}
 
 			cn.Dispose();
-			cm.Dispose();
+			if (cm != null) cm.Dispose();
 
 			cn = null;
 			cm = null;
@@ -462,7 +462,7 @@ public class appBlocker
 			cn.Close();
 			cn.Dispose();
 			cn = null;
-			cm.Dispose();
+			if (cm != null) cm.Dispose();
 			cm = null;
 			paraCat = null;
 			paraGroup = null;
@@ -510,7 +510,7 @@ public class appBlocker
 		{
 			cn.Close();
 			cn.Dispose();
-			cm.Dispose();
+			if (cm != null) cm.Dispose();
 			paraCat = null;
 			cm = null;
 			paraEXE = null;
@@ -559,7 +559,7 @@ public class appBlocker
 		{
 			cn.Close();
 			cn.Dispose();
-			cm.Dispose();
+			if (cm != null) cm.Dispose();
 			paraEXEID = null;
 			paraReturnValue = null;
 			cn = null;
@@ -644,7 +644,7 @@ public class appBlocker
 		{
 			cn.Close();
 			cn.Dispose();
-			cm.Dispose();
+			if (cm != null) cm.Dispose();
 			cn = null;
 			paraGroup = null;
 			paraCat = null;
@@ -695,7 +695,7 @@ public bool insertBlockedList(int intEXEID,int intGroupIdval)
 	{
 		cn.Close();
 		cn.Dispose();
-		cm.Dispose();
+		if (cm != null) cm.Dispose();
 		cm = null;
 		cn = null;
 		paraEXE = null;
@@ -749,7 +749,7 @@ public bool insertBlockedList(int intEXEID,int intGroupIdval)
 			cn.Close();
 			cn.Dispose();
 			cn = null;
-			cm.Dispose();
+			if (cm != null) cm.Dispose();
 			cm = null;
 			paraCat = null;
 			paraApp = null;
