@@ -105,8 +105,6 @@ namespace BrowseControl.cls
                 // Compare hides the base method instead of overriding it, so this number logic
                 // runs only through a reference typed as this class. A call through IComparer or
                 // CaseInsensitiveComparer reaches the base method.
-                int xNum;
-                int yNum;
                 int nCompRetVal = 0;
                 try
                 {
@@ -116,21 +114,10 @@ namespace BrowseControl.cls
                     {
                         if ((y is string) && IsWholeNumber((string)y))
                         {
-                            // An empty string passes the digit test, but Convert.ToInt32 cannot
-                            // parse it, so it is mapped to 0. As a result "" and "0" compare
-                            // equal.
-                            if (x.ToString() == "")
-                                xNum = 0;
-                            else
-                                xNum = System.Convert.ToInt32(x);
-
-                            if (y.ToString() == "")
-                                yNum = 0;
-                            else
-                                yNum = Convert.ToInt32(y);
-
+                            // An empty string passes the digit test and counts as 0. As a result
+                            // "" and "0" compare equal.
                             // "007" against "7" becomes 7 against 7 and returns 0.
-                            nCompRetVal = base.Compare(xNum, yNum);
+                            nCompRetVal = CompareWholeNumbers((string)x, (string)y);
                         }
                         else
                         {
@@ -144,14 +131,24 @@ namespace BrowseControl.cls
                 }
                 catch (Exception ex)
                 {
-                    // A digit string above Int32.MaxValue, such as "3000000000", makes
-                    // Convert.ToInt32 throw. The error is logged and shown here, and the pair
-                    // compares as 0.
+                    // Any error is logged and shown here, and the pair compares as 0.
                     clsLogToFile.WriteFile(Marshal.GetHRForException(ex) + ": " + ex.Message + Environment.NewLine + ex.StackTrace, clsLogToFile.LOGTYPE.bcLogError, true);
                     MessageBox.Show(ex.Message, config.g_cSTRMSGTITLE, MessageBoxButtons.OK, MessageBoxIcon.Error);
                 }
 
                 return nCompRetVal;
+            }
+
+            /// <summary>
+            /// Compares two digit-only strings by numeric value, of any length
+            /// </summary>
+            private static int CompareWholeNumbers(string strX, string strY)
+            {
+                string strXDigits = strX.TrimStart('0');
+                string strYDigits = strY.TrimStart('0');
+                if (strXDigits.Length != strYDigits.Length)
+                    return strXDigits.Length < strYDigits.Length ? -1 : 1;
+                return Math.Sign(string.CompareOrdinal(strXDigits, strYDigits));
             }
 
             /// <summary>
