@@ -30,8 +30,8 @@ namespace BrowseControl.cls
         /// <returns>0,1,-1</returns>
         public new int Compare(object x, object y)
         {
-            int xNum;
-            int yNum;
+            string xNum;
+            string yNum;
             int nCompRetVal = 0;
             try
             {
@@ -41,21 +41,17 @@ namespace BrowseControl.cls
                 {
                     if ((y is string) && IsWholeNumber((string)y))
                     {
-                        // Empty text counts as whole but cannot be converted, so it is read as 0.
+                        // Leading zeros are dropped, so empty text reads as 0.
                         // A missing cell then ties with "0" and sorts before "1".
-                        if (x.ToString() == "")
-                            xNum = 0;
-                        else
-                            xNum = System.Convert.ToInt32(x);
+                        xNum = ((string)x).TrimStart('0');
+                        yNum = ((string)y).TrimStart('0');
 
-                        if (y.ToString() == "")
-                            yNum = 0;
-                        else
-                            yNum = Convert.ToInt32(y);
-
-                        // "9" against "10" becomes 9 against 10 and gives a negative result,
+                        // "9" against "10" compares by digit count first and gives a negative result,
                         // whereas text order would put "10" first.
-                        nCompRetVal = base.Compare(xNum, yNum);
+                        if (xNum.Length != yNum.Length)
+                            nCompRetVal = xNum.Length.CompareTo(yNum.Length);
+                        else
+                            nCompRetVal = Math.Sign(string.CompareOrdinal(xNum, yNum));
                     }
                     else
                     {
@@ -69,8 +65,7 @@ namespace BrowseControl.cls
             }
             catch (Exception ex)
             {
-                // A digit string too large for an int throws in Convert.ToInt32; it is logged and
-                // shown here, and the pair returns 0.
+                // An unexpected error is logged and shown here, and the pair returns 0.
                 clsLogToFile.WriteFile(Marshal.GetHRForException(ex) + ": " + ex.Message + Environment.NewLine + ex.StackTrace, clsLogToFile.LOGTYPE.bcLogError, true);
                 MessageBox.Show(ex.Message, config.g_cSTRMSGTITLE, MessageBoxButtons.OK, MessageBoxIcon.Error);
             }
