@@ -93,7 +93,7 @@ namespace BrowseControl.cls
                 // drops references.
                 sqlConn.Close();
                 sqlConn.Dispose();
-                sqlCmd.Dispose();
+                if (sqlCmd != null) sqlCmd.Dispose();
                 prmGroupId = null;
                 prmNewVal = null;
                 prmRetVal = null;
@@ -156,7 +156,7 @@ namespace BrowseControl.cls
             {
                 sqlConn.Close();
                 sqlConn.Dispose();
-                sqlCmd.Dispose();
+                if (sqlCmd != null) sqlCmd.Dispose();
 
                 sqlConn = null;
                 sqlCmd = null;
@@ -230,7 +230,7 @@ namespace BrowseControl.cls
             {
                 sqlConn.Close();
                 sqlConn.Dispose();
-                sqlCmd.Dispose();
+                if (sqlCmd != null) sqlCmd.Dispose();
                 prmId = null;
                 prmNodeId = null;
                 prmGroup = null;
@@ -321,7 +321,7 @@ namespace BrowseControl.cls
                 {
                     sqlConn.Close();
                     sqlConn.Dispose();
-                    sqlCmd.Dispose();
+                    if (sqlCmd != null) sqlCmd.Dispose();
                 }
                 prmGroupId = null;
                 prmRetVal = null;
@@ -377,7 +377,7 @@ namespace BrowseControl.cls
             {
                 sqlConn.Close();
                 sqlConn.Dispose();
-                sqlCmd.Dispose();
+                if (sqlCmd != null) sqlCmd.Dispose();
                 prmId = null;
                 prmRetVal = null;
 
@@ -432,7 +432,7 @@ namespace BrowseControl.cls
             {
                 sqlConn.Close();
                 sqlConn.Dispose();
-                sqlCmd.Dispose();
+                if (sqlCmd != null) sqlCmd.Dispose();
                 prmId = null;
                 prmRetVal = null;
 
@@ -484,7 +484,7 @@ namespace BrowseControl.cls
             {
                 sqlConn.Close();
                 sqlConn.Dispose();
-                sqlCmd.Dispose();
+                if (sqlCmd != null) sqlCmd.Dispose();
                 prmId = null;
                 prmRetVal = null;
 
@@ -536,7 +536,7 @@ namespace BrowseControl.cls
             {
                 sqlConn.Close();
                 sqlConn.Dispose();
-                sqlCmd.Dispose();
+                if (sqlCmd != null) sqlCmd.Dispose();
                 prmRetVal = null;
                 sqlConn = null;
                 sqlCmd = null;
@@ -645,16 +645,22 @@ namespace BrowseControl.cls
                 }
 
                 // close the connection
-                sqlConn.Close();
-                sqlConn.Dispose();
-                sqlCmd.Dispose();
+                if (sqlConn != null)
+                {
+                    sqlConn.Close();
+                    sqlConn.Dispose();
+                }
+                if (sqlCmd != null) sqlCmd.Dispose();
                 sqlCmd = null;
                 sqlDr = null;
                 sqlConn = null;
                 clsOprs = null;
-                // Expanding the first root runs even after an exception, so tvwBC must already
-                // hold at least one node at that point.
-                tvwBC.Nodes[0].Expand();
+                // Expanding the first root runs even after an exception, and only when tvwBC
+                // holds at least one node at that point.
+                if (tvwBC.Nodes.Count > 0)
+                {
+                    tvwBC.Nodes[0].Expand();
+                }
             }
         }
 
@@ -1118,9 +1124,9 @@ namespace BrowseControl.cls
                 prmTree.Value = 1;
 
                 sqlCmd.ExecuteNonQuery();
-                // If either output is null, the insert is treated as failed: a message is shown
-                // and no node is added.
-                if (prmName.Value == null | prmGroup.Value == null)
+                // If either output is null or DBNull, the insert is treated as failed: a message
+                // is shown and no node is added.
+                if (prmName.Value == null | prmGroup.Value == null | prmName.Value == DBNull.Value | prmGroup.Value == DBNull.Value)
                 {
                     MessageBox.Show("Group name is not valid...!", comn.config.g_cSTRMSGTITLE, MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
                 }
@@ -1169,7 +1175,7 @@ namespace BrowseControl.cls
             {
                 sqlConn.Close();
                 sqlConn.Dispose();
-                sqlCmd.Dispose();
+                if (sqlCmd != null) sqlCmd.Dispose();
                 prmGroup = null;
                 prmName = null;
                 prmTree = null;
@@ -1228,7 +1234,7 @@ namespace BrowseControl.cls
             {
                 sqlConn.Close();
                 sqlConn.Dispose();
-                sqlCmd.Dispose();
+                if (sqlCmd != null) sqlCmd.Dispose();
                 prmName = null;
                 prmStatus = null;
                 prmComp = null;
@@ -1293,14 +1299,14 @@ namespace BrowseControl.cls
             {
                 if (!(nodCurNode == null))
                 {
-                    // blnComputer true searches only leaves, starting from the first leaf's index.
+                    // blnComputer true searches only leaves, defaulting to the end of the children.
                     // False searches only groups, meaning image 1. The result is the index of the
                     // first matching child whose text sorts after strGroupName. Example for a
                     // leaf: with Accounts, PC-01 and PC-09, inserting PC-05 returns 2, the index
                     // of PC-09.
                     if (blnComputer == true)
                     {
-                        intIndex = getFirstSystemIndex(nodCurNode);
+                        intIndex = nodCurNode.GetNodeCount(false);
                         foreach (System.Windows.Forms.TreeNode nodSubNode in nodCurNode.Nodes)
                         {
                             if (nodSubNode.ImageIndex == 3 | nodSubNode.ImageIndex == 4)
@@ -1317,6 +1323,7 @@ namespace BrowseControl.cls
                     }
                     else
                     {
+                        intIndex = getFirstSystemIndex(nodCurNode);
                         foreach (System.Windows.Forms.TreeNode nodChildNode in nodCurNode.Nodes)
                         {
                             if (nodChildNode.ImageIndex == 1)
@@ -1382,7 +1389,7 @@ namespace BrowseControl.cls
                 // close the connection
                 sqlConn.Close();
                 sqlConn.Dispose();
-                sqlCmd.Dispose();
+                if (sqlCmd != null) sqlCmd.Dispose();
                 sqlCmd = null;
                 sqlConn = null;
                 prmObj = null;
@@ -1436,7 +1443,7 @@ namespace BrowseControl.cls
                 // close the connection
                 sqlConn.Close();
                 sqlConn.Dispose();
-                sqlCmd.Dispose();
+                if (sqlCmd != null) sqlCmd.Dispose();
                 sqlCmd = null;
                 sqlConn = null;
                 prmObj = null;
@@ -1854,7 +1861,7 @@ namespace BrowseControl.cls
 
                 sqlConn.Close();
                 sqlConn.Dispose();
-                sqlCmd1.Dispose();
+                if (sqlCmd1 != null) sqlCmd1.Dispose();
                 prmGroup = null;
                 prmParent = null;
                 prmOperator = null;
@@ -1964,9 +1971,15 @@ namespace BrowseControl.cls
             }
             finally
             {
-                sqlConn.Close();
-                sqlConn.Dispose();
-                sqlCmd.Dispose();
+                if (sqlConn != null)
+                {
+                    sqlConn.Close();
+                    sqlConn.Dispose();
+                }
+                if (sqlCmd != null)
+                {
+                    sqlCmd.Dispose();
+                }
                 sqlConn = null;
                 sqlCmd = null;
                 prmGroup = null;
@@ -2055,7 +2068,7 @@ namespace BrowseControl.cls
                 {
                     sqlConn.Close();
                     sqlConn.Dispose();
-                    sqlCmd.Dispose();
+                    if (sqlCmd != null) sqlCmd.Dispose();
                 }
 
                 sqlConn = null;
@@ -2136,7 +2149,7 @@ namespace BrowseControl.cls
                 {
                     sqlConn.Close();
                     sqlConn.Dispose();
-                    sqlCmd.Dispose();
+                    if (sqlCmd != null) sqlCmd.Dispose();
                 }
 
                 sqlConn = null;
@@ -2184,7 +2197,7 @@ namespace BrowseControl.cls
                 // close the connection
                 sqlConn.Close();
                 sqlConn.Dispose();
-                sqlCmd.Dispose();
+                if (sqlCmd != null) sqlCmd.Dispose();
                 prmGroup = null;
                 sqlConn = null;
                 sqlCmd = null;
@@ -2228,7 +2241,7 @@ namespace BrowseControl.cls
             {
                 sqlConn.Close();
                 sqlConn.Dispose();
-                sqlCmd.Dispose();
+                if (sqlCmd != null) sqlCmd.Dispose();
                 prmGroup = null;
                 sqlConn = null;
                 sqlCmd = null;
@@ -2275,7 +2288,7 @@ namespace BrowseControl.cls
                 // close the connection
                 sqlConn.Close();
                 sqlConn.Dispose();
-                sqlCmd.Dispose();
+                if (sqlCmd != null) sqlCmd.Dispose();
                 sqlConn = null;
                 sqlCmd = null;
 
@@ -2330,7 +2343,7 @@ namespace BrowseControl.cls
                 // close the connection
                 sqlConn.Close();
                 sqlConn.Dispose();
-                sqlCmd.Dispose();
+                if (sqlCmd != null) sqlCmd.Dispose();
                 sqlConn = null;
                 sqlCmd = null;
 
@@ -2378,7 +2391,7 @@ namespace BrowseControl.cls
                 // close the connection
                 sqlConn.Close();
                 sqlConn.Dispose();
-                sqlCmd.Dispose();
+                if (sqlCmd != null) sqlCmd.Dispose();
                 sqlConn = null;
                 sqlCmd = null;
 
@@ -2432,7 +2445,7 @@ namespace BrowseControl.cls
                 // close the connection
                 sqlConn.Close();
                 sqlConn.Dispose();
-                sqlCmd.Dispose();
+                if (sqlCmd != null) sqlCmd.Dispose();
                 sqlCmd = null;
                 sqlConn = null;
                 comn.clsLogToFile.WriteFile(Marshal.GetHRForException(Ex) + ": " + Ex.Message + System.Environment.NewLine + Ex.StackTrace, comn.clsLogToFile.LOGTYPE.bcLogError, true);
@@ -2572,7 +2585,7 @@ namespace BrowseControl.cls
         public void getUserNodeContents(System.Windows.Forms.TreeNode nodMyNode, bool blnSort)
         {
 
-            getNodeContents(nodMyNode, blnSort, null);
+            getUserNodeContents(nodMyNode, blnSort, null);
         }
 
         /// <summary>
