@@ -295,7 +295,7 @@ namespace BrowseControl.cls
                 // Any failure, from zlib or elsewhere, ends here. Return_Array may still hold the
                 // buffer allocated before the throw, so only the false return tells the caller it
                 // must not be used.
-                Return_ErrorNum = 0;
+                Return_ErrorNum = (Return_ErrorNum != Z_OK) ? Return_ErrorNum : 0;
                 Return_ErrorSrc = ex.Source;
                 Return_ErrorDesc = ex.Message;
                 return false;
@@ -408,6 +408,7 @@ namespace BrowseControl.cls
             Int32 lngSourceLength = 0;
             int lngOriginalSize = 0;
             int intUboundNew = 0;
+            byte[] btaCompressed = ArrayToDecompress;
             try
             {
                 // Outputs are reset first, so the early empty-input return leaves Return_Array
@@ -468,10 +469,9 @@ namespace BrowseControl.cls
                     // the length recorded at compression time.
                     lngOriginalSize = System.Convert.ToInt32(strLastFewChars);
                     //--resize the array for decompression
-                    System.Array.Resize(ref ArrayToDecompress, lngSourceLength - 17 + 1);
-                    // The resize just above cut ArrayToDecompress to its first length - 16 bytes.
-                    // Because the array is passed by ref, the caller's variable now refers to that
-                    // shorter copy without the trailer, and only the compressed bytes go to
+                    System.Array.Resize(ref btaCompressed, lngSourceLength - 17 + 1);
+                    // The resize just above made a local copy holding the first length - 16 bytes.
+                    // The caller's array keeps its trailer, and only the compressed bytes go to
                     // uncompress.
                     lngSourceLength = lngSourceLength - 16;
                 }
@@ -481,7 +481,7 @@ namespace BrowseControl.cls
                 // real data makes zlib report a buffer error. A larger size leaves the unused tail
                 // of Return_Array as zero bytes, since the array is not trimmed afterwards. A size
                 // of 0 makes indexing Return_Array[0] throw.
-                Return_ErrorNum = uncompress(ref Return_Array[0], ref lngOriginalSize, ref ArrayToDecompress[0], lngSourceLength);
+                Return_ErrorNum = uncompress(ref Return_Array[0], ref lngOriginalSize, ref btaCompressed[0], lngSourceLength);
                 if (Return_ErrorNum != Z_OK)
                 {
                     // As in the compressor, a non-zero zlib code is turned into an exception
@@ -494,7 +494,7 @@ namespace BrowseControl.cls
             {
                 // Return_Array may hold an allocated but unfilled buffer when this path runs, so
                 // only the boolean result says whether it is usable.
-                Return_ErrorNum = 0;
+                Return_ErrorNum = (Return_ErrorNum != Z_OK) ? Return_ErrorNum : 0;
                 Return_ErrorSrc = ex.Source;
                 Return_ErrorDesc = ex.Message;
                 return false;
