@@ -125,7 +125,7 @@ namespace BrowseControl.cls
                 // The connection is disposed after the reader so that nothing is still reading
                 // from it.
                 cnCon.Dispose();
-                cmdCommand.Dispose();
+                if (cmdCommand != null) cmdCommand.Dispose();
                 cmdCommand = null;
                 Param = null;
                 cnCon = null;
@@ -156,7 +156,10 @@ namespace BrowseControl.cls
                 this.GetOperationGroups(ref tvwGroups, null, 0, intUser, cnCon);
                 // After loading, TopNode is the first root group. Only that node is expanded; any
                 // other roots stay collapsed.
-                tvwGroups.TopNode.Expand();
+                if (tvwGroups.TopNode != null)
+                {
+                    tvwGroups.TopNode.Expand();
+                }
 
                 // chiudo la connessione
                 cnCon.Close();
@@ -359,7 +362,7 @@ namespace BrowseControl.cls
             {
 				cnCon.Close();
 				cnCon.Dispose();
-                cmdCommand.Dispose();
+                if (cmdCommand != null) cmdCommand.Dispose();
 				cnCon = null;
                 cmdCommand = null;
                 pOperationId = null;
@@ -468,7 +471,7 @@ namespace BrowseControl.cls
                 // and the update have all finished or failed.
                 cnCon.Close();
                 cnCon.Dispose();
-                cmdCommand.Dispose();
+                if (cmdCommand != null) cmdCommand.Dispose();
                 cnCon = null;
                 cmdCommand = null;
                 pOperatorID = null;
@@ -483,7 +486,7 @@ namespace BrowseControl.cls
         private void insertTreeUserGroups(TreeNode tnNode, int intUser)
         {
             // Saves the checked descendants of tnNode but not tnNode itself, which is why
-            // putTreeUserGroups handles the first root separately. Each checked node costs one
+            // putTreeUserGroups handles each root separately. Each checked node costs one
             // insertUserGroups call and one connection.
             try
             {
@@ -520,19 +523,21 @@ namespace BrowseControl.cls
         /// <param name="intUser">User Id</param>
         private void putTreeUserGroups(TreeView tvwGroup, int intUser)
         {
-            // Only the first root node and its descendants are saved. Any other root nodes in
-            // tvwGroup are not visited, and an empty tree makes Nodes[0] throw.
+            // Every root node in tvwGroup and its descendants are saved.
             try
             { 
-                //* the first node of the tree, to avoid recursion
-                if (tvwGroup.Nodes[0].Checked == true)
+                foreach (TreeNode tnRoot in tvwGroup.Nodes)
                 {
-                    //* bc group selected
-                    this.insertUserGroups(intUser, Convert.ToInt32(tvwGroup.Nodes[0].Tag));					
+                    //* each root node of the tree, to avoid recursion
+                    if (tnRoot.Checked == true)
+                    {
+                        //* bc group selected
+                        this.insertUserGroups(intUser, Convert.ToInt32(tnRoot.Tag));
+                    }
+
+                    //* update rest of the tree
+                    this.insertTreeUserGroups(tnRoot, intUser);
                 }
-			
-                //* update rest of the tree
-                this.insertTreeUserGroups(tvwGroup.Nodes[0], intUser);
             }
             catch (Exception ex)
             {
@@ -593,7 +598,7 @@ namespace BrowseControl.cls
             {
 				cnCon.Close();
 				cnCon.Dispose();
-                cmdCommand.Dispose();
+                if (cmdCommand != null) cmdCommand.Dispose();
                 pOperatorOperations = null;
                 cmdCommand = null;
                 pOperatorID = null;
@@ -648,7 +653,7 @@ namespace BrowseControl.cls
                 //* close database connection
 				cnCon.Close();
 				cnCon.Dispose();
-                cmdCommand.Dispose();
+                if (cmdCommand != null) cmdCommand.Dispose();
 				cnCon = null;
                 cmdCommand = null;
                 pOperatorID = null;
@@ -663,8 +668,7 @@ namespace BrowseControl.cls
         /// <returns>True if user extists</returns>
         public bool UserExists(int intOPID)
         {
-            // Any failure returns false instead of throwing, because the catch logs the exception
-            // and does not rethrow it. Callers treat false as "user is gone".
+            // A failed lookup is logged and rethrown by the catch. Callers treat false as "user is gone".
             bool blnResult = false;
             int intResult = 0;
             FbCommand cmdCommand = null;
@@ -686,11 +690,11 @@ namespace BrowseControl.cls
                 pOperatorID.Value =  intOPID;
 
                 //* execute
-                intResult = (int)cmdCommand.ExecuteScalar();
+                intResult = Convert.ToInt32(cmdCommand.ExecuteScalar());
 
                 // The scalar result is read as a count, and any value above zero means the user
-                // exists. A null or non-int result fails the cast, and the catch then returns
-                // false.
+                // exists. A null result counts as zero, and a value that cannot be converted is
+                // logged and rethrown by the catch.
                 if (intResult > 0)
                 {
                     blnResult = true;
@@ -704,16 +708,17 @@ namespace BrowseControl.cls
                 //*****************************************
                 clsLogToFile.WriteFile(Marshal.GetHRForException(ex) + ": " + ex.Message + Environment.NewLine + ex.StackTrace, clsLogToFile.LOGTYPE.bcLogError, true);
 
-                // A failed lookup, such as a dropped connection, also returns false. To the
-                // callers this looks like a deleted user.
+                // A failed lookup, such as a dropped connection, is rethrown so that callers do
+                // not take it for a deleted user.
                 blnResult = false;
+                throw (ex);
             }
             finally
             {
                 //* close database connection
 				cnCon.Close();
 				cnCon.Dispose();
-                cmdCommand.Dispose();
+                if (cmdCommand != null) cmdCommand.Dispose();
 				cnCon = null;
                 cmdCommand = null;
                 pOperatorID = null;
@@ -754,7 +759,7 @@ namespace BrowseControl.cls
                 pOperatorID.Value =  UserId;
 
                 //* execute
-                strOperatorOperations = cmdCommand.ExecuteScalar().ToString();
+                strOperatorOperations = Convert.ToString(cmdCommand.ExecuteScalar());
 
                 //* close databse connection
 				cnCon.Close();
@@ -762,7 +767,7 @@ namespace BrowseControl.cls
                 // Character intOperationValue decides the result: '1' allows the operation and any
                 // other character denies it. An index outside the string throws
                 // IndexOutOfRangeException, which is logged and rethrown.
-                if (strOperatorOperations != null)
+                if ((strOperatorOperations != null) && (strOperatorOperations != ""))
                 {
                     if (strOperatorOperations[intOperationValue].ToString() == "1")
                     {
@@ -817,7 +822,7 @@ namespace BrowseControl.cls
 				// here has no effect and covers the path where an exception skipped that earlier
 				// close.
 				cnCon.Dispose();
-                cmdCommand.Dispose();
+                if (cmdCommand != null) cmdCommand.Dispose();
 				cnCon = null;
                 cmdCommand = null;
                 pOperatorID = null;
