@@ -47,7 +47,7 @@ namespace BrowseControl.cls
                 {
                     if (!myReader.IsClosed) { myReader.Close(); } myReader = null;
                 }
-                myConnection = null; myCommand = null; comn.clsLogToFile.WriteFile(System.Runtime.InteropServices.Marshal.GetHRForException(exx) + ": " + exx.Message + Environment.NewLine + exx.StackTrace, comn.clsLogToFile.LOGTYPE.bcLogError, true); throw exx;
+                if (myConnection != null) myConnection.Close(); myConnection = null; myCommand = null; comn.clsLogToFile.WriteFile(System.Runtime.InteropServices.Marshal.GetHRForException(exx) + ": " + exx.Message + Environment.NewLine + exx.StackTrace, comn.clsLogToFile.LOGTYPE.bcLogError, true); throw exx;
             }
             finally
             {
@@ -164,7 +164,7 @@ namespace BrowseControl.cls
             {
                 // Runs on both success and failure, so every call closes and disposes its
                 // connection and command before it returns or rethrows.
-                myConnection.Close(); myConnection.Dispose(); myCommand.Dispose();
+                myConnection.Close(); myConnection.Dispose(); if (myCommand != null) myCommand.Dispose();
                 myConnection = null; parConsolePort = null; parGroupId = null; myCommand = null;
             }
         }
@@ -193,7 +193,7 @@ namespace BrowseControl.cls
             }
             finally
             {
-                myConnection.Close(); myConnection.Dispose(); myCommand.Dispose();
+                myConnection.Close(); myConnection.Dispose(); if (myCommand != null) myCommand.Dispose();
                 myConnection = null; parConsolePort = null; myCommand = null;
             }
         }
@@ -232,7 +232,7 @@ namespace BrowseControl.cls
             }
             finally
             {
-                myConnection.Close(); myConnection.Dispose(); myCommand.Dispose();
+                myConnection.Close(); myConnection.Dispose(); if (myCommand != null) myCommand.Dispose();
                 myConnection = null; myCommand = null; parGroupName = null; parGroupId = null;
             }
         }
@@ -267,7 +267,7 @@ namespace BrowseControl.cls
             }
             finally
             {
-                myConnection.Close(); myConnection.Dispose(); myCommand.Dispose();
+                myConnection.Close(); myConnection.Dispose(); if (myCommand != null) myCommand.Dispose();
                 myConnection = null; myCommand = null; parPassword = null; parOpId = null;
             }
         }
@@ -331,7 +331,7 @@ namespace BrowseControl.cls
             }
             finally
             {
-                myConnection.Close(); myConnection.Dispose(); myCommand.Dispose();
+                myConnection.Close(); myConnection.Dispose(); if (myCommand != null) myCommand.Dispose();
                 myConnection = null; parOpId = null; myCommand = null;
             }
             return stPass;
@@ -358,12 +358,13 @@ namespace BrowseControl.cls
             }
             catch (Exception exx)
             {
-                // Unlike getGroupsOfUser, this catch does not close the connection when
-                // ExecuteReader itself fails; only a reader that was created gets closed.
+                // Like getGroupsOfUser, this catch also closes the connection when
+                // ExecuteReader itself fails, since no reader takes ownership of it.
                 if (myReader != null)
                 {
                     if (!myReader.IsClosed) { myReader.Close(); } myReader = null;
                 }
+                if (myConnection != null) myConnection.Close();
                 comn.clsLogToFile.WriteFile(System.Runtime.InteropServices.Marshal.GetHRForException(exx) + ": " + exx.Message + Environment.NewLine + exx.StackTrace, comn.clsLogToFile.LOGTYPE.bcLogError, true); throw exx;
             }
             finally
@@ -472,7 +473,7 @@ namespace BrowseControl.cls
             {
                 // Closes and disposes the connection and command on every exit path; the nulling
                 // afterwards only clears local references.
-                myConnection.Close(); myConnection.Dispose(); myCommand.Dispose();
+                myConnection.Close(); myConnection.Dispose(); if (myCommand != null) myCommand.Dispose();
                 myCommand = null; parOpId = null; parLstWndState = null; parWndLeft = null; parWndTop = null; parWndWidth = null; parWndHeight = null; parTreewidth = null; parAlsWidth = null; parCmpWidth = null; parGrpWidth = null; parIpWidth = null; parConWidth = null; parStatWidth = null; parSelNode = null; parViewType = null; parTreeSort = null; parLstSort = null; parLstSrtOrd = null; myConnection = null;
             }
         }
