@@ -67,7 +67,7 @@ namespace BrowseControl.cls
 				if (objdrSchedulerSel != null) { if (!objdrSchedulerSel.IsClosed) { objdrSchedulerSel.Close(); } objdrSchedulerSel = null; }
 				connSchedulerSel.Close();
 				connSchedulerSel.Dispose();
-				cmdSchedulerSel.Dispose();
+				if (cmdSchedulerSel != null) cmdSchedulerSel.Dispose();
 
 				connSchedulerSel = null;
 				prmIntGroupId = null;
@@ -124,7 +124,7 @@ namespace BrowseControl.cls
 				if (objdrSchedulerSel != null) { if (!objdrSchedulerSel.IsClosed) { objdrSchedulerSel.Close(); } objdrSchedulerSel = null; }
 				connSchedulerSel.Close();
 				connSchedulerSel.Dispose();
-				cmdSchedulerSel.Dispose();
+				if (cmdSchedulerSel != null) cmdSchedulerSel.Dispose();
 
 				connSchedulerSel = null;
 				prmIntGroupId = null;
@@ -186,7 +186,7 @@ namespace BrowseControl.cls
 				// the scalar has already been read.
 				connSchedulerSel.Close();
 				connSchedulerSel.Dispose();
-				cmdSchedulerSel.Dispose();
+				if (cmdSchedulerSel != null) cmdSchedulerSel.Dispose();
 
 				connSchedulerSel = null;
 				prmIntGroupId = null;
@@ -230,7 +230,7 @@ namespace BrowseControl.cls
 			{
 				connSchedulerSel.Close();
 				connSchedulerSel.Dispose();
-				cmdSchedulerSel.Dispose();
+				if (cmdSchedulerSel != null) cmdSchedulerSel.Dispose();
 
 				connSchedulerSel = null;
 				prmIntGroupId = null;
@@ -276,7 +276,7 @@ namespace BrowseControl.cls
 			{
 				connSchedulerSel.Close();
 				connSchedulerSel.Dispose();
-				cmdSchedulerSel.Dispose();
+				if (cmdSchedulerSel != null) cmdSchedulerSel.Dispose();
 
 				connSchedulerSel = null;
 				prmIntGroupId = null;
@@ -333,7 +333,7 @@ namespace BrowseControl.cls
 			{
 				connSchedulerSel.Close();
 				connSchedulerSel.Dispose();
-				cmdSchedulerSel.Dispose();
+				if (cmdSchedulerSel != null) cmdSchedulerSel.Dispose();
 
 				connSchedulerSel = null;
 				prmIntGroupId = null;
@@ -372,7 +372,7 @@ namespace BrowseControl.cls
 			{
 				connSchedulerSel.Close();
 				connSchedulerSel.Dispose();
-				cmdSchedulerSel.Dispose();
+				if (cmdSchedulerSel != null) cmdSchedulerSel.Dispose();
 
 				connSchedulerSel = null;
 				prmIntCompId = null;
@@ -447,7 +447,7 @@ namespace BrowseControl.cls
 			{
 				connSchedulerSel.Close();
 				connSchedulerSel.Dispose();
-				cmdSchedulerSel.Dispose();
+				if (cmdSchedulerSel != null) cmdSchedulerSel.Dispose();
 
 				connSchedulerSel = null;
 				prmIntGroupId = null;
@@ -719,7 +719,7 @@ namespace BrowseControl.cls
 			{
 				connSchSel.Close();
 				connSchSel.Dispose();
-				cmdSchSel.Dispose();
+				if (cmdSchSel != null) cmdSchSel.Dispose();
 
 				connSchSel = null;
 				prmIntGroupId = null;
@@ -776,7 +776,7 @@ namespace BrowseControl.cls
 			{
 				connSchSel.Close();
 				connSchSel.Dispose();
-				cmdSchSel.Dispose();
+				if (cmdSchSel != null) cmdSchSel.Dispose();
 			
 				prmIntGroupId = null;
 				cmdSchSel = null;
@@ -821,7 +821,7 @@ namespace BrowseControl.cls
 			{
 				connSchSel.Close();
 				connSchSel.Dispose();
-				cmdSchSel.Dispose();
+				if (cmdSchSel != null) cmdSchSel.Dispose();
 			
 				prmIntGroupId = null;
 				cmdSchSel = null;
@@ -873,7 +873,7 @@ namespace BrowseControl.cls
 			{
 				connSchSel.Close();
 				connSchSel.Dispose();
-				cmdSchSel.Dispose();
+				if (cmdSchSel != null) cmdSchSel.Dispose();
 
 				connSchSel = null;
 				prmIntGroupId = null;
@@ -915,7 +915,7 @@ namespace BrowseControl.cls
 			{
 				connSchSel.Close();
 				connSchSel.Dispose();
-				cmdSchSel.Dispose();
+				if (cmdSchSel != null) cmdSchSel.Dispose();
 
 				connSchSel = null;
 				prmIntGroupId = null;
@@ -980,7 +980,7 @@ namespace BrowseControl.cls
 			{
 				connSchSel.Close();
 				connSchSel.Dispose();
-				cmdSchSel.Dispose();
+				if (cmdSchSel != null) cmdSchSel.Dispose();
 
 				connSchSel = null;
 				cmdSchSel = null;
@@ -1067,7 +1067,7 @@ namespace BrowseControl.cls
 			{
 				connSchSel.Close();
 				connSchSel.Dispose();
-				cmdSchSel.Dispose();
+				if (cmdSchSel != null) cmdSchSel.Dispose();
 
 				connSchSel = null;
 				prmIntGroupId = null;
@@ -1154,7 +1154,7 @@ namespace BrowseControl.cls
 			{
 				connSchSel.Close();
 				connSchSel.Dispose();
-				cmdSchSel.Dispose();
+				if (cmdSchSel != null) cmdSchSel.Dispose();
 
 				connSchSel = null;
 				prmIntSCHId = null;

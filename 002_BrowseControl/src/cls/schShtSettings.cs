@@ -60,9 +60,13 @@ namespace BrowseControl.cls
             }
             catch (Exception ex)
             {
-                Conn.Close();
-                Conn.Dispose();
-                objDBCmd.Dispose();
+                if (Conn != null)
+                {
+                    Conn.Close();
+                    Conn.Dispose();
+                }
+                if (objDBCmd != null)
+                    objDBCmd.Dispose();
                 Conn = null;
                 objDBParam1 = null;
                 objDBCmd = null;
@@ -107,9 +111,13 @@ namespace BrowseControl.cls
             }
             finally
             {
-                Conn.Close();
-                Conn.Dispose();
-                objDBCmd.Dispose();
+                if (Conn != null)
+                {
+                    Conn.Close();
+                    Conn.Dispose();
+                }
+                if (objDBCmd != null)
+                    objDBCmd.Dispose();
                 Conn = null;
                 objDBParam1 = null;
                 objDBCmd = null;
@@ -140,9 +148,13 @@ namespace BrowseControl.cls
             }
             finally
             {
-                Conn.Close();
-                Conn.Dispose();
-                objDBCmd.Dispose();
+                if (Conn != null)
+                {
+                    Conn.Close();
+                    Conn.Dispose();
+                }
+                if (objDBCmd != null)
+                    objDBCmd.Dispose();
                 Conn = null;
                 objDBParam1 = null;
                 objDBParam2 = null;
@@ -230,9 +242,13 @@ namespace BrowseControl.cls
             }
             finally
             {
-                Conn.Close();
-                Conn.Dispose();
-                objDBCmd.Dispose();
+                if (Conn != null)
+                {
+                    Conn.Close();
+                    Conn.Dispose();
+                }
+                if (objDBCmd != null)
+                    objDBCmd.Dispose();
                 Conn = null;
                 objDBCmd = null;
                 objDBParam1 = null;
@@ -286,9 +302,13 @@ namespace BrowseControl.cls
             }
             finally
             {
-                Conn.Close();
-                Conn.Dispose();
-                objDBCmd.Dispose();
+                if (Conn != null)
+                {
+                    Conn.Close();
+                    Conn.Dispose();
+                }
+                if (objDBCmd != null)
+                    objDBCmd.Dispose();
                 Conn = null;
                 objDBParam1 = null;
                 objDBParam2 = null;

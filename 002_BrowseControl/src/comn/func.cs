@@ -1602,7 +1602,7 @@ namespace BrowseControl.comn
             {
                 cnDB.Close();
                 cnDB.Dispose();
-                cmdDB.Dispose();
+                if (cmdDB != null) cmdDB.Dispose();
 
                 cmdDB = null;
                 cnDB = null;
