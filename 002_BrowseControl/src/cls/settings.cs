@@ -4,7 +4,8 @@
  * open FbDataReader whose connection closes only when the caller closes that reader. The update,
  * insert and copy methods run their procedure and close the connection before returning.
  * applyPorts and applyBypassExes first run a delete procedure for the group and then call
- * InsertPort or InsertApplication once per ListView row, each on its own connection. Every failure
+ * InsertPort or InsertApplication once per ListView row, all in one transaction on one connection.
+ * Every failure
  * is written to the error log with its HRESULT and stack trace and then rethrown to the caller.
  */
 using System;
@@ -62,7 +63,8 @@ namespace BrowseControl.cls
                 }
                 dbConn.Close();
                 dbConn.Dispose();
-                dbCmd.Dispose();
+                if (dbCmd != null)
+                    dbCmd.Dispose();
                 dbConn = null;
                 dbParam = null;
                 dbCmd = null;
@@ -113,7 +115,7 @@ namespace BrowseControl.cls
                 // ownership of it.
                 dbConn.Close();
                 dbConn.Dispose();
-                dbCmd.Dispose();
+                if (dbCmd != null) dbCmd.Dispose();
                 dbConn = null;
                 dbParam = null;
                 dbCmd = null;
@@ -130,7 +132,7 @@ namespace BrowseControl.cls
         /// <summary>
         /// Saves the shutdown message and time for a group through UPDATE_SHT_DETAILS. It calls the
         /// same procedure as UpdateShutdownOptions, but its arguments are ordered message, time,
-        /// group, and the time parameter is declared as FbDbType.Time.
+        /// group, and the time parameter is declared as FbDbType.Integer.
         /// </summary>
         public void UpdateShtDetails(string strShtMessage, int intShtTime, int intGroupIDval)
         {
@@ -138,7 +140,7 @@ namespace BrowseControl.cls
             FbCommand dbCmd = null;
             FbParameter dbParam = new FbParameter("@GROUP_ID", FbDbType.Integer);
             FbParameter dbParamGroupMsg = new FbParameter("@GROUP_SHT_MESSAGE", FbDbType.VarChar, 255);
-            FbParameter dbParamGroupTime = new FbParameter("@GROUP_SHT_TIME", FbDbType.Time);
+            FbParameter dbParamGroupTime = new FbParameter("@GROUP_SHT_TIME", FbDbType.Integer);
 
             try
             {
@@ -169,7 +171,8 @@ namespace BrowseControl.cls
                 // and the failure path.
                 dbConn.Close();
                 dbConn.Dispose();
-                dbCmd.Dispose();
+                if (dbCmd != null)
+                    dbCmd.Dispose();
                 dbConn = null;
                 dbParam = null;
                 dbParamGroupMsg = null;
@@ -227,7 +230,7 @@ namespace BrowseControl.cls
             {
                 dbConn.Close();
                 dbConn.Dispose();
-                dbCmd.Dispose();
+                if (dbCmd != null) dbCmd.Dispose();
                 dbConn = null;
                 dbParam = null;
                 dbParamAppMsg = null;
@@ -266,7 +269,7 @@ namespace BrowseControl.cls
                     dbDR.Close();
                 dbConn.Close();
                 dbConn.Dispose();
-                dbCmd.Dispose();
+                if (dbCmd != null) dbCmd.Dispose();
                 dbConn = null;
                 dbParam = null;
                 dbCmd = null;
@@ -307,7 +310,7 @@ namespace BrowseControl.cls
                     dbDR.Close();
                 dbConn.Close();
                 dbConn.Dispose();
-                dbCmd.Dispose();
+                if (dbCmd != null) dbCmd.Dispose();
                 dbConn = null;
                 dbParam = null;
                 dbCmd = null;
@@ -323,7 +326,7 @@ namespace BrowseControl.cls
         }
         /// <summary>
         /// Adds one port row for a group through INSERT_GROUP_PORT on its own connection.
-        /// applyPorts calls it once per list row after clearing the group's ports. Calling it
+        /// applyPorts calls an overload of it once per list row after clearing the group's ports. Calling it
         /// directly does not clear the existing rows first.
         /// </summary>
         public void InsertPort(string strPortType, int intFilterType, int intPortNo, int intGroupIDval)
@@ -360,7 +363,8 @@ namespace BrowseControl.cls
             {
                 dbConn.Close();
                 dbConn.Dispose();
-                dbCmd.Dispose();
+                if (dbCmd != null)
+                    dbCmd.Dispose();
                 dbConn = null;
                 dbParam = null;
                 dbParamPortNo = null;
@@ -404,12 +408,35 @@ namespace BrowseControl.cls
             {
                 dbConn.Close();
                 dbConn.Dispose();
-                dbCmd.Dispose();
+                if (dbCmd != null) dbCmd.Dispose();
                 dbConn = null;
                 dbParamGroup = null;
                 dbParamExeName = null;
                 dbParamExeDesc = null;
                 dbCmd = null;
+            }
+        }
+        private void InsertPort(string strPortType, int intFilterType, int intPortNo, int intGroupIDval, FbTransaction dbTrans)
+        {
+            using (FbCommand dbCmd = new FbCommand("INSERT_GROUP_PORT", dbTrans.Connection, dbTrans))
+            {
+                dbCmd.CommandType = CommandType.StoredProcedure;
+                dbCmd.Parameters.Add("@GROUP_ID", FbDbType.Integer).Value = intGroupIDval;
+                dbCmd.Parameters.Add("@PORT_NUMBER", FbDbType.Integer).Value = intPortNo;
+                dbCmd.Parameters.Add("@FILTER_TYPE", FbDbType.Integer).Value = intFilterType;
+                dbCmd.Parameters.Add("@PORT_TYPE", FbDbType.VarChar, 30).Value = strPortType;
+                dbCmd.ExecuteNonQuery();
+            }
+        }
+        private void InsertApplication(string strEXE, string strDesc, int intGroupIDval, FbTransaction dbTrans)
+        {
+            using (FbCommand dbCmd = new FbCommand("INSERT_GROUP_BYPASS_EXE", dbTrans.Connection, dbTrans))
+            {
+                dbCmd.CommandType = CommandType.StoredProcedure;
+                dbCmd.Parameters.Add("@EXE_NAME", FbDbType.VarChar, 100).Value = strEXE;
+                dbCmd.Parameters.Add("@EXE_DESC", FbDbType.VarChar, 150).Value = strDesc;
+                dbCmd.Parameters.Add("@GROUP_ID", FbDbType.Integer).Value = intGroupIDval;
+                dbCmd.ExecuteNonQuery();
             }
         }
         /// <summary>
@@ -424,23 +451,24 @@ namespace BrowseControl.cls
             FbConnection dbConn = null;
             FbCommand dbCmd = null;
             FbParameter dbParam = new FbParameter("@GROUP_ID", FbDbType.Integer);
+            FbTransaction dbTrans = null;
             try
             {
                 dbConn = new FbConnection(conn.bConnection.connectionString);
                 dbConn.Open();
-                dbCmd = new FbCommand("DELETE_GROUP_PORTS", dbConn);
+                dbTrans = dbConn.BeginTransaction();
+                dbCmd = new FbCommand("DELETE_GROUP_PORTS", dbConn, dbTrans);
                 dbCmd.CommandType = CommandType.StoredProcedure;
                 dbCmd.Parameters.Add(dbParam);
                 dbParam.Value = intGroupIDval;
                 dbCmd.ExecuteNonQuery();
-                // The delete connection is closed before the loop because each InsertPort call
-                // opens a connection of its own.
-                dbConn.Close();
+                // The delete and every insert share one transaction, which is committed only
+                // after the last row is written.
                 foreach (ListViewItem lvwItem in lvwPort.Items)
                 {
                     // The item text is trimmed and parsed, so " 8080 " becomes 8080. Non-numeric
-                    // text throws a FormatException, which is logged and rethrown below after the
-                    // delete has already run.
+                    // text throws a FormatException, which is logged and rethrown below, and the
+                    // delete is not committed.
                     iPortVal = Convert.ToInt32(lvwItem.Text.Trim());
                     // Only the exact text "HTTP Filter" maps to filter type 1, and every other
                     // value, including an empty column, maps to 4. Rows need at least three
@@ -449,16 +477,24 @@ namespace BrowseControl.cls
                         iFilterType = 1;
                     else
                         iFilterType = 4;
-                    // Each insert runs on its own connection, apart from the delete. If one insert
-                    // fails, the rows inserted before it remain and the later rows are not
-                    // written.
-                    InsertPort(lvwItem.SubItems[1].Text, iFilterType, iPortVal, intGroupIDval);
+                    // Each insert runs in the delete's transaction. If one insert fails, nothing
+                    // is committed and the group keeps its previous ports.
+                    InsertPort(lvwItem.SubItems[1].Text, iFilterType, iPortVal, intGroupIDval, dbTrans);
                 }
+                dbTrans.Commit();
+                dbConn.Close();
             }
             catch (Exception ex)
             {
-                // Clearing dbConn here makes the finally block skip its close and dispose on the
-                // failure path.
+                // The connection and command are released here, which also rolls back an
+                // uncommitted transaction. Clearing dbConn then makes the finally block skip them.
+                if (dbConn != null)
+                {
+                    dbConn.Close();
+                    dbConn.Dispose();
+                }
+                if (dbCmd != null)
+                    dbCmd.Dispose();
                 dbConn = null;
                 dbParam = null;
                 dbCmd = null;
@@ -473,7 +509,7 @@ namespace BrowseControl.cls
                 {
                     dbConn.Close();
                     dbConn.Dispose();
-                    dbCmd.Dispose();
+                    if (dbCmd != null) dbCmd.Dispose();
                 }
                 dbConn = null;
                 dbParam = null;
@@ -490,28 +526,38 @@ namespace BrowseControl.cls
             FbConnection dbConn = null;
             FbCommand dbCmd = null;
             FbParameter dbParam = new FbParameter("@GROUP_ID", FbDbType.Integer);
+            FbTransaction dbTrans = null;
             try
             {
                 dbConn = new FbConnection(conn.bConnection.connectionString);
                 dbConn.Open();
-                dbCmd = new FbCommand("DELETE_GROUP_BYPASS_EXES", dbConn);
+                dbTrans = dbConn.BeginTransaction();
+                dbCmd = new FbCommand("DELETE_GROUP_BYPASS_EXES", dbConn, dbTrans);
                 dbCmd.CommandType = CommandType.StoredProcedure;
                 dbCmd.Parameters.Add(dbParam);
                 dbParam.Value = intGroupIDval;
                 dbCmd.ExecuteNonQuery();
-                dbConn.Close();
                 foreach (ListViewItem lvwItem in lvwApplication.Items)
                 {
                     // Only the name is trimmed, and the description is passed exactly as shown.
-                    // Rows need a second column, otherwise SubItems[1] throws.
-                    InsertApplication(lvwItem.Text.Trim(), lvwItem.SubItems[1].Text, intGroupIDval);
+                    // Rows need a second column, otherwise SubItems[1] throws and nothing is committed.
+                    InsertApplication(lvwItem.Text.Trim(), lvwItem.SubItems[1].Text, intGroupIDval, dbTrans);
                 }
+                dbTrans.Commit();
+                dbConn.Close();
 
             }
             catch (Exception ex)
             {
-                // As in applyPorts, the null reference stops the finally block from closing or
-                // disposing on the failure path.
+                // As in applyPorts, the connection and command are released here and the null
+                // reference then stops the finally block from closing or disposing them again.
+                if (dbConn != null)
+                {
+                    dbConn.Close();
+                    dbConn.Dispose();
+                }
+                if (dbCmd != null)
+                    dbCmd.Dispose();
                 dbConn = null;
                 dbParam = null;
                 dbCmd = null;
@@ -524,7 +570,7 @@ namespace BrowseControl.cls
                 {
                     dbConn.Close();
                     dbConn.Dispose();
-                    dbCmd.Dispose();
+                    if (dbCmd != null) dbCmd.Dispose();
                 }
                 dbConn = null;
                 dbParam = null;
@@ -580,7 +626,8 @@ namespace BrowseControl.cls
             {
                 dbConn.Close();
                 dbConn.Dispose();
-                dbCmd.Dispose();
+                if (dbCmd != null)
+                    dbCmd.Dispose();
                 dbConn = null;
                 dbCmd = null;
                 dbParamSetting = null;
@@ -620,7 +667,8 @@ namespace BrowseControl.cls
                 // close it later.
                 dbConn.Close();
                 dbConn.Dispose();
-                dbCmd.Dispose();
+                if (dbCmd != null)
+                    dbCmd.Dispose();
                 comn.clsLogToFile.WriteFile(Marshal.GetHRForException(ex) + ": " + ex.Message + Environment.NewLine + ex.StackTrace, comn.clsLogToFile.LOGTYPE.bcLogError, true);
                 throw (ex);
             }
@@ -687,7 +735,7 @@ namespace BrowseControl.cls
             {
                 dbConn.Close();
                 dbConn.Dispose();
-                dbCmd.Dispose();
+                if (dbCmd != null) dbCmd.Dispose();
                 dbConn = null;
                 dbParamUpdatePath = null;
                 dbParamUserName = null;
@@ -727,7 +775,7 @@ namespace BrowseControl.cls
                 }
                 dbConn.Close();
                 dbConn.Dispose();
-                dbCmd.Dispose();
+                if (dbCmd != null) dbCmd.Dispose();
                 dbConn = null;
                 dbParam = null;
                 dbCmd = null;
@@ -790,7 +838,7 @@ namespace BrowseControl.cls
             {
                 dbConn.Close();
                 dbConn.Dispose();
-                dbCmd.Dispose();
+                if (dbCmd != null) dbCmd.Dispose();
                 dbConn = null;
                 dbParam = null;
                 dbParamAvoidImage = null;
@@ -804,7 +852,7 @@ namespace BrowseControl.cls
         }
         /// <summary>
         /// Runs UPDATE_SHT_DETAILS in the same way as UpdateShtDetails, but takes the time first
-        /// and the group last, and declares the time parameter as an Integer rather than a Time.
+        /// and the group last. Both declare the time parameter as an Integer.
         /// </summary>
         public void UpdateShutdownOptions(int intShtTime, string strShtMsg, int intGroup)
         {
@@ -836,7 +884,7 @@ namespace BrowseControl.cls
             {
                 dbConn.Close();
                 dbConn.Dispose();
-                dbCmd.Dispose();
+                if (dbCmd != null) dbCmd.Dispose();
                 dbConn = null;
                 dbParam = null;
                 dbParamShtMessage = null;
