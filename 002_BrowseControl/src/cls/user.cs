@@ -63,7 +63,7 @@ namespace BrowseControl.cls
 				// connection back to the pool rather than ending it.
 				cnSQLConnection.Close();
 				cnSQLConnection.Dispose();
-				cmSQLCommand.Dispose();
+				if (cmSQLCommand != null) cmSQLCommand.Dispose();
 
 				cnSQLConnection = null;
 				cmSQLCommand = null;
@@ -196,7 +196,7 @@ namespace BrowseControl.cls
             {
                 cnSQLConnection.Close();
                 cnSQLConnection.Dispose();
-                cmSQLCommand.Dispose();
+                if (cmSQLCommand != null) cmSQLCommand.Dispose();
                 cnSQLConnection = null;
                 cmParam1 = null;
                 cmParam2 = null;
@@ -267,7 +267,7 @@ namespace BrowseControl.cls
 			{
 				cnSQLConnection.Close();
 				cnSQLConnection.Dispose();
-				cmSQLCommand.Dispose();
+				if (cmSQLCommand != null) cmSQLCommand.Dispose();
 				cnSQLConnection = null;
 				cmParam = null;
 				cmSQLCommand = null;
@@ -362,7 +362,7 @@ namespace BrowseControl.cls
 			{
 				cnSQLConnection.Close();
 				cnSQLConnection.Dispose();
-				cmSQLCommand.Dispose();
+				if (cmSQLCommand != null) cmSQLCommand.Dispose();
 				cnSQLConnection = null;
 				cmParam = null;
 				cmParam1 = null;
@@ -427,7 +427,7 @@ namespace BrowseControl.cls
 				cnSQLConnection.Close();
 				cnSQLConnection.Dispose();
 				cmParam = null;
-				cmSQLCommand.Dispose();
+				if (cmSQLCommand != null) cmSQLCommand.Dispose();
 				cmSQLCommand = null;
 				cnSQLConnection = null;
 				cmParam1 = null;
@@ -473,7 +473,7 @@ namespace BrowseControl.cls
 			{
 				cnSQLConnection.Close();
 				cnSQLConnection.Dispose();
-				cmSQLCommand.Dispose();
+				if (cmSQLCommand != null) cmSQLCommand.Dispose();
 				cmSQLCommand = null;
 				cmParam1 = null;
 				cnSQLConnection = null;
@@ -523,7 +523,7 @@ namespace BrowseControl.cls
 			{
 				cnSQLConnection.Close();
 				cnSQLConnection.Dispose();
-				cmSQLCommand.Dispose();
+				if (cmSQLCommand != null) cmSQLCommand.Dispose();
 				cnSQLConnection = null;
 				cmSQLCommand = null;
 			}
@@ -614,7 +614,7 @@ namespace BrowseControl.cls
 			{
 				cnSQLConnection.Close();
 				cnSQLConnection.Dispose();
-				cmSQLCommand.Dispose();
+				if (cmSQLCommand != null) cmSQLCommand.Dispose();
 				cmParam = null;
 				cmSQLCommand = null;
 				cnSQLConnection = null;
