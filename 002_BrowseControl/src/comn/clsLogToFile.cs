@@ -76,6 +76,7 @@ namespace BrowseControl.comn
 
 				//Here open the file and add this line.
 				System.IO.FileStream fp = new System.IO.FileStream(m_strFilePath, System.IO.FileMode.OpenOrCreate, System.IO.FileAccess.ReadWrite);
+				try {
 				System.IO.StreamWriter sw = new System.IO.StreamWriter(fp);
 
 				// OpenOrCreate leaves the position at the start of the file. Seeking to the end
@@ -85,8 +86,10 @@ namespace BrowseControl.comn
 				sw.Flush();
 
 				sw.Close();
-				fp.Close();
 				sw = null;
+				} finally {
+					fp.Close();
+				}
 				fp = null;
 			} catch  {
 				strData = "";
