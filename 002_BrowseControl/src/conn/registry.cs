@@ -31,15 +31,23 @@ namespace BrowseControl.conn
             {
 
                 RegistryKey regKey = Registry.LocalMachine.OpenSubKey(strRegPath, true);
-                // OpenSubKey yields null when the key is absent, so the key is created before the
-                // value is written.
-                if (regKey == null)
+                try
                 {
-                    regKey = Registry.LocalMachine.CreateSubKey(strRegPath);
-                    regKey.SetValue(strKey, strValue);
+                    // OpenSubKey yields null when the key is absent, so the key is created before the
+                    // value is written.
+                    if (regKey == null)
+                    {
+                        regKey = Registry.LocalMachine.CreateSubKey(strRegPath);
+                        regKey.SetValue(strKey, strValue);
+                    }
+                    else
+                        regKey.SetValue(strKey, strValue);
                 }
-                else
-                    regKey.SetValue(strKey, strValue);
+                finally
+                {
+                    if (regKey != null)
+                        regKey.Close();
+                }
 
                 result = true;
 
@@ -65,17 +73,25 @@ namespace BrowseControl.conn
                 try
                 {
 
-                    RegistryKey regKey = Registry.LocalMachine.OpenSubKey(strRegPath);
-                    // A missing key leaves regKey null and throws here, which leads to the
-                    // fallback below; a present key without a Server value returns null instead.
-                    strValue = (string)regKey.GetValue("Server");
+                    using (RegistryKey regKey = Registry.LocalMachine.OpenSubKey(strRegPath))
+                    {
+                        // A missing key leaves regKey null and throws here, which leads to the
+                        // fallback below; a present key without a Server value returns null instead.
+                        strValue = (string)regKey.GetValue("Server");
+                    }
 
                 }
                 catch (Exception)
                 {
                     strValue = "LOOPBACK";
-                    // If this write fails, the exception is logged and then escapes the getter.
-                    setRegistryEntry("Server", strValue);
+                    // If this write fails, the exception is logged and the fallback is still returned.
+                    try
+                    {
+                        setRegistryEntry("Server", strValue);
+                    }
+                    catch (Exception)
+                    {
+                    }
                 }
 
                 return strValue;
@@ -91,8 +107,10 @@ namespace BrowseControl.conn
                 try
                 {
 
-                    RegistryKey regKey = Registry.LocalMachine.OpenSubKey(strRegPath);
-                    strValue = (string)regKey.GetValue("ClientInstallPath");
+                    using (RegistryKey regKey = Registry.LocalMachine.OpenSubKey(strRegPath))
+                    {
+                        strValue = (string)regKey.GetValue("ClientInstallPath");
+                    }
 
                     if (strValue == null)
                         strValue = "";
