@@ -1140,9 +1140,9 @@ namespace BrowseControl
         }
 
         /// <summary>
-        /// Saves pending changes first. btnApply_Click always disables Apply as its first step, so
-        /// the second test sees it off and the form closes without the unsaved-changes prompt in
-        /// FormClosing.
+        /// Saves pending changes first. btnApply_Click disables Apply as its first step and enables
+        /// it again only after an ordinary error, so after a save the second test sees it off and
+        /// the form closes without the unsaved-changes prompt in FormClosing.
         /// </summary>
         private void btnOk_Click(System.Object sender, System.EventArgs e)
         {
@@ -1234,6 +1234,7 @@ namespace BrowseControl
                 else
                 {
                     MessageBox.Show(Runtime.InteropServices.Marshal.GetHRForException(err) + ": " + err.Message, comn.config.g_cSTRMSGTITLE, MessageBoxButtons.OK, MessageBoxIcon.Error);
+                    btnApply.Enabled = true;
                 }
                 return;
             }
@@ -1293,7 +1294,7 @@ namespace BrowseControl
                             {
                                 intPos = strIn.IndexOf(",", 0);
                                 strEXE = strIn.Substring(0, intPos).Trim();
-                                if ((intPos + 1) < (strIn.Length - 1))
+                                if ((intPos + 1) < strIn.Length)
                                 {
                                     strEXEdesc = Convert.ToString(strIn.Substring(intPos + 1, strIn.Length - intPos - 1)).Trim();
                                 }
@@ -1462,6 +1463,10 @@ namespace BrowseControl
             }
             finally
             {
+                if (objReader != null)
+                {
+                    objReader.Close();
+                }
                 objReader = null;
             }
         }
@@ -1505,9 +1510,9 @@ namespace BrowseControl
             {
                 SFD.Filter = "Text Files|*.txt";
                 SFD.Title = "Save as a Text File";
-                SFD.ShowDialog();
-                // Writing goes ahead whenever the dialog holds a file name.
-                if (SFD.FileName != "")
+                DialogResult dlgRes = SFD.ShowDialog();
+                // Writing goes ahead only when the dialog is confirmed with a file name.
+                if (dlgRes == DialogResult.OK && SFD.FileName != "")
                 {
 
                     int i = 0;
@@ -1539,6 +1544,16 @@ namespace BrowseControl
             }
             finally
             {
+                if (objWriter != null)
+                {
+                    try
+                    {
+                        objWriter.Close();
+                    }
+                    catch (IOException)
+                    {
+                    }
+                }
                 objWriter = null;
             }
         }
@@ -1553,8 +1568,8 @@ namespace BrowseControl
         /// <summary>
         /// Deletes the selected executables from the catalogue store after the operator confirms;
         /// the prompt warns that this affects every group's blocker. An item leaves the view only
-        /// when removeEXE reports success. An exception inside the loop is logged and ends the
-        /// removal without a message.
+        /// when removeEXE reports success. An exception inside the loop is logged, ends the
+        /// removal and is then reported like any other error.
         /// </summary>
         private void RemoveItem(ref System.Windows.Forms.ListView ListVw)
         {
@@ -1605,6 +1620,7 @@ namespace BrowseControl
                         catch (Exception err)
                         {
                             clsLogToFile.WriteFile(Runtime.InteropServices.Marshal.GetHRForException(err) + ": " + err.Message + Environment.NewLine + err.StackTrace, comn.clsLogToFile.LOGTYPE.bcLogError, true);
+                            throw;
                         }
                     }
                 }
@@ -1857,7 +1873,10 @@ namespace BrowseControl
                 OFD.Filter = "Executables|*.exe;*.scr;*.com|All files|*.*";
                 OFD.Title = "Select Executable Files";
                 OFD.Multiselect = true;
-                OFD.ShowDialog();
+                if (OFD.ShowDialog() != DialogResult.OK)
+                {
+                    return;
+                }
 
                 FileVersionInfo objFV = null;
                 string strEXE = null;
@@ -2232,7 +2251,7 @@ namespace BrowseControl
 
                 if (objItem == null)
                 {
-                    lWView.ContextMenu = null;
+                    lWView.ContextMenuStrip = null;
                     if (lWView.FocusedItem != null)
                     {
                         lWView.FocusedItem.Focused = false;

@@ -230,6 +230,17 @@ namespace BrowseControl.Tests
                 Give(form, "OFD", imp, "btnImp_Click");
                 Assert.Equal("Successfully imported Blocked List avoiding invalid Applications", m_messages.Last());
                 Assert.Equal(Command("BPL", group), Sent());
+                // Browse cancelled after the import adds nothing.
+                int intApps = form.lvwApp.Items.Count;
+                var tmr = new System.Windows.Forms.Timer { Interval = 300 };
+                tmr.Tick += delegate
+                {
+                    tmr.Dispose();
+                    ((Button)Field(Get<FileDialog>(form, "OFD"), "cancelButton", typeof(FileDialog))).PerformClick();
+                };
+                tmr.Start();
+                Call(form, "btnBrowse_Click");
+                Assert.Equal(intApps, form.lvwApp.Items.Count);
                 form.Close();
 
                 form = OpenApp(group);
