@@ -507,7 +507,7 @@ namespace BrowseControl
                             case 1:
                                 // The check mark is set only when this condition holds. Otherwise
                                 // it keeps its earlier value.
-                                if (mnuAppSCH.Enabled == true)
+                                if (mnuToolsAppSCH.Enabled == true)
                                 {
                                     mnuToolsAppSCH.Checked = true;
                                 }
