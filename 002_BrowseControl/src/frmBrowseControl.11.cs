@@ -648,7 +648,15 @@ namespace BrowseControl
             {
                 // Runs whether or not an exception occurred, so the toolbar always matches the row
                 // reached by the key.
-                showToolbarItems();
+                try
+                {
+                    showToolbarItems();
+                }
+                catch (Exception ex)
+                {
+                    comn.clsLogToFile.WriteFile(Marshal.GetHRForException(ex) + ": " + ex.Message + Environment.NewLine + ex.StackTrace, clsLogToFile.LOGTYPE.bcLogError, true);
+                    MessageBox.Show(ex.Message, comn.config.g_cSTRMSGTITLE, MessageBoxButtons.OK, MessageBoxIcon.Error);
+                }
             }
         }
 

@@ -556,7 +556,15 @@ namespace BrowseControl
             {
                 // The toolbar is refreshed here even when an error was shown, so its state follows
                 // the final selection.
-                showToolbarItems();
+                try
+                {
+                    showToolbarItems();
+                }
+                catch (System.Exception ex)
+                {
+                    comn.clsLogToFile.WriteFile(System.Runtime.InteropServices.Marshal.GetHRForException(ex) + ": " + ex.Message + System.Environment.NewLine + ex.StackTrace, comn.clsLogToFile.LOGTYPE.bcLogError, true);
+                    System.Windows.Forms.MessageBox.Show(ex.Message, comn.config.g_cSTRMSGTITLE, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error);
+                }
             }
         }
 

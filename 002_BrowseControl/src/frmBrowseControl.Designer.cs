@@ -51,9 +51,14 @@ namespace BrowseControl
 				}
 				
 			} finally {
-				showMenuItems("mnuFile");
-				showMenuItems("mnuTools");
-				showToolbarItems();
+				try {
+					showMenuItems("mnuFile");
+					showMenuItems("mnuTools");
+					showToolbarItems();
+				} catch (Exception ex) {
+					comn.clsLogToFile.WriteFile(Marshal.GetHRForException(ex) + ": " + ex.Message + Environment.NewLine + ex.StackTrace, comn.clsLogToFile.LOGTYPE.bcLogError, true);
+					MessageBox.Show(ex.Message, comn.config.g_cSTRMSGTITLE, MessageBoxButtons.OK, MessageBoxIcon.Error);
+				}
 			}
 		}
 		
