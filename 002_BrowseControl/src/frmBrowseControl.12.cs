@@ -234,8 +234,8 @@ namespace BrowseControl
                 //get appropriate block for the selected node
                 if (this.ActiveControl.Name == "lvwBC")
                 {
-                    // If the list view is active but no item has focus, no id is set, and the
-                    // method carries on with both ids at 0.
+                    // If the list view is active but no item has focus, the method returns
+                    // without doing anything.
                     if (lvwBC.FocusedItem != null)
                     {
 
@@ -256,6 +256,10 @@ namespace BrowseControl
                             intComputers = Convert.ToInt32(lvwBC.FocusedItem.Tag);
                         }
                     }
+                    else
+                    {
+                        return;
+                    }
                 }
                 else if (this.ActiveControl.Name == "tvwBC" && tvwBC.SelectedNode != null)
                 {
@@ -273,6 +277,10 @@ namespace BrowseControl
                         intComputers = Convert.ToInt32(tvwBC.SelectedNode.Tag);
                     }
 
+                }
+                else if (this.ActiveControl.Name == "tvwBC")
+                {
+                    return;
                 }
 
                 // intState holds the target's current flag bits, and each drive or lock option
@@ -569,29 +577,50 @@ namespace BrowseControl
         {
             // Calls BlockAndLock directly instead of going through mnuBlockFloppy_Click. The
             // toolbar item's own Text therefore picks block or unblock, and an exception rethrown
-            // by BlockAndLock is not caught inside this handler.
-            this.BlockAndLock(ref mnuToolsBlockFloppy);
+            // by BlockAndLock is handled by RunToolBlockAndLock.
+            this.RunToolBlockAndLock(ref mnuToolsBlockFloppy);
         }
 
         private void mnuToolsBlockCD_Click(System.Object sender, System.EventArgs e)
         {
             // Calls BlockAndLock directly with the toolbar CD item, so that item's label must
             // match one of the strings BlockAndLock compares.
-            this.BlockAndLock(ref mnuToolsBlockCD);
+            this.RunToolBlockAndLock(ref mnuToolsBlockCD);
         }
 
         private void mnuToolsBlockUSB_Click(System.Object sender, System.EventArgs e)
         {
-            // Calls BlockAndLock directly with the toolbar USB item, without a try/catch in this
-            // handler.
-            this.BlockAndLock(ref mnuToolsBlockUSB);
+            // Calls BlockAndLock with the toolbar USB item through RunToolBlockAndLock, which
+            // handles errors.
+            this.RunToolBlockAndLock(ref mnuToolsBlockUSB);
         }
 
         private void mnuToolsLock_Click(System.Object sender, System.EventArgs e)
         {
             // Calls BlockAndLock directly with the toolbar lock item, whose Text chooses between
             // lock and unlock.
-            this.BlockAndLock(ref mnuToolsLock);
+            this.RunToolBlockAndLock(ref mnuToolsLock);
+        }
+
+        private void RunToolBlockAndLock(ref System.Windows.Forms.ToolStripMenuItem mnu)
+        {
+            try
+            {
+                this.BlockAndLock(ref mnu);
+            }
+            catch (Exception ex)
+            {
+                comn.clsLogToFile.WriteFile(System.Runtime.InteropServices.Marshal.GetHRForException(ex) + ": " + ex.Message + Environment.NewLine + ex.StackTrace, clsLogToFile.LOGTYPE.bcLogError, true);
+                if (System.Runtime.InteropServices.Marshal.GetHRForException(ex) == -2147467262)
+                {
+                    System.Windows.Forms.MessageBox.Show("The group/computer you are trying to access is removed...! Press OK to refresh the console.", comn.config.g_cSTRMSGTITLE, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Information);
+                    menuRefresh();
+                }
+                else
+                {
+                    System.Windows.Forms.MessageBox.Show(System.Runtime.InteropServices.Marshal.GetHRForException(ex) + ": " + ex.Message, comn.config.g_cSTRMSGTITLE, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error);
+                }
+            }
         }
 
         //{end} tool menu events

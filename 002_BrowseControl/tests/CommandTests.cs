@@ -293,7 +293,7 @@ namespace BrowseControl.Tests
             m_frm.lvwBC.Focus();
             m_frm.ActiveControl = m_frm.lvwBC;
             Assert.Empty(m_frm.lvwBC.Items);
-            foreach (string strHandler in new[] { "mnuShutdown_Click", "mnuBoot_Click", "mnuStopService_Click", "mnuUninstall_Click", "mnuGSI_Click", "mnuInternetOFF_Click" })
+            foreach (string strHandler in new[] { "mnuShutdown_Click", "mnuBoot_Click", "mnuStopService_Click", "mnuUninstall_Click", "mnuGSI_Click", "mnuInternetOFF_Click", "mnuLock_Click" })
                 Assert.Empty(Click(strHandler, DialogResult.Yes));
             Thread.Sleep(500);
             Assert.DoesNotMatch(@"Received \|(?!CON\|)", StandInLog());
@@ -303,6 +303,10 @@ namespace BrowseControl.Tests
             ConsoleSession.Sql("DELETE FROM COMPUTER_TABLE WHERE COMPUTER_ID = @p0", m_lstLeaves[0]);
             Assert.Equal(new[] { "The group/computer you are trying to access is removed...! Press OK to refresh the console." }, Click("mnuLock_Click", DialogResult.OK));
             Assert.Null(frmBrowseControl.GetTreenodeComputer(m_frm.tvwBC.Nodes[0], m_lstLeaves[0].ToString()));
+            // The same through the Tools menu.
+            Row(m_lstLeaves[1]);
+            ConsoleSession.Sql("DELETE FROM COMPUTER_TABLE WHERE COMPUTER_ID = @p0", m_lstLeaves[1]);
+            Assert.Equal(new[] { "The group/computer you are trying to access is removed...! Press OK to refresh the console." }, Click("mnuToolsLock_Click", DialogResult.OK));
             Thread.Sleep(500);
             Assert.DoesNotContain("|LCK|", StandInLog());
         }
