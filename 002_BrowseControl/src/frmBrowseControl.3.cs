@@ -403,7 +403,10 @@ namespace BrowseControl
             try
             {
                 //create a BC Computer node for tvwBC
-                comn.config.g_frmBC.tvwBC.Nodes[0].Remove();
+                if (comn.config.g_frmBC.tvwBC.Nodes.Count > 0)
+                {
+                    comn.config.g_frmBC.tvwBC.Nodes[0].Remove();
+                }
 
                 // The root node is rebuilt only when checkRootOK returns true. When g_INTUSERROLE
                 // is 1, getTreeDetails also receives g_INTOPERATOR; for any other role it is
@@ -421,7 +424,10 @@ namespace BrowseControl
                 }
 
                 // After the rebuild the selection moves to the first root node.
-                comn.config.g_frmBC.tvwBC.SelectedNode = comn.config.g_frmBC.tvwBC.Nodes[0];
+                if (comn.config.g_frmBC.tvwBC.Nodes.Count > 0)
+                {
+                    comn.config.g_frmBC.tvwBC.SelectedNode = comn.config.g_frmBC.tvwBC.Nodes[0];
+                }
 
                 // Status-bar counts are recomputed after the tree has been rebuilt.
                 setStatusBarClientCounts();
