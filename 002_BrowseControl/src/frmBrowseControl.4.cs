@@ -305,6 +305,7 @@ namespace BrowseControl
             }
             finally
             {
+                if (objConn != null) objConn.Dispose();
                 objConn = null;
                 objCmd = null;
             }
@@ -336,6 +337,7 @@ namespace BrowseControl
             }
             finally
             {
+                if (objConn != null) objConn.Dispose();
                 objConn = null;
                 objCmd = null;
             }
@@ -659,11 +661,11 @@ namespace BrowseControl
             {
                 if (strControlName == "lvwBC")
                 {
-                    return Bitmap.FromHbitmap(((Bitmap)ilsLvwSmall.Images[lvwBC.FocusedItem.ImageIndex]).GetHbitmap());
+                    return new Bitmap(ilsLvwSmall.Images[lvwBC.FocusedItem.ImageIndex]);
                 }
                 else
                 {
-                    return Bitmap.FromHbitmap(((Bitmap)ilsBC.Images[tvwBC.SelectedNode.ImageIndex]).GetHbitmap());
+                    return new Bitmap(ilsBC.Images[tvwBC.SelectedNode.ImageIndex]);
                 }
             }
             catch (Exception)
