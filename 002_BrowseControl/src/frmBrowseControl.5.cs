@@ -760,8 +760,16 @@ namespace BrowseControl
 							if(tNode.ImageIndex != 0)
 							{
 								showMenuItems("mnuFile");
+								if(Cur != null)
+								{
+									DestroyIcon(Cur.Handle);
+								}
 								Cur = new Cursor(iconx.Handle);
 								iconx =null; 
+							}
+							else
+							{
+								DestroyIcon(iconHandle);
 							}
 
 							//for supervisors, dont allow any operation for the rootnode in the treeview
@@ -881,7 +889,7 @@ namespace BrowseControl
 
 		/// <summary>
 		/// Checks a finished list label edit in the same order as the tree handler. The rename is
-		/// then copied to the tree node whose tag matches the selected item.
+		/// then copied to the tree node whose tag matches the edited item.
 		/// </summary>
 		private void lvwBC_AfterLabelEdit(object sender, System.Windows.Forms.LabelEditEventArgs e)
 		{
@@ -913,12 +921,12 @@ namespace BrowseControl
 						return;
 					}
 
-					// The type and tag come from the first selected item, while the text is
-					// written to the edited item at index e.Item.
-					if (lvwBC.SelectedItems[0].ImageIndex!=3 && lvwBC.SelectedItems[0].ImageIndex!=4)
+					// The type and tag come from the edited item at index e.Item, which is
+					// also the item whose text is written.
+					if (lvwBC.Items[e.Item].ImageIndex!=3 && lvwBC.Items[e.Item].ImageIndex!=4)
 					{
 						// database entry edit
-						if(!objNode.editGroupName(e.Label.Trim(),lvwBC.SelectedItems[0].Tag.ToString()))
+						if(!objNode.editGroupName(e.Label.Trim(),lvwBC.Items[e.Item].Tag.ToString()))
 						{
 							MessageBox.Show("The specified group name already exists...! Please enter a different group name.",comn.config.g_cSTRMSGTITLE,MessageBoxButtons.OK,MessageBoxIcon.Warning);
 							e.CancelEdit=true;
@@ -930,13 +938,13 @@ namespace BrowseControl
 							// set by hand, so stored and shown names match.
 							lvwBC.Items[e.Item].Text=e.Label.Trim();
 
-							TreeGroupEdit(tvwBC.Nodes[0],e.Label.Trim(),lvwBC.SelectedItems[0].Tag.ToString());
+							TreeGroupEdit(tvwBC.Nodes[0],e.Label.Trim(),lvwBC.Items[e.Item].Tag.ToString());
 						}
 					}
 					else
 					{
 						// database entry edit
-						if(!objNode.editSystemName(e.Label.Trim(),lvwBC.SelectedItems[0].Tag.ToString()))
+						if(!objNode.editSystemName(e.Label.Trim(),lvwBC.Items[e.Item].Tag.ToString()))
 						{
 							// A failed computer rename is cancelled without a message.
 							e.CancelEdit=true;
@@ -946,7 +954,7 @@ namespace BrowseControl
 							e.CancelEdit=true;
 							lvwBC.Items[e.Item].Text=e.Label.Trim();
 
-							TreeSystemEdit(tvwBC.Nodes[0],e.Label.Trim(),lvwBC.SelectedItems[0].Tag.ToString());
+							TreeSystemEdit(tvwBC.Nodes[0],e.Label.Trim(),lvwBC.Items[e.Item].Tag.ToString());
 						}
 					}
 				}

@@ -281,6 +281,13 @@ namespace BrowseControl.Tests
 
             if (intMode == 0)
             {
+                // With the group's row selected too, a rename of the computer's row renames that computer.
+                ListViewItem itemLeaf = Row(intLeaf.ToString());
+                item.Selected = true;
+                Call("lvwBC_AfterLabelEdit", m_frm.lvwBC, new LabelEditEventArgs(itemLeaf.Index, "mwBoth"));
+                Assert.Equal("mwBoth", LeafName(intLeaf));
+                Assert.Equal("mwListed0", ConsoleSession.Sql("SELECT GROUP_NAME FROM GROUP_TABLE WHERE GROUP_ID = @p0", Convert.ToInt32(nodNew.Tag)));
+
                 // A computer renamed in the tree (F2) is stored and shown in the list.
                 TreeNode nodLeaf = Node(intLeaf.ToString(), false);
                 Select(nodLeaf);
