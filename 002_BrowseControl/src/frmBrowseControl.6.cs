@@ -164,9 +164,15 @@ namespace BrowseControl
             }
             catch (System.Exception ex)
             {
-                // Errors are only logged here and never shown, so a failed open gives the user no
-                // message.
+                // Errors are logged and shown, and a removed group or computer prompts a refresh.
                 comn.clsLogToFile.WriteFile(System.Runtime.InteropServices.Marshal.GetHRForException(ex) + ": " + ex.Message + System.Environment.NewLine + ex.StackTrace, comn.clsLogToFile.LOGTYPE.bcLogError, true);
+                if (System.Runtime.InteropServices.Marshal.GetHRForException(ex) == -2147467262)
+                {
+                    System.Windows.Forms.MessageBox.Show("The group/computer you are trying to access is removed...! Press OK to refresh the console.", comn.config.g_cSTRMSGTITLE, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error);
+                    menuRefresh();
+                }
+                else
+                    System.Windows.Forms.MessageBox.Show(ex.Message, comn.config.g_cSTRMSGTITLE, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error);
             }
         }
 
@@ -635,6 +641,12 @@ namespace BrowseControl
             finally
             {
                 objOps = null;
+                // The drag has ended here, so a cursor handle still held for it is freed.
+                if (Cur2 != null)
+                {
+                    DestroyIcon(Cur2.Handle);
+                    Cur2 = null;
+                }
             }
         }
 
