@@ -229,7 +229,15 @@ namespace BrowseControl
 		/// </summary>
 		private void mnuFile_DropDownOpening(Object eventSender, System.EventArgs eventArgs)
 		{
-			showMenuItems("mnuFile");
+			try
+			{
+				showMenuItems("mnuFile");
+			}
+			catch (System.Exception excep)
+			{
+				comn.clsLogToFile.WriteFile(Marshal.GetHRForException(excep).ToString() + ": " + excep.Message + Environment.NewLine + excep.StackTrace, BrowseControl.comn.clsLogToFile.LOGTYPE.bcLogError, true);
+				MessageBox.Show(excep.Message, BrowseControl.comn.config.g_cSTRMSGTITLE, MessageBoxButtons.OK, MessageBoxIcon.Error);
+			}
 		}
 	}
 }
