@@ -23,10 +23,11 @@ namespace BrowseControl
 		/// </summary>
 		private const System.Int32 LVM_FIRST = 0x1000;
 		/// <summary>
-		/// Message that sets a list view's background image. With LVM_FIRST at 0x1000 it works out
-		/// to 0x1000 + 68 = 0x1044. It is sent with an LVBKIMAGE passed by reference as lParam.
+		/// Message that sets a list view's background image, in its wide-string form. With LVM_FIRST
+		/// at 0x1000 it works out to 0x1000 + 138 = 0x108A. It is sent with an LVBKIMAGE passed by
+		/// reference as lParam.
 		/// </summary>
-		private const System.Int32 LVM_SETBKIMAGE = LVM_FIRST + 68;
+		private const System.Int32 LVM_SETBKIMAGE = LVM_FIRST + 138;
 
 		/// <summary>
 		/// Flag for LVBKIMAGE.ulFlags saying the image comes from the string in pszImage and not
