@@ -89,20 +89,26 @@ namespace BrowseControl
 
                 strRemoteHostPath = string.Format("LDAP://" + strDomainVal);
                 entry = new DirectoryEntry(strRemoteHostPath, strUserVal, strPasswordVal);
-                DirectorySearcher mySearcher = new DirectorySearcher(entry);
+                using (entry)
+                using (DirectorySearcher mySearcher = new DirectorySearcher(entry))
+                {
                 // Only objects that are both in the Person category and of class user match, and
                 // only samAccountName is requested.
                 mySearcher.Filter = "(&(objectCategory=Person)(objectClass=user))";
                 mySearcher.PropertiesToLoad.Add("samAccountName");
 
                 string userNames;
-                foreach (SearchResult result in mySearcher.FindAll())
+                using (SearchResultCollection results = mySearcher.FindAll())
+                foreach (SearchResult result in results)
                 {
 
                     // Each result is re-bound through GetDirectoryEntry to read the name; if the
                     // entry has no value, ToString throws and the general catch below ends the
                     // whole search.
-                    userNames = result.GetDirectoryEntry().Properties["samAccountName"].Value.ToString();
+                    using (DirectoryEntry resultEntry = result.GetDirectoryEntry())
+                    {
+                        userNames = resultEntry.Properties["samAccountName"].Value.ToString();
+                    }
                     // Empty names are skipped, and items are added only when this runs off the UI
                     // thread, as it does when started from btnImport_Click.
                     if ((userNames != "") && (lvwUsers.InvokeRequired))
@@ -110,6 +116,7 @@ namespace BrowseControl
                         // Every name gets image index 0, the only image set up in ilsUser.
                         lvwUsers.Invoke(del, new object[] { userNames, 0 });
                     }
+                }
                 }
 
                 blnResult = true;
@@ -294,6 +301,11 @@ namespace BrowseControl
         {
             m_objUser = null;
             config.g_frmDomainOp = null;
+            Thread runningThread = threadUser;
+            if (blnLoading && (runningThread != null))
+            {
+                runningThread.Abort();
+            }
         }
 
         /// <summary>
@@ -513,6 +525,9 @@ namespace BrowseControl
         {
             try
             {
+                if (e.KeyCode != Keys.Space)
+                    return;
+
                 if (chkSelectAll.Checked)
                 {
                     foreach (ListViewItem eachItem in lvwUsers.Items)

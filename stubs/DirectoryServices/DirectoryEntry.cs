@@ -15,7 +15,7 @@ using System.Runtime.InteropServices;
 
 namespace System.DirectoryServices
 {
-    public class DirectoryEntry
+    public class DirectoryEntry : IDisposable
     {
         private string m_strPath = "";
         private string m_strUser;
@@ -27,6 +27,11 @@ namespace System.DirectoryServices
         private List<DirectoryEntry> m_lstChildren;
 
         public DirectoryEntry()
+        {
+        }
+
+        // Nothing is held open: the entries come from directory.txt.
+        public void Dispose()
         {
         }
 

@@ -8,7 +8,7 @@ using System.Text.RegularExpressions;
 
 namespace System.DirectoryServices
 {
-    public class DirectorySearcher
+    public class DirectorySearcher : IDisposable
     {
         private readonly DirectoryEntry m_root;
         private readonly StringCollection m_colLoad = new StringCollection();
@@ -20,6 +20,10 @@ namespace System.DirectoryServices
         }
 
         public string Filter { get; set; }
+
+        public void Dispose()
+        {
+        }
 
         public StringCollection PropertiesToLoad
         {
@@ -115,7 +119,7 @@ namespace System.DirectoryServices
         }
     }
 
-    public class SearchResultCollection : IEnumerable
+    public class SearchResultCollection : IEnumerable, IDisposable
     {
         private readonly List<SearchResult> m_lstResults;
 
@@ -127,6 +131,10 @@ namespace System.DirectoryServices
         public IEnumerator GetEnumerator()
         {
             return m_lstResults.GetEnumerator();
+        }
+
+        public void Dispose()
+        {
         }
     }
 }
