@@ -381,18 +381,23 @@ namespace BrowseControl
                 strLDAP = string.Format("LDAP://" + strDomainVal);
                 // The typed user name and password are used to bind to the directory; bind and
                 // connection failures surface when FindAll runs and are caught below.
-                DirectoryEntry root = new DirectoryEntry(strLDAP, strUserVal, strPasswordVal);
-                DirectorySearcher searcher = new DirectorySearcher(root);
+                using (DirectoryEntry root = new DirectoryEntry(strLDAP, strUserVal, strPasswordVal))
+                using (DirectorySearcher searcher = new DirectorySearcher(root))
+                {
                 // LDAP AND filter: an entry must be both in the Person category and of the user
                 // class.
                 searcher.Filter = "(&(objectCategory=Person)(objectClass=user))";
                 searcher.PropertiesToLoad.Add("samAccountName");
 
-                foreach (SearchResult userName in searcher.FindAll())
+                using (SearchResultCollection results = searcher.FindAll())
+                foreach (SearchResult userName in results)
                 {
                     // The attribute is read from a freshly fetched DirectoryEntry for each result;
                     // entries whose name is empty are skipped.
-                    lstrResult = userName.GetDirectoryEntry().Properties["samAccountName"].Value.ToString();
+                    using (DirectoryEntry resultEntry = userName.GetDirectoryEntry())
+                    {
+                        lstrResult = resultEntry.Properties["samAccountName"].Value.ToString();
+                    }
 
                     if (lstrResult != "")
                     {
@@ -403,6 +408,7 @@ namespace BrowseControl
                             lvwUsers.Invoke(ad, new object[] { lstrResult, 0 });
                         }
                     }
+                }
                 }
                 blnOpen = true;
             }
@@ -742,10 +748,10 @@ namespace BrowseControl
 
         private void frmDomainUsers_KeyDown(object sender, System.Windows.Forms.KeyEventArgs e)
         {
-            // Escape calls Close directly and does not go through btnCancel_Click.
+            // Escape goes through btnCancel_Click, which stops a running search and closes the form.
             if (e.KeyCode == Keys.Escape)
             {
-                this.Close();
+                btnCancel_Click(sender, e);
             }
         }
 
@@ -783,6 +789,9 @@ namespace BrowseControl
         {
             try
             {
+                if (e.KeyCode != Keys.Space)
+                    return;
+
                 if (chkSelectAll.Checked)
                 {
                     foreach (ListViewItem Item in lvwUsers.Items)
