@@ -98,7 +98,7 @@ namespace BrowseControl
                 // checked items are read.
                 if (fillThread != null)
                 {
-                    if (fillThread.ThreadState == ThreadState.Running)
+                    if (fillThread.IsAlive)
                     {
                         fillThread.Abort();
                     }
@@ -196,6 +196,8 @@ namespace BrowseControl
         }
         private static void makeInVis()
         {
+            if (comn.config.frmClients == null)
+                return;
             comn.config.frmClients.lblCancel.Visible = false;
             comn.config.frmClients.picLoading.Visible = false;
         }
@@ -256,7 +258,7 @@ namespace BrowseControl
             {
                 if (fillThread != null)
                 {
-                    if (fillThread.ThreadState == ThreadState.Running)
+                    if (fillThread.IsAlive)
                     {
                         fillThread.Abort();
                     }
@@ -278,7 +280,7 @@ namespace BrowseControl
             {
                 if (fillThread != null)
                 {
-                    if (fillThread.ThreadState == ThreadState.Running)
+                    if (fillThread.IsAlive)
                     {
                         fillThread.Abort();
                     }
@@ -526,6 +528,7 @@ namespace BrowseControl
                             {
                                 text = text.Substring(0, 19);
                             }
+                            text = text.TrimStart(' ', ',');
                             xp = text.IndexOf(" ");
                             yp = text.IndexOf(",");
                             if (xp != -1 & yp != -1)
@@ -548,8 +551,8 @@ namespace BrowseControl
                                 text = text.Substring(0, yp);
                             }
                             // Lines with an apostrophe after the first character are skipped;
-                            // lines without one go on to the duplicate check.
-                            if (text.IndexOf("\'") <= 0)
+                            // non-empty lines without one go on to the duplicate check.
+                            if (text.Length > 0 && text.IndexOf("\'") <= 0)
                             {
                                 clvi = CompListItem(text);
                                 if (clvi == null)
@@ -617,6 +620,7 @@ namespace BrowseControl
                 this.Invoke(delVis);
                 dsMain.Path = "WinNT:";
                 foreach (DirectoryEntry child in dsMain.Children)
+                using (child)
                 {
                     // Checked once per domain and once per computer, so after Cancel the loop
                     // stops at the next boundary rather than at once.
@@ -630,9 +634,11 @@ namespace BrowseControl
                     if (child.SchemaClassName == "Domain")
                     {
                         strDomain = child.Name;
-                        DirectoryEntry dsComputers = new DirectoryEntry();
+                        using (DirectoryEntry dsComputers = new DirectoryEntry())
+                        {
                         dsComputers.Path = "WinNT://" + child.Name;
                         foreach (DirectoryEntry comp in dsComputers.Children)
+                        using (comp)
                         {
                             if (!blnSearch)
                             {
@@ -659,8 +665,10 @@ namespace BrowseControl
                                 }
                             }
                         }
+                        }
                     }
                 }
+                dsMain.Dispose();
                 dsMain = null;
                 enControls delEnable = new enControls(EnableControls);
                 // EnableControls runs only when at least one row was found, so an empty result
@@ -688,9 +696,22 @@ namespace BrowseControl
                 // Resets the stop flag whether the search finished, was cancelled or failed, so
                 // the next Search click runs a full pass.
                 blnSearch = true;
-                if (((this != null)) && !blnCancel)
+                if (dsMain != null)
                 {
-                    this.Invoke(delinVis);
+                    dsMain.Dispose();
+                }
+                if (((this != null)) && !blnCancel && ReferenceEquals(comn.config.frmClients, this) && !this.IsDisposed)
+                {
+                    try
+                    {
+                        this.Invoke(delinVis);
+                    }
+                    catch (ObjectDisposedException)
+                    {
+                    }
+                    catch (InvalidOperationException)
+                    {
+                    }
                 }
             }
         }

@@ -48,6 +48,8 @@ namespace BrowseControl.Tests
             config.g_strLocalFile = null;
         }
 
+        private const System.Reflection.BindingFlags Any = System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic;
+
         private static T find<T>(Form frm, string strName) where T : Control
         {
             return (T)frm.Controls.Find(strName, true).Single();
@@ -170,6 +172,20 @@ namespace BrowseControl.Tests
                 find<RadioButton>(frm, "rbSpecific").Checked = true;
                 find<TextBox>(frm, "txtComputername").Text = "pc02";
                 find<Button>(frm, "btnAdd").PerformClick();
+                // An imported line that starts with a space gives its name, not an empty row.
+                string strList = Path.Combine(m_strDir, "pcs.txt");
+                File.WriteAllLines(strList, new[] { " pc05" });
+                var ofd = (OpenFileDialog)typeof(frmGetClients).GetField("OFD", Any).GetValue(frm);
+                var tmr = new System.Windows.Forms.Timer { Interval = 300 };
+                tmr.Tick += (s, e) =>
+                {
+                    tmr.Dispose();
+                    ((ComboBox)typeof(FileDialog).GetField("fileNameComboBox", Any).GetValue(ofd)).Text = strList;
+                    typeof(FileDialog).GetMethod("OnClickOpenSaveButton", Any).Invoke(ofd, new object[] { null, EventArgs.Empty });
+                };
+                tmr.Start();
+                Assert.Equal(new[] { "Successfully imported Computer List" }, ConsoleSession.Closing(() => typeof(frmGetClients).GetMethod("btnImport_Click", Any).Invoke(frm, new object[] { null, EventArgs.Empty })));
+                Assert.Equal(new[] { "PC02", "PC05" }, find<ListView>(frm, "lvwComputers").Items.Cast<ListViewItem>().Select(i => i.Text.ToUpper()).OrderBy(t => t));
                 Assert.Equal(new[] { "Please enter client password...!" }, ConsoleSession.Closing(find<Button>(frm, "btnOk").PerformClick));
                 find<TextBox>(frm, "txtClientPassword").Text = "Admin";
                 Assert.Empty(ConsoleSession.Closing(find<Button>(frm, "btnOk").PerformClick));
