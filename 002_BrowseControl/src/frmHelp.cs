@@ -265,7 +265,7 @@ namespace BrowseControl
                      lblHelpTitle.Text     = "Tips for Shutdown Scheduler";
                      lblHelp.Text          = "Shutdown/Boot of client computers can be scheduled."
                                                 + System.Environment.NewLine + "The specified operation will be performed at the specified time.";
-                     lblSno.Text           = "1. 2." + System.Environment.NewLine + "3.";
+                     lblSno.Text           = "1." + System.Environment.NewLine + "2.";
                  }
 			}
 			catch(Exception error)
