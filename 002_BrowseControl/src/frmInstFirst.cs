@@ -202,6 +202,7 @@ private void btnNext_Click(object sender, EventArgs e) {
 
         //add preferences
 
+        config.g_intNMin = System.Convert.ToInt32(this.nudMin.Value);
         if ((this.nudMin.Value != 0)) {
             config.g_intNMin = System.Convert.ToInt32(this.nudMin.Value);
             config.g_intRestartDelay = System.Convert.ToInt32(this.nudMin.Value * 60);
@@ -265,13 +266,13 @@ private String getMSIpath(String strAgentType) {
         objfilePath = new System.IO.FileInfo(strFilePath);
 
         if (objfilePath.Exists) {
-            System.IO.StreamReader objReader = new System.IO.StreamReader(objfilePath.Name);
+            System.IO.StreamReader objReader = new System.IO.StreamReader(objfilePath.FullName);
             while (strTempString != null) {
                 //Read a line of text
                 strTempString = objReader.ReadLine();
 
                 //We need to read only following path (we select agent type as the client install path)
-                if ((strTempString != "") && (strTempString.IndexOf("\\") != -1 && strTempString.IndexOf("=") != -1 && strTempString.IndexOf(strAgentType) != -1 && strTempString.IndexOf(".msi") != -1) && strTempString.Length >= strTempString.IndexOf("=") + 1) {
+                if ((strTempString != null && strTempString != "") && (strTempString.IndexOf("\\") != -1 && strTempString.IndexOf("=") != -1 && strTempString.IndexOf(strAgentType) != -1 && strTempString.IndexOf(".msi") != -1) && strTempString.Length >= strTempString.IndexOf("=") + 1) {
                     strPath = strTempString.Substring(strTempString.IndexOf("=") + 1);
                     break;
                 }
@@ -384,10 +385,10 @@ private void btnBrowse_Click(object sender, EventArgs e) {
     try {
         this.OFD.Filter = "Windows Installer Package(*.msi)|*.msi|All files(*.*)|*.*";
         this.OFD.Title = "Select Installation Files";
-        this.OFD.ShowDialog();
+        DialogResult objResult = this.OFD.ShowDialog();
 
 
-        if ((this.OFD.FileName != null)) {
+        if ((objResult == DialogResult.OK && this.OFD.FileName != null)) {
             this.txtPath.Text = this.OFD.FileName;
         }
 
