@@ -353,10 +353,13 @@ namespace BrowseControl
 
             try
             {
-                // Waits up to 10000 ms for msiexec to exit. When Shell returns, whether the
-                // process exited or the wait ran out, the row is marked as installed; only an
-                // exception while starting the process reaches the catch.
-                Microsoft.VisualBasic.Interaction.Shell(strPath, Microsoft.VisualBasic.AppWinStyle.MinimizedNoFocus, true, 10000);
+                // Waits up to 10000 ms for msiexec to exit. A timeout or a failing exit code is
+                // thrown and reaches the catch; exit codes 0 and 3010 mark the row as installed.
+                Process objMsi = Process.Start(new ProcessStartInfo("msiexec", strPath.Substring(8)) { WindowStyle = ProcessWindowStyle.Minimized });
+                if (!objMsi.WaitForExit(10000))
+                    throw new System.TimeoutException("Installation did not finish in time!");
+                if (objMsi.ExitCode != 0 && objMsi.ExitCode != 3010)
+                    throw new System.ComponentModel.Win32Exception(objMsi.ExitCode);
                 frmInstLast.changeError changeError = new changeError(this.chError);
                 comn.clsLogToFile.WriteFile("Installation finished successfully on " + strThisComputer + "!", comn.clsLogToFile.LOGTYPE.bcLogInfo, true);
                 frmInstLast.changeError delFileNotFnd = changeError;
@@ -411,6 +414,27 @@ namespace BrowseControl
                 litem.SubItems[1].Text = strError;
             }
 
+            catch (Exception ex)
+            {
+                comn.clsLogToFile.WriteFile(Marshal.GetHRForException(ex) + ": " + ex.Message + Environment.NewLine + ex.StackTrace, comn.clsLogToFile.LOGTYPE.bcLogError, true);
+            }
+        }
+
+        /// <summary>
+        /// Removes the temporary share and folder, with any package left in it, when Install stops
+        /// before the package was copied. Failures are only logged.
+        /// </summary>
+        private void RemoveTempFolder(string strshare, string strDir, string strFile)
+        {
+            try
+            {
+                ManagementObject share = new ManagementObject(this.scope, new ManagementPath("Win32_Share.Name='" + strshare + "'"), null);
+                share.InvokeMethod("Delete", null, null);
+                ManagementClass oClass = new ManagementClass(this.scope, new ManagementPath("Win32_Process"), null);
+                ManagementBaseObject inParams = oClass.GetMethodParameters("Create");
+                inParams["CommandLine"] = "cmd.exe /c del \"" + strDir + "\\" + strFile + "\" & rd " + strDir;
+                oClass.InvokeMethod("Create", inParams, null);
+            }
             catch (Exception ex)
             {
                 comn.clsLogToFile.WriteFile(Marshal.GetHRForException(ex) + ": " + ex.Message + Environment.NewLine + ex.StackTrace, comn.clsLogToFile.LOGTYPE.bcLogError, true);
@@ -484,20 +508,20 @@ namespace BrowseControl
             catch (System.IO.DirectoryNotFoundException dirEx)
             {
                 comn.clsLogToFile.WriteFile(Marshal.GetHRForException(dirEx) + ": " + dirEx.Message + Environment.NewLine + dirEx.StackTrace, comn.clsLogToFile.LOGTYPE.bcLogError, true);
-                lItem.SubItems[1].Text = dirEx.Message;
+                this.Invoke(this.changeDelError, lItem, dirEx.Message);
             }
 
             catch (System.IO.IOException IOEx)
             {
                 comn.clsLogToFile.WriteFile(Marshal.GetHRForException(IOEx) + ": " + IOEx.Message + Environment.NewLine + IOEx.StackTrace, comn.clsLogToFile.LOGTYPE.bcLogError, true);
-                lItem.SubItems[1].Text = IOEx.Message;
+                this.Invoke(this.changeDelError, lItem, IOEx.Message);
             }
 
             catch (System.UnauthorizedAccessException ex)
             {
                 comn.clsLogToFile.WriteFile(Marshal.GetHRForException(ex) + ": " + ex.Message + Environment.NewLine + ex.StackTrace, comn.clsLogToFile.LOGTYPE.bcLogError, true);
                 strERRMsg = "File deletion Exception caught!";
-                lItem.SubItems[1].Text = strERRMsg;
+                this.Invoke(this.changeDelError, lItem, strERRMsg);
             }
 
             catch (Exception ex)
@@ -546,6 +570,7 @@ namespace BrowseControl
             string strResult = "The selected software installed successfully.";
             bool blnFileSapce = false;
             bool blnVist = false;
+            bool blnCopied = false;
             int intErr = 0;
             ListViewItem Retlitem = null;
 
@@ -854,6 +879,8 @@ namespace BrowseControl
                 strResult = "Attempt for a network connection failed!";
                 frmInstLast.changeError delConError = this.changeDelError;
                 this.Invoke(delConError, Retlitem, strResult);
+                if (!blnVist)
+                    RemoveTempFolder(remoteTempDir, strFileDir, strLocalMSI);
 
                 return;
             }
@@ -863,11 +890,12 @@ namespace BrowseControl
                 frmInstLast.changeError delcpError = this.changeDelError;
                 this.Invoke(delcpError, Retlitem, "Copying file...");
 
-                // Overwrite is true, so a package left from an earlier run is replaced. Only the
-                // four exception types below are handled here. Any other exception, such as a
-                // plain IOException, leaves Install and reaches StartInstall's catch, which ends
+                // Overwrite is true, so a package left from an earlier run is replaced. The
+                // exception types below, including any other IOException, are handled here. Any
+                // other exception leaves Install and reaches StartInstall's catch, which ends
                 // the loop.
                 System.IO.File.Copy(comn.config.g_strLocalFile, strRemoteFile, true);
+                blnCopied = true;
             }
             catch (System.IO.DirectoryNotFoundException ex4)
             {
@@ -907,6 +935,25 @@ namespace BrowseControl
                 this.Invoke(delFnfError, Retlitem, strResult);
 
                 return;
+            }
+
+            catch (System.IO.IOException ex10)
+            {
+                comn.clsLogToFile.WriteFile(Marshal.GetHRForException(ex10) + ": " + ex10.Message + Environment.NewLine + ex10.StackTrace, comn.clsLogToFile.LOGTYPE.bcLogError, true);
+                strResult = "File copying to remote computer failed!";
+                frmInstLast.changeError delIoError = this.changeDelError;
+                this.Invoke(delIoError, Retlitem, strResult);
+
+                return;
+            }
+            finally
+            {
+                if (!blnCopied)
+                {
+                    WNetCancelConnection2(objNetResource.lpRemoteName, CONNECT_UPDATE_PROFILE, 1);
+                    if (!blnVist)
+                        RemoveTempFolder(remoteTempDir, strFileDir, strLocalMSI);
+                }
             }
 
             try
@@ -1042,8 +1089,12 @@ namespace BrowseControl
             {
                 // Runs after every outcome of the install step, including the returns in both
                 // catches, so cleanup follows every attempt to install the copied package.
-                // DeleteFile then rewrites the row's text.
+                // DeleteFile then rewrites the row's text, and a failed install has its message
+                // written back afterwards.
                 DeleteFile(remoteTempDir, strRemoteFile, strFileDir, Retlitem, blnVist);
+                WNetCancelConnection2(objNetResource.lpRemoteName, CONNECT_UPDATE_PROFILE, 1);
+                if (!blnFileSapce)
+                    this.Invoke(this.changeDelError, Retlitem, strResult);
                 
                 // Reboots only when the config asks for it and the install returned 0 or 3010.
                 if (comn.config.g_blnReboot & blnFileSapce)
@@ -1102,9 +1153,9 @@ namespace BrowseControl
             {
                 if ((MessageBox.Show("Are you sure you want to stop the installations?", comn.config.g_cSTRMSGTITLE, MessageBoxButtons.YesNo, MessageBoxIcon.Question) == System.Windows.Forms.DialogResult.Yes))
                 {
-                    // Abort is attempted only when the thread state is exactly Running; the
-                    // buttons switch to the stopped layout either way.
-                    if ((comn.config.g_installThread.ThreadState == System.Threading.ThreadState.Running))
+                    // Abort is attempted whenever the thread is still alive; the buttons switch to
+                    // the stopped layout either way.
+                    if (comn.config.g_installThread.IsAlive)
                         comn.config.g_installThread.Abort();
 
                     btnBack.Enabled = true;

@@ -12,6 +12,7 @@
  * another machine's share: it writes what was asked to remote-pc.log beside this library and
  * makes \\NAME lead to net/NAME beside it, where the System.Management stand-in keeps NAME's
  * shares as links to NAME's folder; a share that is not there fails with ERROR_BAD_NET_NAME.
+ * WNetCancelConnection2A writes the call to the same log and removes the \\NAME link.
  */
 #define _GNU_SOURCE
 #include <dirent.h>
@@ -204,4 +205,28 @@ int WNetAddConnection2A(NETRESOURCEA *lpNetResource, const char *lpPassword, con
     if ((ret = connect_share(dir, lpNetResource->lpRemoteName)) != 0)
         errno = ret;
     return ret;
+}
+
+int WNetCancelConnection2A(const char *lpName, int dwFlags, int fForce)
+{
+    Dl_info info;
+    char path[4096] = "remote-pc.log";
+    char name[256], root[300];
+    char *slash;
+    time_t now = time(NULL);
+    char stamp[32];
+    FILE *log;
+    if (dladdr((void *)WNetCancelConnection2A, &info) && info.dli_fname && (slash = strrchr(info.dli_fname, '/')))
+        snprintf(path, sizeof path, "%.*s/remote-pc.log", (int)(slash - info.dli_fname), info.dli_fname);
+    strftime(stamp, sizeof stamp, "%Y-%m-%d %H:%M:%S", localtime(&now));
+    if ((log = fopen(path, "a")))
+    {
+        fprintf(log, "%s WNetCancelConnection2 name=%s flags=%d force=%d\n", stamp, lpName ? lpName : "", dwFlags, fForce);
+        fclose(log);
+    }
+    if (!lpName || sscanf(lpName, "\\\\%255[^\\]", name) != 1)
+        return ERROR_BAD_NET_NAME;
+    snprintf(root, sizeof root, "/%s", name);
+    unlink(root);
+    return 0;
 }
