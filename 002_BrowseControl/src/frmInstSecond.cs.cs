@@ -435,7 +435,7 @@ namespace BrowseControl
                     objEntry = objEntry_loopVariable;
                     // Checked before each domain and before each computer, so a cancel takes
                     // effect at the next directory entry rather than at once.
-                    if (!blnSearch) break;
+                    if (!blnSearch) { objEntry.Dispose(); break; }
 					strDomain = objEntry.Name;
 					switch (objEntry.SchemaClassName)
 					{
@@ -445,7 +445,7 @@ namespace BrowseControl
 							objDom.Path = "WinNT://" + objEntry.Name;
 							foreach (DirectoryEntry objComp in objDom.Children)
 							{
-								if (!blnSearch) break;
+								if (!blnSearch) { objComp.Dispose(); break; }
 								switch (objComp.SchemaClassName)
 								{
 									case "Computer":
@@ -468,12 +468,16 @@ namespace BrowseControl
 									default:
 										break;
 								}
+								objComp.Dispose();
 							}
+							objDom.Dispose();
 							break;
 						default:
 							break;
 					}
+					objEntry.Dispose();
 				}
+				objRoot.Dispose();
 				objRoot = null;
 				enControls EnCont = new enControls(EnableControls);
 				// Next and select-all are enabled only when the search found at least one
@@ -498,6 +502,7 @@ namespace BrowseControl
 			finally
 			{
 				blnSearch = true;
+				if (objRoot != null) objRoot.Dispose();
 				// After Cancel was clicked the indicator is left as it is, because the form is
 				// being closed.
 				if (!(this == null) && !blnCancel)
@@ -772,6 +777,7 @@ namespace BrowseControl
 						{
 							// Lines longer than 20 characters are cut to their first 19 characters
 							// before the separator is looked for.
+							strReadLine = strReadLine.TrimStart();
 							if (strReadLine.Length > 20)
 							{
 								strReadLine = strReadLine.Substring(0, 19);
@@ -801,9 +807,9 @@ namespace BrowseControl
 								strReadLine = strReadLine.Substring(0, intSpretor2);
 							}
 							// A name with an apostrophe after its first character is skipped; a
-							// name without one is added unless CompListItem finds it already in
-							// the list.
-							if (strReadLine.IndexOf("'") <= 0)
+							// non-empty name without one is added unless CompListItem finds it
+							// already in the list.
+							if (strReadLine.Length > 0 && strReadLine.IndexOf("'") <= 0)
 							{
 								objExists = CompListItem(strReadLine);
 								if (objExists == null)
@@ -968,9 +974,9 @@ namespace BrowseControl
 		{
 			try
 			{
-				// Only a search in the Running state is aborted; in either case the finally block
+				// A search that is still alive is aborted; in either case the finally block
 				// returns Retry to the caller.
-				if (fillThread != null && fillThread.ThreadState == ThreadState.Running)
+				if (fillThread != null && fillThread.IsAlive)
 				{
 					fillThread.Abort();
 				}
@@ -1015,11 +1021,12 @@ namespace BrowseControl
 			blnCancel = true;
 			if (MessageBox.Show("Are you sure you want to cancel the installation?", comn.config.g_cSTRMSGTITLE, MessageBoxButtons.YesNo, MessageBoxIcon.Question) == System.Windows.Forms.DialogResult.No)
 			{
+				blnCancel = false;
 				return;
 			}
 			try
 			{
-				if (this.fillThread != null && this.fillThread.ThreadState == ThreadState.Running)
+				if (this.fillThread != null && this.fillThread.IsAlive)
 				{
 					fillThread.Abort();
 				}
