@@ -133,12 +133,17 @@ namespace BrowseControl
             try
             {
                 config.g_blndisConnect = true;
-                if (config.g_sktConsole != null && config.g_sktConsole.Connected)
+                try
                 {
-                    config.g_sktConsole.Shutdown(System.Net.Sockets.SocketShutdown.Both);
-                    config.g_sktConsole.Close();
+                    if (config.g_sktConsole != null && config.g_sktConsole.Connected)
+                        config.g_sktConsole.Shutdown(System.Net.Sockets.SocketShutdown.Both);
                 }
-                func.closeDB();
+                finally
+                {
+                    if (config.g_sktConsole != null)
+                        config.g_sktConsole.Close();
+                    func.closeDB();
+                }
             }
             catch (Exception ex)
             {

@@ -248,12 +248,25 @@ namespace BrowseControl
             try
             {
                 config.g_blndisConnect = true;
-                if (config.g_sktConsole != null && config.g_sktConsole.Connected)
+                try
                 {
-                    config.g_sktConsole.Shutdown(SocketShutdown.Both);
-                    config.g_sktConsole.Close();
+                    if (config.g_sktConsole != null)
+                    {
+                        try
+                        {
+                            if (config.g_sktConsole.Connected)
+                                config.g_sktConsole.Shutdown(SocketShutdown.Both);
+                        }
+                        finally
+                        {
+                            config.g_sktConsole.Close();
+                        }
+                    }
                 }
-                func.closeDB();
+                finally
+                {
+                    func.closeDB();
+                }
             }
             catch (Exception ex)
             {
