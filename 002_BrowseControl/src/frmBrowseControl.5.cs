@@ -251,8 +251,8 @@ namespace BrowseControl
 				if(comn.config.g_INTUSERROLE != (int)cls.operations.USERROLE.ADMINISTRAOR && comn.config.g_INTUSERROLE!=-1)
 				{
 					// Roles other than administrator and -1 need the modify permission for their
-					// operator, and also the all-operations permission when editing the top
-					// visible node.
+					// operator, and also the all-operations permission when editing the first
+					// root.
 					cls.operations objOP = new cls.operations();
 					
 					if(!objOP.allowOperation(comn.config.g_INTOPERATOR,(int)cls.operations.OPERATIONS.OP_MODIFY))
@@ -261,7 +261,7 @@ namespace BrowseControl
 					}
 
 					// dont allow supervisors to edit 'Tree'(coz, 'Tree' is readonly for group/comp rights)
-					if(e.Node == tvwBC.TopNode && !objOP.allowOperation(comn.config.g_INTOPERATOR,(int)cls.operations.OPERATIONS.OP_ALL))
+					if(e.Node == tvwBC.Nodes[0] && !objOP.allowOperation(comn.config.g_INTOPERATOR,(int)cls.operations.OPERATIONS.OP_ALL))
 					{
 						e.CancelEdit=true;
 					}
@@ -773,10 +773,10 @@ namespace BrowseControl
 							}
 
 							//for supervisors, dont allow any operation for the rootnode in the treeview
-							if(tNode==tvwBC.TopNode && comn.config.g_INTUSERROLE==(int)cls.operations.USERROLE.SUPERVISOR)
+							if(tNode==tvwBC.Nodes[0] && comn.config.g_INTUSERROLE==(int)cls.operations.USERROLE.SUPERVISOR)
 							{
 								// A supervisor without the all-operations permission gets no
-								// context menu and a disabled toolbar on the top visible node.
+								// context menu and a disabled toolbar on the first root.
 								cls.operations objOP = new cls.operations();
 					
 								if(!objOP.allowOperation(comn.config.g_INTOPERATOR,(int)cls.operations.OPERATIONS.OP_ALL))
@@ -811,7 +811,7 @@ namespace BrowseControl
 						
 
 						//for supervisors, dont allow any operation for the rootnode in the treeview
-						if(tNode==tvwBC.TopNode)
+						if(tNode==tvwBC.Nodes[0])
 						{
 							if(comn.config.g_INTUSERROLE==(int)cls.operations.USERROLE.SUPERVISOR)
 							{

@@ -436,16 +436,16 @@ namespace BrowseControl
 
         private void tvwGroups_AfterCheck(object sender, TreeViewEventArgs e)
         {
-            // Every check change in the groups tree counts as unsaved, because only TopNode
+            // Every check change in the groups tree counts as unsaved, because only first root
             // changes are cancelled below.
             btnApply.Enabled = true;
         }
 
         private void tvwGroups_BeforeCheck(object sender, TreeViewCancelEventArgs e)
         {
-            // TopNode is whichever node is scrolled to the top of the view, which is the first
-            // root when the tree is not scrolled. Checking or unchecking that node is cancelled.
-            if ((e.Node == tvwGroups.TopNode))
+            // Nodes[0] is the first root, whatever the scroll position. Checking or unchecking
+            // that node is cancelled.
+            if ((e.Node == tvwGroups.Nodes[0]))
             {
                 e.Cancel = true;
             }
