@@ -1425,9 +1425,10 @@ namespace BrowseControl
                 var objListItem = objListView.GetItemAt(ItemPosition.X, ItemPosition.Y);
                 if (objListItem == null)
                 {
-                    // A click on empty space clears ContextMenu and takes the focus mark off the
-                    // previously focused row.
+                    // A click on empty space clears ContextMenu and ContextMenuStrip and takes the
+                    // focus mark off the previously focused row.
                     objListView.ContextMenu = null;
+                    objListView.ContextMenuStrip = null;
 
                     if (objListView.FocusedItem != null)
                     {
@@ -1566,11 +1567,12 @@ namespace BrowseControl
         {
             try
             {
-                // A listed daily row runs every day, so it always conflicts and returns false. A
-                // listed weekly or monthly row conflicts only when the masks share a bit: new
+                // A listed daily row runs every day, so it always conflicts and returns false; so
+                // does a new daily row, or a weekly row against a monthly one. A listed weekly or
+                // monthly row of the same type conflicts only when the masks share a bit: new
                 // Mon+Wed = 2|8 = 10 against listed Tue 4 gives 0 and true, and against listed Wed
                 // 8 gives 8 and false.
-                if ((sListScheduleType == "Weekly" || sListScheduleType == "Monthly"))
+                if ((sListScheduleType == "Weekly" || sListScheduleType == "Monthly") && sScheduleType == sListScheduleType)
                 {
                     if ((nMonthDayWeek & nListMonthDayWeek) == 0)
                     {
@@ -1615,9 +1617,9 @@ namespace BrowseControl
             ListViewItem lvItem = null;
             try
             {
-                // The cap of 20 counts list rows and is checked before the add/update split, so it
-                // applies to updates as well.
-                if (lvwSchedule.Items.Count >= 20)
+                // The cap of 20 counts list rows and applies only when adding, since an update
+                // adds no row.
+                if (lvwSchedule.Items.Count >= 20 && btnAddSchedule.Text == "Add &Schedule")
                 {
                     MessageBox.Show("Maximum no. of schedules allowed is 20...!", config.g_cSTRMSGTITLE, MessageBoxButtons.OK, MessageBoxIcon.Warning);
                     return;
@@ -1689,9 +1691,9 @@ namespace BrowseControl
 
                     if (btnAddSchedule.Text != "Add &Schedule")
                     {
-                        // In update mode the selected rows, which include the one being edited,
-                        // are skipped so a row can't conflict with its own old values.
-                        if (!(objListView.Selected))
+                        // In update mode the focused row, the one being edited, is skipped so a
+                        // row can't conflict with its own old values.
+                        if (objListView != lvwSchedule.FocusedItem)
                         {
                             if (!IsTimeValid(strStartTime, strStopTime, objListView.SubItems[1].Text, objListView.SubItems[2].Text) && !IsDayWeekMonthValid(strScheduleType, Convert.ToString(objListView.SubItems[0].Text), shrDayMonth, Convert.ToInt16(objListView.SubItems[3].Tag)))
                             {
@@ -1946,7 +1948,7 @@ namespace BrowseControl
                     }
 
                     // Loads the focused row; with several rows selected, the focused one is
-                    // edited, while every selected row is skipped in the overlap check.
+                    // edited, and only it is skipped in the overlap check.
                     lvwSchedule_Click(sender, e);
                     btnAddSchedule.Text = "Update &Schedule";
                     btnEdit.Text = "Cancel &Edit";
