@@ -88,8 +88,8 @@ namespace BrowseControl
         /// </summary>
         public int m_intGroupID = 0;
         /// <summary>
-        /// Column sorter created in Load and attached to the Ports list. Both column-click handlers
-        /// change its SortColumn and Order, so the two lists share this one sort state.
+        /// Column sorter created in Load and attached to the Ports list. The Ports column-click
+        /// handler changes its SortColumn and Order; the Bypass list uses its own sorter.
         /// </summary>
         private BrowseControl.cls.ListViewColumnSorter m_lvwColumnSorter;
         private System.Windows.Forms.GroupBox GBAppBlocker;
@@ -1046,6 +1046,8 @@ namespace BrowseControl
             }
             finally
             {
+                if (rstFilter != null && !rstFilter.IsClosed)
+                    rstFilter.Close();
                 rstFilter = null;
             }    
         }
@@ -1124,6 +1126,8 @@ namespace BrowseControl
             }
             finally
             {
+                if (rstShutdown != null && !rstShutdown.IsClosed)
+                    rstShutdown.Close();
                 rstShutdown = null;
             }            
         }
@@ -1184,6 +1188,8 @@ namespace BrowseControl
             }
             finally
             {
+                if (rstMessages != null && !rstMessages.IsClosed)
+                    rstMessages.Close();
                 rstMessages = null;
             }               
         }
@@ -1358,8 +1364,8 @@ namespace BrowseControl
             short intBlockedURLMsg = (short)comn.config.MESSAGES.Message_WebPopup;
             try
             {
-                // Switched off before any saving, so OK and FormClosing see no pending changes
-                // after this call, even when a later step throws.
+                // Switched off before any saving; an ordinary failure switches it on again in the
+                // catch below, so OK and FormClosing still see the pending changes.
                 btnApply.Enabled = false;
 
                 // The node Tag set by formTreeNode decides which flag a node feeds, so the order
@@ -1425,7 +1431,7 @@ namespace BrowseControl
                 BrowseControl.comn.clsLogToFile.WriteFile(Marshal.GetHRForException(ex) + ": " + ex.Message + Environment.NewLine + ex.StackTrace, BrowseControl.comn.clsLogToFile.LOGTYPE.bcLogError, true);
                 // Either of these two HRESULT values is handled as the group having been removed:
                 // the user is told and the form closes. Other errors show the code and message,
-                // and Apply stays disabled because it was switched off at the start.
+                // and Apply is enabled again.
                 if (Marshal.GetHRForException(ex) == -2147467262 || Marshal.GetHRForException(ex) == -2147024809)
                 {
                     System.Windows.Forms.MessageBox.Show("The group/computer you are trying to access is removed...! Please refresh the console.", BrowseControl.comn.config.g_cSTRMSGTITLE, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Information);
@@ -1434,6 +1440,7 @@ namespace BrowseControl
                 else
                 {
                     System.Windows.Forms.MessageBox.Show(Marshal.GetHRForException(ex) + ": " + ex.Message, BrowseControl.comn.config.g_cSTRMSGTITLE, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error);                
+                    btnApply.Enabled = true;
                 }
             }
             finally
@@ -1665,8 +1672,8 @@ namespace BrowseControl
                         this.setListWidthBypass();
                         this.txtApp.Text = "";
                         this.txtDesc.Text = "";
+                        btnApply.Enabled = true;
                     }
-                    btnApply.Enabled = true;
                 }
                 else if (TabSettings.SelectedTab == tabPort)
                 {
@@ -1688,8 +1695,8 @@ namespace BrowseControl
                         this.txtPortNo.Text = "";
                         this.cmbPortType.Text = "";
                         this.CmbFilterType.Text = "";
+                        btnApply.Enabled = true;
                     }
-                    btnApply.Enabled = true;
                 }
             }
             catch (Exception oException)
@@ -1749,7 +1756,7 @@ namespace BrowseControl
         /// <summary>
         /// Runs for every close path: OK, Cancel, Escape, the title bar, and Close calls from the
         /// error handlers. With Apply enabled there are unsaved changes, so the user may cancel the
-        /// close. The shared g_frmSett field is then cleared.
+        /// close. If the close goes ahead, the shared g_frmSett field is then cleared.
         /// </summary>
         private void frmSettings_FormClosing(object sender, System.Windows.Forms.FormClosingEventArgs e)
         {
@@ -1761,7 +1768,8 @@ namespace BrowseControl
                     if (ans == System.Windows.Forms.DialogResult.No)
                         e.Cancel = true;
                 }
-                comn.config.g_frmSett = null;
+                if (!e.Cancel)
+                    comn.config.g_frmSett = null;
             }
             catch (Exception oException)
             {
@@ -1871,9 +1879,9 @@ namespace BrowseControl
                 dragToItem = sndrLview.GetItemAt(cp.X, cp.Y);
                 if (dragToItem != null)
                 {
-                    this.txtPortNo.Text = dragToItem.Text;
                     this.cmbPortType.Text = dragToItem.SubItems[1].Text;
                     this.CmbFilterType.Text = dragToItem.SubItems[2].Text;
+                    this.txtPortNo.Text = dragToItem.Text;
                 }
             }
             catch (Exception oException)
@@ -2120,33 +2128,39 @@ namespace BrowseControl
         }
 
         /// <summary>
-        /// Same toggle logic as the Ports header click. It uses the same sorter object, so the sort
-        /// column and direction are shared between the two lists.
+        /// Same toggle logic as the Ports header click. It uses its own sorter object, attached to
+        /// the Bypass list on the first header click, so the two lists keep separate sort state.
         /// </summary>
         private void lvwApplication_ColumnClick(object sender, System.Windows.Forms.ColumnClickEventArgs e)
         {
             System.Windows.Forms.ListView sndrLview = (System.Windows.Forms.ListView)sender;
             try
             {
+                BrowseControl.cls.ListViewColumnSorter objSorter = sndrLview.ListViewItemSorter as BrowseControl.cls.ListViewColumnSorter;
+                if (objSorter == null)
+                {
+                    objSorter = new BrowseControl.cls.ListViewColumnSorter();
+                    sndrLview.ListViewItemSorter = objSorter;
+                }
 
                 // Determine if clicked column is already the column that is being sorted.
-                if (e.Column == m_lvwColumnSorter.SortColumn)
+                if (e.Column == objSorter.SortColumn)
                 {
                     // Reverse the current sort direction for this column.
-                    if (m_lvwColumnSorter.Order == System.Windows.Forms.SortOrder.Ascending)
+                    if (objSorter.Order == System.Windows.Forms.SortOrder.Ascending)
                     {
-                        m_lvwColumnSorter.Order = System.Windows.Forms.SortOrder.Descending;
+                        objSorter.Order = System.Windows.Forms.SortOrder.Descending;
                     }
                     else
                     {
-                        m_lvwColumnSorter.Order = System.Windows.Forms.SortOrder.Ascending;
+                        objSorter.Order = System.Windows.Forms.SortOrder.Ascending;
                     }
                 }
                 else
                 {
                     // Set the column number that is to be sorted; default to ascending.
-                    m_lvwColumnSorter.SortColumn = e.Column;
-                    m_lvwColumnSorter.Order = System.Windows.Forms.SortOrder.Ascending;
+                    objSorter.SortColumn = e.Column;
+                    objSorter.Order = System.Windows.Forms.SortOrder.Ascending;
                 }
 
                 // Perform the sort with these new sort options.
@@ -2321,7 +2335,8 @@ namespace BrowseControl
                 this.OFD.Filter = "Executables|*.exe;*.scr;*.com|All files|*.*";
                 this.OFD.Title = "Select Executable Files";
                 this.OFD.Multiselect = true;
-                this.OFD.ShowDialog();
+                if (this.OFD.ShowDialog() != System.Windows.Forms.DialogResult.OK)
+                    return;
 
                 System.Diagnostics.FileVersionInfo objExeInfo = null;
                 string strProductTitle = null;
