@@ -194,8 +194,8 @@ namespace BrowseControl
 
         }
         /// <summary>
-        /// Runs Apply first if there are changes. Apply returns still enabled only when it refuses
-        /// a 00:00 period, and in that case the form stays open. Otherwise the form closes.
+        /// Runs Apply first if there are changes. Apply returns still enabled when it refuses a
+        /// 00:00 period or a write fails, and in that case the form stays open. Otherwise it closes.
         /// </summary>
         private void btnOK_Click(object sender, EventArgs e)
         {
@@ -246,8 +246,8 @@ namespace BrowseControl
                     return;
                 }
 
-                // Cleared before any write starts, so from here on OK and FormClosing see nothing
-                // pending, even if a write below throws.
+                // Cleared before any write starts. An ordinary write error below marks the
+                // changes as pending again.
                 this.btnApply.Enabled = false;
 
                 int intTimerOnOff = 0;
@@ -296,6 +296,7 @@ namespace BrowseControl
                 }
                 else
                 {
+                    this.btnApply.Enabled = true;
                     MessageBox.Show(System.Runtime.InteropServices.Marshal.GetHRForException(ex) + ": " + ex.Message, comn.config.g_cSTRMSGTITLE, MessageBoxButtons.OK, MessageBoxIcon.Error);
                 }
             }
