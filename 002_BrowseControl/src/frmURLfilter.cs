@@ -1024,6 +1024,9 @@ namespace BrowseControl
 				objCategory.Close();
 				objCategory = null;
 			} catch (Exception ex) {
+				if (objCategory != null) {
+					objCategory.Close();
+				}
 				comn.clsLogToFile.WriteFile(Marshal.GetHRForException(ex) + ": " + ex.Message + Environment.NewLine + ex.StackTrace, comn.clsLogToFile.LOGTYPE.bcLogError, true);
 				throw ex;
 			}
@@ -1205,6 +1208,9 @@ namespace BrowseControl
 				m_blnURLload = true;
 				txtURL.Focus();
 			} catch (Exception ex) {
+				PnlLoading.Visible = false;
+				pnlURL.Enabled = true;
+				m_blnURLload = true;
 				comn.clsLogToFile.WriteFile(Marshal.GetHRForException(ex) + ": " + ex.Message + Environment.NewLine + ex.StackTrace, comn.clsLogToFile.LOGTYPE.bcLogError, true);
 				MessageBox.Show(ex.Message, comn.config.g_cSTRMSGTITLE, MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
 			}
@@ -1583,9 +1589,11 @@ namespace BrowseControl
 							}
 						}
 
-						// Set for every item the loop reaches, whether or not its insert
-						// succeeded, so Apply becomes enabled once any item is processed.
-						m_blnRemove = true;
+						// Set only for items whose insert succeeded, so Apply becomes enabled
+						// once any item is moved.
+						if (blnUpdated) {
+							m_blnRemove = true;
+						}
 						if ((m_objURL.checkInput() == true && m_blnURLload == false)) {
 							break;
 						}
@@ -1640,6 +1648,7 @@ namespace BrowseControl
 			bool blnServicenotify = false;
 			bool blnUpdated = false;
 			bool limitReached = false;
+			System.IO.StreamReader objReader = null;
 			try {
 				OFD.Filter = "Text Files|*.txt";
 				OFD.Title = "Select a Text File";
@@ -1655,7 +1664,7 @@ namespace BrowseControl
 					btnCancel.Update();
 					string strLine = null;
 					bool blnInvalid = false;
-					System.IO.StreamReader objReader = new System.IO.StreamReader(OFD.FileName);
+					objReader = new System.IO.StreamReader(OFD.FileName);
 					ListViewItem lvw = null;
 					ListViewItem itmURL = null;
 					do {
@@ -1764,6 +1773,9 @@ namespace BrowseControl
 					}
 				}
 			} catch (Exception ex) {
+				if (objReader != null) {
+					objReader.Close();
+				}
 				comn.clsLogToFile.WriteFile(Marshal.GetHRForException(ex) + ": " + ex.Message + Environment.NewLine + ex.StackTrace, comn.clsLogToFile.LOGTYPE.bcLogError, true);
 				if (PnlLoading.Visible) {
 					PnlLoading.Hide();
@@ -1788,11 +1800,12 @@ namespace BrowseControl
 				SFD.Filter = "Text Files|*.txt";
 				SFD.Title = "Save as a Text File";
 				if (SFD.ShowDialog() == DialogResult.OK && SFD.FileName != "") {
-					System.IO.StreamWriter objWriter = new System.IO.StreamWriter(SFD.FileName);
-					foreach (ListViewItem itmWhite in lvwWhite.Items) {
-						objWriter.WriteLine(itmWhite.Text);
+					using (System.IO.StreamWriter objWriter = new System.IO.StreamWriter(SFD.FileName)) {
+						foreach (ListViewItem itmWhite in lvwWhite.Items) {
+							objWriter.WriteLine(itmWhite.Text);
+						}
+						objWriter.Close();
 					}
-					objWriter.Close();
 				}
 			} catch (Exception ex) {
 				comn.clsLogToFile.WriteFile(Marshal.GetHRForException(ex) + ": " + ex.Message + Environment.NewLine + ex.StackTrace, comn.clsLogToFile.LOGTYPE.bcLogError, true);
@@ -1806,6 +1819,7 @@ namespace BrowseControl
 		private void btnImpBlack_Click(System.Object sender, System.EventArgs e)
 		{
 			bool blnServicenotify = false;
+			System.IO.StreamReader objReader = null;
 			bool blnUpdated = false;
 			try {
 				OFD.Filter = "Text Files|*.txt";
@@ -1822,7 +1836,7 @@ namespace BrowseControl
 					btnCancel.Update();
 					string strLine = null;
 					bool blnInvalid = false;
-					System.IO.StreamReader objReader = new System.IO.StreamReader(OFD.FileName);
+					objReader = new System.IO.StreamReader(OFD.FileName);
 					ListViewItem lvw = null;
 					ListViewItem itmURL = null;
 					do {
@@ -1897,6 +1911,9 @@ namespace BrowseControl
 					}
 				}
 			} catch (Exception ex) {
+				if (objReader != null) {
+					objReader.Close();
+				}
 				comn.clsLogToFile.WriteFile(Marshal.GetHRForException(ex) + ": " + ex.Message + Environment.NewLine + ex.StackTrace, comn.clsLogToFile.LOGTYPE.bcLogError, true);
 				if (PnlLoading.Visible) {
 					PnlLoading.Hide();
@@ -1921,11 +1938,12 @@ namespace BrowseControl
 				SFD.Filter = "Text Files|*.txt";
 				SFD.Title = "Save as a Text File";
 				if (SFD.ShowDialog() == DialogResult.OK && SFD.FileName != "") {
-					System.IO.StreamWriter objWriter = new System.IO.StreamWriter(SFD.FileName);
-					foreach (ListViewItem itmblack in lvwBlack.Items) {
-						objWriter.WriteLine(itmblack.Text);
+					using (System.IO.StreamWriter objWriter = new System.IO.StreamWriter(SFD.FileName)) {
+						foreach (ListViewItem itmblack in lvwBlack.Items) {
+							objWriter.WriteLine(itmblack.Text);
+						}
+						objWriter.Close();
 					}
-					objWriter.Close();
 				}
 			} catch (Exception ex) {
 				comn.clsLogToFile.WriteFile(Marshal.GetHRForException(ex) + ": " + ex.Message + Environment.NewLine + ex.StackTrace, comn.clsLogToFile.LOGTYPE.bcLogError, true);
@@ -2219,7 +2237,7 @@ namespace BrowseControl
 				ListViewItem item = lvwSender.GetItemAt(point.X, point.Y);
 
 				if (item == null) {
-					lvwURL.ContextMenu = null;
+					lvwURL.ContextMenuStrip = null;
 					if (lvwSender.FocusedItem != null) {
 						lvwSender.FocusedItem.Focused = false;
 					}
