@@ -205,8 +205,8 @@ namespace BrowseControl
                     this.txtRepassword.Focus();
                     return;
                 }
-                // Both sides are trimmed, so "abc" and "abc " count as a match, but addUser
-                // receives the untrimmed confirm value.
+                // Both sides are trimmed, so "abc" and "abc " count as a match, and addUser
+                // receives the validated password, trimmed.
                 if (!(txtPassword.Tag.ToString().Trim() == txtRepassword.Tag.ToString().Trim()))
                 {
                     MessageBox.Show("Password mismatch...!", config.g_cSTRMSGTITLE, MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
@@ -227,7 +227,7 @@ namespace BrowseControl
                     intImage = 0;
                 }
                 // A false return is reported to the user as a duplicate operator name.
-                if (!(m_objUser.addUser(this.txtUsername.Text.Trim(), txtRepassword.Tag.ToString(), intRole, txtDesc.Text.Trim())))
+                if (!(m_objUser.addUser(this.txtUsername.Text.Trim(), txtPassword.Tag.ToString().Trim(), intRole, txtDesc.Text.Trim())))
                 {
 
                     MessageBox.Show("Operator Name already exists...!", config.g_cSTRMSGTITLE, MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
@@ -625,7 +625,7 @@ namespace BrowseControl
                 ListViewItem Item = theList.GetItemAt(MouseDownLocation.X, MouseDownLocation.Y);
                 if (Item == null)
                 {
-                    lvwUsers.ContextMenu = null;
+                    lvwUsers.ContextMenuStrip = null;
                     if (theList.FocusedItem != null)
                     {
                         theList.FocusedItem.Focused = false;
@@ -638,6 +638,10 @@ namespace BrowseControl
                     if (btnRemove.Enabled == true)
                     {
                         lvwUsers.ContextMenuStrip = cMnuList;
+                    }
+                    else
+                    {
+                        lvwUsers.ContextMenuStrip = null;
                     }
                 }
 
@@ -894,14 +898,14 @@ namespace BrowseControl
                             config.g_frmBC.Text = "BrowseControl - " + this.txtUsername.Text;
                         }
                     }
-                    // txtDesc.Tag holds the row index that ListSelect stored, so the existing row
+                    // txtDesc.Tag holds the row that ListSelect stored, so the existing row
                     // is updated in place instead of reloading the list.
-                    lvwUsers.Items[Convert.ToInt32(this.txtDesc.Tag)].Text = this.txtUsername.Text;
-                    lvwUsers.Items[Convert.ToInt32(this.txtDesc.Tag)].SubItems[1].Text = this.txtDesc.Text;
+                    ((ListViewItem)this.txtDesc.Tag).Text = this.txtUsername.Text;
+                    ((ListViewItem)this.txtDesc.Tag).SubItems[1].Text = this.txtDesc.Text;
                     // Role changes are refused below, so intImage here always equals the row's
                     // existing role.
-                    lvwUsers.Items[Convert.ToInt32(this.txtDesc.Tag)].ImageIndex = intImage;
-                    lvwUsers.Items[Convert.ToInt32(this.txtDesc.Tag)].Selected = true;
+                    ((ListViewItem)this.txtDesc.Tag).ImageIndex = intImage;
+                    ((ListViewItem)this.txtDesc.Tag).Selected = true;
 
                     ResetButtons();
                     MessageBox.Show("Operator details updated.", config.g_cSTRMSGTITLE, MessageBoxButtons.OK, MessageBoxIcon.Information);
@@ -979,9 +983,9 @@ namespace BrowseControl
                     txtDesc.Text = lvwUsers.SelectedItems[0].SubItems[1].Text.ToString();
                     // This id is what lets btnUpdate_Click tell an edit apart from a new entry.
                     txtUsername.Tag = lvwUsers.SelectedItems[0].Tag;
-                    // The row index is stored for btnUpdate_Click, which uses it to find the row
+                    // The row itself is stored for btnUpdate_Click, which uses it as the row
                     // to patch.
-                    txtDesc.Tag = lvwUsers.SelectedItems[0].Index;
+                    txtDesc.Tag = lvwUsers.SelectedItems[0];
 
                     // The Text assignments above enabled btnUpdate through the TextChanged
                     // handlers, so it is disabled again until the user really edits something.
@@ -990,6 +994,14 @@ namespace BrowseControl
             }
             catch (Exception err)
             {
+                if (objReader != null)
+                {
+                    if (!objReader.IsClosed)
+                    {
+                        objReader.Close();
+                    }
+                    objReader = null;
+                }
                 clsLogToFile.WriteFile(Marshal.GetHRForException(err) + ": " + err.Message + Environment.NewLine + err.StackTrace, clsLogToFile.LOGTYPE.bcLogError, true);
                 throw err;
             }

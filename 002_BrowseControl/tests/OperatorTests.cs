@@ -74,6 +74,7 @@ namespace BrowseControl.Tests
                     Assert.Equal("Password mismatch...!", clickAdd(frm, "optest", "pw1", "pw2").Single());
                     Assert.Empty(clickAdd(frm, "optest", "pw1", "pw1"));
                     Assert.Equal("Operator Name already exists...!", clickAdd(frm, "optest", "pw1", "pw1").Single());
+                    Assert.Empty(clickAdd(frm, "optest0", "pw0", "pw0"));
 
                     ListViewItem itmNew = find<ListView>(frm, "lvwUsers").Items.Cast<ListViewItem>().Single(i => i.Text == "optest");
                     int intId = config.g_objUser.getUserId("optest");
@@ -85,6 +86,11 @@ namespace BrowseControl.Tests
                     // Select it, rename it; a change of role is refused.
                     select(frm, "optest");
                     Assert.Equal("optest", find<TextBox>(frm, "txtUsername").Text);
+                    // A sort after the selection moves the row; Update still changes that row.
+                    int intIndex = itmNew.Index;
+                    for (int i = 0; i < 2 && itmNew.Index == intIndex; i++)
+                        typeof(frmUsers).GetMethod("lvwUsers_ColumnClick", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).Invoke(frm, new object[] { find<ListView>(frm, "lvwUsers"), new ColumnClickEventArgs(0) });
+                    Assert.NotEqual(intIndex, itmNew.Index);
                     find<RadioButton>(frm, "rbAdmin").Checked = true;
                     find<TextBox>(frm, "txtDesc").Text = "first operator";
                     Assert.Equal("Operator role can't be edited...!", ConsoleSession.Closing(find<Button>(frm, "btnUpdate").PerformClick).Single());
@@ -103,7 +109,7 @@ namespace BrowseControl.Tests
                 finally
                 {
                     frm.Close();
-                    dropOperators("optest", "optest2", "op@test");
+                    dropOperators("optest", "optest2", "op@test", "optest0");
                 }
             }
         }
