@@ -126,7 +126,7 @@ namespace BrowseControl
                     // and command are released on both paths before the method exits.
                     objConn.Close();
                     objConn.Dispose();
-                    objCommand.Dispose();
+                    if (objCommand != null) objCommand.Dispose();
                     parm = null;
                     objCommand = null;
                 }
@@ -159,7 +159,7 @@ namespace BrowseControl
                 {
                     objConn.Close();
                     objConn.Dispose();
-                    objCommand.Dispose();
+                    if (objCommand != null) objCommand.Dispose();
                     objConn = null;
                     parm = null;
                     parm1 = null;
@@ -267,7 +267,7 @@ namespace BrowseControl
                     }
                     objConn.Close();
                     objConn.Dispose();
-                    objCommand.Dispose();
+                    if (objCommand != null) objCommand.Dispose();
                     parm = null;
                     objCommand = null;
                     objConn = null;
@@ -342,7 +342,7 @@ namespace BrowseControl
                     }
                     objconn.Close();
                     objconn.Dispose();
-                    objcommand.Dispose();
+                    if (objcommand != null) objcommand.Dispose();
                     parm = null;
                     objcommand = null;
                     objconn = null;
@@ -419,7 +419,7 @@ namespace BrowseControl
                     }
                     objConn.Close();
                     objConn.Dispose();
-                    objCommand.Dispose();
+                    if (objCommand != null) objCommand.Dispose();
                     parmGID = null;
                     parmCATID = null;
                     objCommand = null;
@@ -495,7 +495,7 @@ namespace BrowseControl
                     }
                     objconn.Close();
                     objconn.Dispose();
-                    objcommand.Dispose();
+                    if (objcommand != null) objcommand.Dispose();
                     objconn = null;
                     objcommand = null; ;
                     parmGID = null;
@@ -571,7 +571,7 @@ namespace BrowseControl
                     }
                     objconn.Close();
                     objconn.Dispose();
-                    objcommand.Dispose();
+                    if (objcommand != null) objcommand.Dispose();
                     objconn = null;
                     objcommand = null;
                     parmGID = null;
@@ -618,7 +618,7 @@ namespace BrowseControl
                 {
                     objConn.Close();
                     objConn.Dispose();
-                    objCommand.Dispose();
+                    if (objCommand != null) objCommand.Dispose();
                     parm = null;
                     objCommand = null;
                     objConn = null;
@@ -678,7 +678,7 @@ namespace BrowseControl
                 {
                     objConn.Close();
                     objConn.Dispose();
-                    objCommand.Dispose();
+                    if (objCommand != null) objCommand.Dispose();
                     objConn = null;
                     objCommand = null;
                     parmURL = null;
@@ -723,7 +723,7 @@ namespace BrowseControl
                 {
                     objConn.Close();
                     objConn.Dispose();
-                    objCommand.Dispose();
+                    if (objCommand != null) objCommand.Dispose();
                     objConn = null;
                     objCommand = null;
                     parmURL = null;
@@ -776,7 +776,7 @@ namespace BrowseControl
                 {
                     objConn.Close();
                     objConn.Dispose();
-                    objCommand.Dispose();
+                    if (objCommand != null) objCommand.Dispose();
                     parmURL = null;
                     parmGID = null;
                     parmResultRow = null;
@@ -816,7 +816,7 @@ namespace BrowseControl
                     objConn.Close();
                     objConn.Dispose();
                     objConn = null;
-                    objCommand.Dispose();
+                    if (objCommand != null) objCommand.Dispose();
                     objCommand = null;
                     parmURL = null;
                     parm = null;
@@ -863,7 +863,7 @@ namespace BrowseControl
                 {
                     objConn.Close();
                     objConn.Dispose();
-                    objCommand.Dispose();
+                    if (objCommand != null) objCommand.Dispose();
                     objConn = null;
                     objCommand = null;
                     parmCategory = null;
@@ -901,7 +901,7 @@ namespace BrowseControl
                 {
                     objConn.Close();
                     objConn.Dispose();
-                    objCommand.Dispose();
+                    if (objCommand != null) objCommand.Dispose();
                     objConn = null;
                     objCommand = null;
                     parmCategory = null;
@@ -955,7 +955,7 @@ namespace BrowseControl
                 {
                     objConn.Close();
                     objConn.Dispose();
-                    objCommand.Dispose();
+                    if (objCommand != null) objCommand.Dispose();
                     objCommand = null;
                     parmURL = null;
                     parmGID = null;
@@ -1001,7 +1001,7 @@ namespace BrowseControl
                 {
                     objConn.Close();
                     objConn.Dispose();
-                    objCommand.Dispose();
+                    if (objCommand != null) objCommand.Dispose();
                     objCommand = null;
                     parmURL = null;
                     parmGSCHID = null;
@@ -1043,7 +1043,7 @@ namespace BrowseControl
                     objConn.Close();
                     objConn.Dispose();
                     objConn = null;
-                    objComm.Dispose();
+                    if (objComm != null) objComm.Dispose();
                     objComm = null;
                     clsLogToFile.WriteFile(Marshal.GetHRForException(ex).ToString() + ": " + ex.Message + System.Environment.NewLine + ex.StackTrace, clsLogToFile.LOGTYPE.bcLogError, true);
                     throw ex;
@@ -1086,7 +1086,7 @@ namespace BrowseControl
                 {
                     objConn.Close();
                     objConn.Dispose();
-                    objComm.Dispose();
+                    if (objComm != null) objComm.Dispose();
                     objComm = null;
                     parmCategory = null;
                     parmRetVal = null;
@@ -1128,7 +1128,7 @@ namespace BrowseControl
                 {
                     objConn.Close();
                     objConn.Dispose();
-                    objComm.Dispose();
+                    if (objComm != null) objComm.Dispose();
                     objComm = null;
                     parmcatID = null;
                     parmCategory = null;
@@ -1171,7 +1171,7 @@ namespace BrowseControl
                 {
                     objConn.Close();
                     objConn.Dispose();
-                    objComm.Dispose();
+                    if (objComm != null) objComm.Dispose();
                     objComm = null;
                     parmcatID = null;
                     parmRetVal = null;
@@ -1208,7 +1208,7 @@ namespace BrowseControl
                 {
                     objConn.Close();
                     objConn.Dispose();
-                    objCommand.Dispose();
+                    if (objCommand != null) objCommand.Dispose();
                     objConn = null;
                     objCommand = null;
                     parmCatId = null;
