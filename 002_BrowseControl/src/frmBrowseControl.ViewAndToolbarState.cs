@@ -202,10 +202,10 @@ namespace BrowseControl
                                     // insert on the thread that owns the tree's handle.
                                     if (comn.config.g_frmBC.blnTreeSort == true)
                                     {
-                                        int interter = 0;
-                                        interter = objNode.getSortedIndex(objTret, strname, true);
+                                        int index = 0;
+                                        index = objNode.getSortedIndex(objTret, strname, true);
                                         insertDelegate TreeInsert = new insertDelegate(objTret.Nodes.Insert);
-                                        comn.config.g_frmBC.tvwBC.Invoke(TreeInsert, new Object[] { interter, objMytreeNode });
+                                        comn.config.g_frmBC.tvwBC.Invoke(TreeInsert, new Object[] { index, objMytreeNode });
                                     }
                                     else
                                     {
@@ -385,13 +385,13 @@ namespace BrowseControl
         /// </summary>
         private static void updateViewUninstall(ref int computerId)
         {
-            TreeNode objTtn = null; ;
+            TreeNode objConNode = null; ;
             try
             {
-                objTtn = GetTreenodeComputer(BrowseControl.comn.config.g_frmBC.tvwBC.Nodes[0], computerId.ToString());
-                if (objTtn != null)
+                objConNode = GetTreenodeComputer(BrowseControl.comn.config.g_frmBC.tvwBC.Nodes[0], computerId.ToString());
+                if (objConNode != null)
                 {
-                    objTtn.Remove();
+                    objConNode.Remove();
                     setStatusBarClientCounts();
                     foreach (ListViewItem lvw in comn.config.g_frmBC.lvwBC.Items)
                     {

@@ -234,8 +234,8 @@ namespace BrowseControl
         {
             // validate the string
             string invalidChars = "`~!@%^&*|\\,:;/?<>'\"";
-            int strLen = strString.Length;
-            for (int i = 0; i < strLen; i++)
+            int intLen = strString.Length;
+            for (int i = 0; i < intLen; i++)
             {
                 for (int j = 0; j < invalidChars.Length; j++)
                 {

@@ -65,13 +65,13 @@ Partial Public Class frmDBupdate
         ' used, because the method returns first.
         Dim strGroupQry As String = ""
         ''30-AUG-2012
-        Dim g_strDurationQry As String = ""
-        ' Holds the text of the second follow-up UPDATE. Like g_strDurationQry, it is rebuilt for
+        Dim strDurationQry As String = ""
+        ' Holds the text of the second follow-up UPDATE. Like strDurationQry, it is rebuilt for
         ' each inserted group even though its text never changes within one run.
-        Dim g_strAVI_Filter As String = ""
+        Dim strAVIFilterQry As String = ""
         '' NAME OF THE TABLE THAT IS UPDATED
         ''Mod-USERGROUP PER-PC 11 JULY 2014
-        Dim g_strGroupTable As String = "GROUP_TABLE"
+        Dim strGroupTable As String = "GROUP_TABLE"
 
         ' Everything from choosing the query to resetting the generator sits in one Try. A failure
         ' at any row stops the copy at that row, and the Finally block still closes the reader.
@@ -134,9 +134,9 @@ Partial Public Class frmDBupdate
                 Case "3.0"
                     'Mod-USERGROUP PER-PC 11 JULY 2014
                     If blnUserMode = True Then
-                        g_strGroupTable = "USERGROUP_TABLE"   ''3.0 Version
+                        strGroupTable = "USERGROUP_TABLE"   ''3.0 Version
                     Else
-                        g_strGroupTable = "GROUP_TABLE"
+                        strGroupTable = "GROUP_TABLE"
                     End If
                     ' The table name is concatenated into the SQL because an identifier cannot be
                     ' bound as a parameter. It is always one of the two fixed literals set just
@@ -149,15 +149,15 @@ Partial Public Class frmDBupdate
                      "ENABLE_APP_BLOCKER,BLOCKED_URL_MESSAGE,DEVICE_LOCK, ENABLE_URL_FILTER, " & _
                      "ENABLE_APP, ENABLE_APP_SCH, BLOCK_DOWNLOADS, ALWAYS_BLOCK_PORT," & _
                      " AVOID_IMAGE_FILTER, DISABLE_APP_MESSAGE, DISABLE_URL_MESSAGE" & _
-                     " FROM " & g_strGroupTable & " ORDER BY PARENT_ID ASC"
+                     " FROM " & strGroupTable & " ORDER BY PARENT_ID ASC"
                 ' 3.1 adds the shutdown schedule flag, its message and time, and the display URL,
                 ' which the loop then copies instead of defaulting.
                 Case "3.1"
                     'Mod-USERGROUP PER-PC 11 JULY 2014
                     If blnUserMode = True Then
-                        g_strGroupTable = "USERGROUP_TABLE"   ''3.0 Version
+                        strGroupTable = "USERGROUP_TABLE"   ''3.0 Version
                     Else
-                        g_strGroupTable = "GROUP_TABLE"
+                        strGroupTable = "GROUP_TABLE"
                     End If
                     strGroupQry = "SELECT GROUP_ID, GROUP_KEY, GROUP_NAME,BLOCK_INTERNET," & _
                   "TIMER_STARTTIME,TIMER_PERIOD, APPLY_GROUPWISE_SETTINGS," & _
@@ -168,15 +168,15 @@ Partial Public Class frmDBupdate
                   "ENABLE_APP, ENABLE_APP_SCH, BLOCK_DOWNLOADS, ALWAYS_BLOCK_PORT," & _
                   " AVOID_IMAGE_FILTER, DISABLE_APP_MESSAGE, DISABLE_URL_MESSAGE, " & _
                   "ENABLE_SHT_SCH, GROUP_SHT_MESSAGE, GROUP_SHT_TIME, GROUP_DISPLAY_URL" & _
-                  " FROM " & g_strGroupTable & " ORDER BY PARENT_ID ASC"
+                  " FROM " & strGroupTable & " ORDER BY PARENT_ID ASC"
                 ' 3.2 and 3.3 are the newest sources handled here. Their 39 columns cover every
                 ' setting, so their loop branch assigns no defaults.
                 Case "3.2", "3.3"
                     'Mod-USERGROUP PER-PC 11 JULY 2014
                     If blnUserMode = True Then
-                        g_strGroupTable = "USERGROUP_TABLE"   ''3.0 Version
+                        strGroupTable = "USERGROUP_TABLE"   ''3.0 Version
                     Else
-                        g_strGroupTable = "GROUP_TABLE"
+                        strGroupTable = "GROUP_TABLE"
                     End If
                     strGroupQry = "SELECT GROUP_ID, GROUP_KEY, GROUP_NAME,BLOCK_INTERNET," & _
                  "TIMER_STARTTIME,TIMER_PERIOD, APPLY_GROUPWISE_SETTINGS," & _
@@ -189,7 +189,7 @@ Partial Public Class frmDBupdate
                  "ENABLE_SHT_SCH, GROUP_SHT_MESSAGE, GROUP_SHT_TIME, GROUP_DISPLAY_URL," & _
                  " PROTECT_CLIENT, BLOCK_AUDIO_DOWNLOADS, BLOCK_VIDEO_DOWNLOADS," & _
                  " DISABLE_STYLE_FILTER" & _
-                 " FROM " & g_strGroupTable & " ORDER BY PARENT_ID ASC"
+                 " FROM " & strGroupTable & " ORDER BY PARENT_ID ASC"
                 ' An unrecognised old version returns before either delete call, so the new
                 ' database's group and port tables are left untouched. The Finally block still
                 ' runs but finds no reader.
@@ -580,7 +580,7 @@ Partial Public Class frmDBupdate
                     gNewComnd.ExecuteNonQuery()
                     ''30-AUG-2012
                     'AMD FOR AVOID IMAGE QUALITY & DURATION
-                    g_strDurationQry = "UPDATE " & g_strGroupTable & " SET APPBLOCKER_MESSAGE = @APPBLOCKER_MESSAGE, " & _
+                    strDurationQry = "UPDATE " & strGroupTable & " SET APPBLOCKER_MESSAGE = @APPBLOCKER_MESSAGE, " & _
                                          "BLOCKED_URL_MESSAGE = @BLOCKED_URL_MESSAGE, " & _
                                          "DISABLE_APP_MESSAGE = @DISABLE_APP_MESSAGE, " & _
                                          "DISABLE_URL_MESSAGE = @DISABLE_URL_MESSAGE, " & _
@@ -593,9 +593,9 @@ Partial Public Class frmDBupdate
 
                     ' The first follow-up statement writes the message, disable-message, shutdown,
                     ' display URL and protect settings straight into the table named by
-                    ' g_strGroupTable, over whatever the insert procedure stored. A new command is
+                    ' strGroupTable, over whatever the insert procedure stored. A new command is
                     ' created for each inserted group.
-                    fbComnd = New FbCommand(g_strDurationQry, g_ConNew)
+                    fbComnd = New FbCommand(strDurationQry, g_ConNew)
                     fbComnd.CommandType = CommandType.Text
                     ' Appending an empty string turns a DBNull message into an empty string,
                     ' because VB's & operator treats DBNull as empty. The numeric values below are
@@ -619,7 +619,7 @@ Partial Public Class frmDBupdate
                     ' The second follow-up statement writes the image-filter, download, port,
                     ' audio, video and style settings. Like the first, it targets the row by
                     ' GROUP_ID and runs only for inserted groups.
-                    g_strAVI_Filter = "UPDATE " & g_strGroupTable & " SET AVOID_IMAGE_FILTER = @AVOID_IMAGE_FILTER" & _
+                    strAVIFilterQry = "UPDATE " & strGroupTable & " SET AVOID_IMAGE_FILTER = @AVOID_IMAGE_FILTER" & _
                                       ", BLOCK_DOWNLOADS = @BLOCK_DOWNLOADS, " & _
                                       "ALWAYS_BLOCK_PORT = @ALWAYS_BLOCK_PORT, " & _
                                       "BLOCK_AUDIO_DOWNLOADS = @BLOCK_AUDIO_DOWNLOADS, " & _
@@ -627,7 +627,7 @@ Partial Public Class frmDBupdate
                                       " DISABLE_STYLE_FILTER = @DISABLE_STYLE_FILTER" & _
                                       " WHERE GROUP_ID = @GROUP_ID"
 
-                    gComndBlockDwnlds = New FbCommand(g_strAVI_Filter, g_ConNew)
+                    gComndBlockDwnlds = New FbCommand(strAVIFilterQry, g_ConNew)
                     gComndBlockDwnlds.CommandType = CommandType.Text
                     ' Values are read back from the shared parameter objects, so they are whatever
                     ' the version branch above assigned for this row, defaults included.

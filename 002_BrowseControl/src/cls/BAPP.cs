@@ -92,7 +92,7 @@ public class appBlocker
 		 FbConnection cn = null;
 		 FbCommand cm = null;
 		 FbParameter paraCategory = new FbParameter("@EXE_CATEGORY", FbDbType.VarChar,100);
-		 short Valder;
+		 short retVal;
 		 try 
 		 {
 			 cn = new FbConnection(conn.bConnection.connectionString);
@@ -103,7 +103,7 @@ public class appBlocker
 			 // The value can be set after the parameter is added, because parameter values are
 			 // read only when the command runs.
 			 paraCategory.Value = strCategory;
-			 Valder = Convert.ToInt16(cm.ExecuteScalar());
+			 retVal = Convert.ToInt16(cm.ExecuteScalar());
 		}
 	catch(Exception er) 
 		{
@@ -121,7 +121,7 @@ public class appBlocker
 			paraCategory = null;
 			cn = null;
 		}
-		return Valder;
+		return retVal;
 	}
 
 
@@ -221,7 +221,7 @@ public class appBlocker
 		 FbCommand cm = null;
 		 FbParameter paraCat = new FbParameter("@EXE_CATEGORY_ID", FbDbType.Integer);
 		 FbParameter paraCatName = new FbParameter("@EXE_CATEGORY", FbDbType.VarChar, 100);
-		 short Valder;
+		 short retVal;
 
 		 try
 		 {
@@ -233,7 +233,7 @@ public class appBlocker
 			 cm.Parameters.Add(paraCatName);
 			 paraCat.Value = intCat;
 			 paraCatName.Value = strCategory;
-			 Valder = Convert.ToInt16(cm.ExecuteScalar());
+			 retVal = Convert.ToInt16(cm.ExecuteScalar());
 		 }
 		 catch (Exception er)
 		 {
@@ -251,7 +251,7 @@ public class appBlocker
 			 paraCat = null;
 			 paraCatName = null;
 		 }
-		 return Valder;
+		 return retVal;
 	 }
 
 	/// <summary>

@@ -980,7 +980,7 @@ namespace BrowseControl.comn
         public static string MemoryKiloBytes(string strMem)
         {
             long lngMem = 0;
-            ulong lngtest = 0;
+            ulong lngKiloBytes = 0;
 
             try
             {
@@ -988,8 +988,8 @@ namespace BrowseControl.comn
                 // non-numeric text throws and gives 0 K, and so does a negative number, because
                 // Convert.ToUInt64 rejects it.
                 lngMem = Convert.ToInt64(strMem);
-                lngtest = Convert.ToUInt64(lngMem / (1024));
-                strMem = lngtest.ToString() + " K";
+                lngKiloBytes = Convert.ToUInt64(lngMem / (1024));
+                strMem = lngKiloBytes.ToString() + " K";
             }
             catch (Exception)
             {
@@ -1431,8 +1431,8 @@ namespace BrowseControl.comn
             {
                 string strSiteIP = SystemInformation.ComputerName;
                 string strVer = Application.ProductVersion;
-                int strVerstr = strVer.LastIndexOf(".");
-                strVer = strVer.Substring(0, strVerstr);
+                int intLastDot = strVer.LastIndexOf(".");
+                strVer = strVer.Substring(0, intLastDot);
                 string strBuild = "";
 
                 // Greeting layout, writing | for g_Chr: |CON|computer name|version||. The build
@@ -1532,8 +1532,8 @@ namespace BrowseControl.comn
             {
                 // Same conversion as MemoryKiloBytes but through Int32, so values above
                 // Int32.MaxValue, or text that is not a whole number, give 0 K.
-                int strMemVal = System.Convert.ToInt32(strMem);
-                strMem = System.Convert.ToString(strMemVal / 1024);
+                int intMemVal = System.Convert.ToInt32(strMem);
+                strMem = System.Convert.ToString(intMemVal / 1024);
                 strMem += " K";
             }
             catch
