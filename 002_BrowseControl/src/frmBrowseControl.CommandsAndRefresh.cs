@@ -398,7 +398,6 @@ namespace BrowseControl
         public static void menuRefresh(bool blnSort)
         {
             // The method is static and reaches the form only through comn.config.g_frmBC.
-            var clsSent = new cls.operations();
             
             try
             {

@@ -278,9 +278,7 @@ namespace BrowseControl
         {
             try
             {
-                string lpClassName = null;
-                string lpWindowName = "BrowseControl Help";
-                IntPtr handle = FindWindow(lpClassName, lpWindowName);
+                IntPtr handle = FindWindow(null, "BrowseControl Help");
                 if (handle.Equals(IntPtr.Zero))
                 {
                     // With no such window, it hands BCHelp.chm from the application folder, quoted
@@ -307,8 +305,7 @@ namespace BrowseControl
 
         private bool ShowPreviousInstance(IntPtr handle)
         {
-            bool blnShown = false;
-            return blnShown;
+            return false;
         }
 
         /// <summary>

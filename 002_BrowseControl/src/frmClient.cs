@@ -377,14 +377,13 @@ namespace BrowseControl
         /// </summary>
         private void txtConfirm_KeyPress(object sender, KeyPressEventArgs e)
         {
-            EventArgs ev = null;
 
             try
             {
                 if (e.KeyChar == '\r')
                 {
                     e.Handled = true;
-                    btnApply_Click(sender, ev);
+                    btnApply_Click(sender, null);
                 }
                 else if (e.KeyChar.ToString() == "'")
                 {
@@ -400,14 +399,13 @@ namespace BrowseControl
 
         private void txtNewPassword_KeyPress(object sender, KeyPressEventArgs e)
         {
-            EventArgs ev = null;
 
             try
             {
                 if (e.KeyChar == '\r')
                 {
                     e.Handled = true;
-                    btnApply_Click(sender, ev);
+                    btnApply_Click(sender, null);
                 }
                 else if (e.KeyChar.ToString() == "'")
                 {

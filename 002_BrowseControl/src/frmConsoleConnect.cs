@@ -381,9 +381,8 @@ namespace BrowseControl
             // space or '/' is dropped.
             if (e.KeyChar == '\r')
             {
-                EventArgs lcEvent = new EventArgs();
                 e.Handled = true;
-                btnOK_Click(sender, lcEvent);
+                btnOK_Click(sender, new EventArgs());
             }
             else if (Char.IsLetterOrDigit(e.KeyChar) || e.KeyChar == '.' || e.KeyChar == '-' ||
                 e.KeyChar == '_' || Char.IsControl(e.KeyChar))

@@ -471,11 +471,10 @@ namespace BrowseControl
         /// </summary>
         private void keypressed(Object o, KeyPressEventArgs e)
         {
-            EventArgs ee=null;
             if (e.KeyChar == 13)
             {
                 e.Handled = true;
-                btnImport_Click(o, ee);   
+                btnImport_Click(o, null);   
             }
         }
 

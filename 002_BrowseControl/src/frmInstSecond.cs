@@ -861,9 +861,8 @@ namespace BrowseControl
 			// reach the box.
 			if (e.KeyChar == Convert.ToChar(13))
 			{
-				EventArgs events = new EventArgs();
 				e.Handled = true;
-				btnAdd_Click(sender, events);
+				btnAdd_Click(sender, new EventArgs());
 			}
 			else
 			{

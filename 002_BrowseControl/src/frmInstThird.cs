@@ -134,9 +134,8 @@ namespace BrowseControl
 			// before Finish is run.
 			if (e.KeyChar == (char)13)
 			{
-				EventArgs e1 = new EventArgs();
 				e.Handled = true;
-				this.btnNext_Click(sender, e1);
+				this.btnNext_Click(sender, new EventArgs());
 			}
 		}
 
@@ -144,9 +143,8 @@ namespace BrowseControl
 		{
 			if (e.KeyChar == (char)13)
 			{
-				EventArgs e1 = new EventArgs();
 				e.Handled = true;
-				this.btnNext_Click(sender, e1);
+				this.btnNext_Click(sender, new EventArgs());
 			}
 		}
 
@@ -154,9 +152,8 @@ namespace BrowseControl
 		{
 			if (e.KeyChar == (char)13)
 			{
-				EventArgs e1 = new EventArgs();
 				e.Handled = true;
-				this.btnNext_Click(sender, e1);
+				this.btnNext_Click(sender, new EventArgs());
 			}
 		}
 

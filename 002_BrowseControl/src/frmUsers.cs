@@ -165,11 +165,11 @@ namespace BrowseControl
             {
                 // Tag stays null until a TextChanged handler has run. Blank boxes get an empty Tag
                 // here so that the Tag.ToString() calls below cannot throw.
-                if (txtPassword.Text.ToString() == "")
+                if (txtPassword.Text == "")
                 {
                     txtPassword.Tag = "";
                 }
-                if (txtRepassword.Text.ToString() == "")
+                if (txtRepassword.Text == "")
                 {
                     txtRepassword.Tag = "";
                 }
@@ -378,7 +378,7 @@ namespace BrowseControl
                     {
                         if (Convert.ToInt32(lvwUsers.SelectedItems[0].Tag) == config.g_INTOPERATOR)
                         {
-                            MessageBox.Show("Operator '" + lvwUsers.SelectedItems[0].Text.ToString() + "' is the current Operator. You cannot delete the current Operator...! ", config.g_cSTRMSGTITLE, MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+                            MessageBox.Show("Operator '" + lvwUsers.SelectedItems[0].Text + "' is the current Operator. You cannot delete the current Operator...! ", config.g_cSTRMSGTITLE, MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
                             return;
                         }
                     }
@@ -407,7 +407,7 @@ namespace BrowseControl
                     }
                     else
                     {
-                        r = MessageBox.Show("Are you sure you want to delete the Operator '" + lvwUsers.SelectedItems[0].Text.ToString() + "' ?", config.g_cSTRMSGTITLE, MessageBoxButtons.YesNo, MessageBoxIcon.Question);
+                        r = MessageBox.Show("Are you sure you want to delete the Operator '" + lvwUsers.SelectedItems[0].Text + "' ?", config.g_cSTRMSGTITLE, MessageBoxButtons.YesNo, MessageBoxIcon.Question);
                         if (r == DialogResult.Yes)
                         {
                             m_objUser.delUser(Convert.ToInt32(lvwUsers.SelectedItems[0].Tag));
@@ -591,7 +591,7 @@ namespace BrowseControl
                 // With no row selected, SelectedItems[0] throws, and the catch below logs the
                 // error and shows it.
                 config.g_frmOp.m_intUserId = Convert.ToInt32(lvwUsers.SelectedItems[0].Tag);
-                config.g_frmOp.m_strUserName = lvwUsers.SelectedItems[0].Text.ToString();
+                config.g_frmOp.m_strUserName = lvwUsers.SelectedItems[0].Text;
                 config.g_frmOp.ShowDialog();
             }
             catch (Exception err)
@@ -972,7 +972,7 @@ namespace BrowseControl
                     }
                     objReader.Close();
                     strCheckPassword = config.g_objOptions.getPassword(Convert.ToInt32(lvwUsers.SelectedItems[0].Tag));
-                    txtUsername.Text = lvwUsers.SelectedItems[0].Text.ToString();
+                    txtUsername.Text = lvwUsers.SelectedItems[0].Text;
                     // Setting the placeholder fires TextChanged, which copies the placeholder into
                     // Tag. Tag is therefore overwritten with the stored password only after both
                     // Text assignments.
@@ -980,7 +980,7 @@ namespace BrowseControl
                     txtRepassword.Text = strNoPass;
                     txtPassword.Tag = strCheckPassword;
                     txtRepassword.Tag = strCheckPassword;
-                    txtDesc.Text = lvwUsers.SelectedItems[0].SubItems[1].Text.ToString();
+                    txtDesc.Text = lvwUsers.SelectedItems[0].SubItems[1].Text;
                     // This id is what lets btnUpdate_Click tell an edit apart from a new entry.
                     txtUsername.Tag = lvwUsers.SelectedItems[0].Tag;
                     // The row itself is stored for btnUpdate_Click, which uses it as the row
