@@ -1172,7 +1172,7 @@ namespace BrowseControl
                 if (comn.config.g_INTUSERROLE == 1)
                 {
                     objUserOpe = new cls.operations();
-                    if (!objUserOpe.allowOperation(comn.config.g_INTOPERATOR, 19))
+                    if (!objUserOpe.allowOperation(comn.config.g_INTOPERATOR, (int)cls.operations.UserOperation.APPLIST_IMPORT))
                     {
                         btnImp.Enabled = false;
                     }
@@ -1189,7 +1189,7 @@ namespace BrowseControl
                 if (comn.config.g_INTUSERROLE == 1)
                 {
                     objUserOpe = new cls.operations();
-                    if (!objUserOpe.allowOperation(comn.config.g_INTOPERATOR, 20))
+                    if (!objUserOpe.allowOperation(comn.config.g_INTOPERATOR, (int)cls.operations.UserOperation.APPLIST_EXPORT))
                     {
                         btnExp.Enabled = false;
                     }
@@ -1601,7 +1601,7 @@ namespace BrowseControl
                             if (comn.config.g_INTUSERROLE == 1)
                             {
                                 cls.operations objUserOpe = new cls.operations();
-                                if (!objUserOpe.allowOperation(comn.config.g_INTOPERATOR, 17))
+                                if (!objUserOpe.allowOperation(comn.config.g_INTOPERATOR, (int)cls.operations.UserOperation.APPLIST_ADD))
                                 {
                                     btnAdd.Enabled = false;
                                 }
@@ -2036,7 +2036,7 @@ namespace BrowseControl
                     if (comn.config.g_INTUSERROLE != 0 && comn.config.g_INTUSERROLE != -1)
                     {
                         cls.operations objUserOpe = new cls.operations();
-                        if (!objUserOpe.allowOperation(comn.config.g_INTOPERATOR, 17))
+                        if (!objUserOpe.allowOperation(comn.config.g_INTOPERATOR, (int)cls.operations.UserOperation.APPLIST_ADD))
                         {
                             objUserOpe = null;
                             return;
@@ -2223,7 +2223,7 @@ namespace BrowseControl
             if (comn.config.g_INTUSERROLE != 0 && comn.config.g_INTUSERROLE != -1)
             {
                 cls.operations objUserOpe = new cls.operations();
-                if (!objUserOpe.allowOperation(comn.config.g_INTOPERATOR, 17))
+                if (!objUserOpe.allowOperation(comn.config.g_INTOPERATOR, (int)cls.operations.UserOperation.APPLIST_ADD))
                 {
                     btnAdd.Enabled = false;
                     return;
@@ -2317,7 +2317,7 @@ namespace BrowseControl
                     if (comn.config.g_INTUSERROLE != 0 && comn.config.g_INTUSERROLE != -1)
                     {
                         cls.operations objUserOpe = new cls.operations();
-                        if (!objUserOpe.allowOperation(comn.config.g_INTOPERATOR, 17))
+                        if (!objUserOpe.allowOperation(comn.config.g_INTOPERATOR, (int)cls.operations.UserOperation.APPLIST_ADD))
                         {
                             objUserOpe = null;
                             return;
@@ -2675,7 +2675,7 @@ namespace BrowseControl
                     if (comn.config.g_INTUSERROLE != 0 && comn.config.g_INTUSERROLE != -1)
                     {
                         objUserOpe = new cls.operations();
-                        if (objUserOpe.allowOperation(comn.config.g_INTOPERATOR, 22))
+                        if (objUserOpe.allowOperation(comn.config.g_INTOPERATOR, (int)cls.operations.UserOperation.APPSCHEDULER))
                         {
                             btnScheduler.Enabled = chkEnable.Checked;
                         }

@@ -732,7 +732,7 @@ namespace BrowseControl
                                     {
                                         objOps = new cls.operations();
 
-                                        if (objOps.allowOperation(comn.config.g_INTOPERATOR, 6) == false)
+                                        if (objOps.allowOperation(comn.config.g_INTOPERATOR, (int)cls.operations.OPERATIONS.OP_ALL) == false)
                                         {
                                             return;
                                         }

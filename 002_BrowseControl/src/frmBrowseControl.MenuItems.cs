@@ -147,7 +147,7 @@ namespace BrowseControl
                                         // allowOperation takes the operator id directly. It is a
                                         // different call from allowedOperation, which checks the
                                         // cached UserOperations list.
-                                        if (!objOp.allowOperation(comn.config.g_INTOPERATOR, 6))
+                                        if (!objOp.allowOperation(comn.config.g_INTOPERATOR, (int)cls.operations.OPERATIONS.OP_ALL))
                                         {
                                             TeacherId = 0;
                                             GroupId = 0;
@@ -304,7 +304,7 @@ namespace BrowseControl
                                 // hides the teacher-only tools.
                                 if (tvwBC.SelectedNode.ImageIndex == 0 && comn.config.g_INTUSERROLE == 1)
                                 {
-                                    if (!objOp.allowOperation(comn.config.g_INTOPERATOR, 6))
+                                    if (!objOp.allowOperation(comn.config.g_INTOPERATOR, (int)cls.operations.OPERATIONS.OP_ALL))
                                     {
                                         TeacherId = 0;
                                         GroupId = 0;

@@ -191,7 +191,7 @@ namespace BrowseControl
                                         if (comn.config.g_INTUSERROLE != 0 && comn.config.g_INTUSERROLE != -1)
                                         {
                                             cls.operations objCheckOperation = new cls.operations();
-                                            if (objCheckOperation.allowOperation(comn.config.g_INTOPERATOR, 6) == false) { return; }
+                                            if (objCheckOperation.allowOperation(comn.config.g_INTOPERATOR, (int)cls.operations.OPERATIONS.OP_ALL) == false) { return; }
                                             if (objCheckOperation.UserExists(comn.config.g_INTOPERATOR) == false) { return; }
                                             objCheckOperation = null;
                                         }

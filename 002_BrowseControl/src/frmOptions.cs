@@ -91,12 +91,12 @@ namespace BrowseControl
                 if (config.g_INTUSERROLE == 1)
                 {
                     operations objOper = new operations();
-                    if (objOper.allowOperation(config.g_INTOPERATOR, 7) == true)
+                    if (objOper.allowOperation(config.g_INTOPERATOR, (int)cls.operations.UserOperation.GENERALSETTINGS) == true)
                     {
                         TabSettings.TabPages.Add(tabGeneral);
                     }
                     TabSettings.TabPages.Add(TabDBconnection);
-                    if (objOper.allowOperation(config.g_INTOPERATOR, 30) == true)
+                    if (objOper.allowOperation(config.g_INTOPERATOR, (int)cls.operations.UserOperation.EDITOWNPASSWORD) == true)
                     {
                         TabSettings.TabPages.Add(tabPassword);
                     }

@@ -67,7 +67,7 @@ namespace BrowseControl
 			if (comn.config.g_INTUSERROLE == 1)
 			{ 
 				operations op = new operations();
-				if (!(op.allowOperation(comn.config.g_INTOPERATOR,0)))
+				if (!(op.allowOperation(comn.config.g_INTOPERATOR,(int)cls.operations.OPERATIONS.OP_MODIFY)))
 				{
 					txtAlias.ReadOnly=true;
 					txtGroup.ReadOnly=true;

@@ -1963,7 +1963,7 @@ namespace BrowseControl
 					e.Handled = true;
 					if (BrowseControl.comn.config.g_INTUSERROLE != 0 & BrowseControl.comn.config.g_INTUSERROLE != -1) {
 						BrowseControl.cls.operations objOperations = new BrowseControl.cls.operations();
-						if (!objOperations.allowOperation(BrowseControl.comn.config.g_INTOPERATOR, 11)) {
+						if (!objOperations.allowOperation(BrowseControl.comn.config.g_INTOPERATOR, (int)cls.operations.UserOperation.URLLIST_ADD)) {
 							objOperations = null;
 							return;
 						}
@@ -2182,7 +2182,7 @@ namespace BrowseControl
 		{
 			if (BrowseControl.comn.config.g_INTUSERROLE != 0 & BrowseControl.comn.config.g_INTUSERROLE != -1) {
 				BrowseControl.cls.operations objOperations = new BrowseControl.cls.operations();
-				if (!objOperations.allowOperation(BrowseControl.comn.config.g_INTOPERATOR, 11)) {
+				if (!objOperations.allowOperation(BrowseControl.comn.config.g_INTOPERATOR, (int)cls.operations.UserOperation.URLLIST_ADD)) {
 					btnAdd.Enabled = false;
 					return;
 				}
@@ -2345,7 +2345,7 @@ namespace BrowseControl
 						// click.
 						if (BrowseControl.comn.config.g_INTUSERROLE != 0 & BrowseControl.comn.config.g_INTUSERROLE != -1) {
 							BrowseControl.cls.operations objOperations = new BrowseControl.cls.operations();
-							if (!objOperations.allowOperation(BrowseControl.comn.config.g_INTOPERATOR, 11)) {
+							if (!objOperations.allowOperation(BrowseControl.comn.config.g_INTOPERATOR, (int)cls.operations.UserOperation.URLLIST_ADD)) {
 								btnAdd.Enabled = false;
 							} else {
 								btnAdd.Enabled = true;

@@ -572,7 +572,7 @@ namespace BrowseControl.cls
                 if (comn.config.g_INTUSERROLE != 0 & comn.config.g_INTUSERROLE != -1)
                 {
                     clsOprs = new operations();
-                    clsOprs.allowOperation(comn.config.g_INTOPERATOR, 6);
+                    clsOprs.allowOperation(comn.config.g_INTOPERATOR, (int)operations.OPERATIONS.OP_ALL);
                     clsOprs = null;
                 }
 
@@ -737,7 +737,7 @@ namespace BrowseControl.cls
                 if ((Convert.ToInt32(nodMyNode.Tag) == 1 & comn.config.g_INTUSERROLE != 0 & comn.config.g_INTUSERROLE != -1))
                 {
                     operations clsOprs = new operations();
-                    if (clsOprs.allowOperation(comn.config.g_INTOPERATOR, 6))
+                    if (clsOprs.allowOperation(comn.config.g_INTOPERATOR, (int)operations.OPERATIONS.OP_ALL))
                     {
                         return;
                     }
@@ -822,7 +822,7 @@ namespace BrowseControl.cls
                 if ((Convert.ToInt32(nodMyNode.Tag) == 1 & comn.config.g_INTUSERROLE != 0 & comn.config.g_INTUSERROLE != -1))
                 {
                     operations clsOprs = new operations();
-                    if (clsOprs.allowOperation(comn.config.g_INTOPERATOR, 6))
+                    if (clsOprs.allowOperation(comn.config.g_INTOPERATOR, (int)operations.OPERATIONS.OP_ALL))
                     {
                         return;
                     }
@@ -1034,7 +1034,7 @@ namespace BrowseControl.cls
                 if ((Convert.ToInt32(nodMyNode.Tag) == 1 & comn.config.g_INTUSERROLE == 1))
                 {
                     operations clsOprs = new operations();
-                    if (clsOprs.allowOperation(comn.config.g_INTOPERATOR, 6))
+                    if (clsOprs.allowOperation(comn.config.g_INTOPERATOR, (int)operations.OPERATIONS.OP_ALL))
                     {
                         return;
                     }
@@ -1667,12 +1667,12 @@ namespace BrowseControl.cls
                     if (Convert.ToInt32(prmGroup.Value) != 0)
                     {
                         // For the group with id 1, roles other than 0 and -1 see its leaves only
-                        // when allowOperation(g_INTOPERATOR, 6) returns true. Otherwise the list
+                        // when allowOperation(g_INTOPERATOR, OP_ALL) returns true. Otherwise the list
                         // holds just the subgroup rows.
                         if (Convert.ToInt32(prmGroup.Value) == 1 & comn.config.g_INTUSERROLE != 0 & comn.config.g_INTUSERROLE != -1)
                         {
                             operations clsOprs = new operations();
-                            if (clsOprs.allowOperation(comn.config.g_INTOPERATOR, 6))
+                            if (clsOprs.allowOperation(comn.config.g_INTOPERATOR, (int)operations.OPERATIONS.OP_ALL))
                             {
 
                                 sqlDr1 = sqlCmd1.ExecuteReader();
