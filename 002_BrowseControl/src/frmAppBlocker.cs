@@ -776,7 +776,7 @@ namespace BrowseControl
                 // Only role 1 is restricted here. The operator's operation string is fetched once
                 // and each number is tested against it: 17 for Add and Browse, 18 Remove, 19
                 // Import, 20 Export, 21 the manage button and 22 the scheduler.
-                if (comn.config.g_INTUSERROLE == 1)
+                if (comn.config.g_INTUSERROLE == (int)cls.operations.USERROLE.SUPERVISOR)
                 {
                     objUserOpe = new cls.operations();
                     string strOpe = objUserOpe.getUserOperations(comn.config.g_INTOPERATOR);
@@ -1169,7 +1169,7 @@ namespace BrowseControl
                 // Disabled before anything else; btnOk_Click relies on this to decide whether to
                 // close.
                 btnApply.Enabled = false;
-                if (comn.config.g_INTUSERROLE == 1)
+                if (comn.config.g_INTUSERROLE == (int)cls.operations.USERROLE.SUPERVISOR)
                 {
                     objUserOpe = new cls.operations();
                     if (!objUserOpe.allowOperation(comn.config.g_INTOPERATOR, (int)cls.operations.UserOperation.APPLIST_IMPORT))
@@ -1186,7 +1186,7 @@ namespace BrowseControl
                     btnImp.Enabled = true;
                 }
 
-                if (comn.config.g_INTUSERROLE == 1)
+                if (comn.config.g_INTUSERROLE == (int)cls.operations.USERROLE.SUPERVISOR)
                 {
                     objUserOpe = new cls.operations();
                     if (!objUserOpe.allowOperation(comn.config.g_INTOPERATOR, (int)cls.operations.UserOperation.APPLIST_EXPORT))
@@ -1598,7 +1598,7 @@ namespace BrowseControl
                             // Add is re-enabled, subject to operation 17 for role 1, because a
                             // list click may have disabled it. The text boxes that the click
                             // filled are then cleared.
-                            if (comn.config.g_INTUSERROLE == 1)
+                            if (comn.config.g_INTUSERROLE == (int)cls.operations.USERROLE.SUPERVISOR)
                             {
                                 cls.operations objUserOpe = new cls.operations();
                                 if (!objUserOpe.allowOperation(comn.config.g_INTOPERATOR, (int)cls.operations.UserOperation.APPLIST_ADD))
@@ -2033,7 +2033,7 @@ namespace BrowseControl
                 if (e.KeyChar == '\r')
                 {
                     e.Handled = true;
-                    if (comn.config.g_INTUSERROLE != 0 && comn.config.g_INTUSERROLE != -1)
+                    if (comn.config.g_INTUSERROLE != (int)cls.operations.USERROLE.ADMINISTRAOR && comn.config.g_INTUSERROLE != -1)
                     {
                         cls.operations objUserOpe = new cls.operations();
                         if (!objUserOpe.allowOperation(comn.config.g_INTOPERATOR, (int)cls.operations.UserOperation.APPLIST_ADD))
@@ -2220,7 +2220,7 @@ namespace BrowseControl
         /// </summary>
         private void txtApp_TextChanged(System.Object sender, System.EventArgs e)
         {
-            if (comn.config.g_INTUSERROLE != 0 && comn.config.g_INTUSERROLE != -1)
+            if (comn.config.g_INTUSERROLE != (int)cls.operations.USERROLE.ADMINISTRAOR && comn.config.g_INTUSERROLE != -1)
             {
                 cls.operations objUserOpe = new cls.operations();
                 if (!objUserOpe.allowOperation(comn.config.g_INTOPERATOR, (int)cls.operations.UserOperation.APPLIST_ADD))
@@ -2314,7 +2314,7 @@ namespace BrowseControl
                 if (e.KeyChar == '\r')
                 {
                     e.Handled = true;
-                    if (comn.config.g_INTUSERROLE != 0 && comn.config.g_INTUSERROLE != -1)
+                    if (comn.config.g_INTUSERROLE != (int)cls.operations.USERROLE.ADMINISTRAOR && comn.config.g_INTUSERROLE != -1)
                     {
                         cls.operations objUserOpe = new cls.operations();
                         if (!objUserOpe.allowOperation(comn.config.g_INTOPERATOR, (int)cls.operations.UserOperation.APPLIST_ADD))
@@ -2672,7 +2672,7 @@ namespace BrowseControl
 
                     // The scheduler button follows the new state; for roles other than 0 and -1 it
                     // is changed only when operation 22 is allowed.
-                    if (comn.config.g_INTUSERROLE != 0 && comn.config.g_INTUSERROLE != -1)
+                    if (comn.config.g_INTUSERROLE != (int)cls.operations.USERROLE.ADMINISTRAOR && comn.config.g_INTUSERROLE != -1)
                     {
                         objUserOpe = new cls.operations();
                         if (objUserOpe.allowOperation(comn.config.g_INTOPERATOR, (int)cls.operations.UserOperation.APPSCHEDULER))

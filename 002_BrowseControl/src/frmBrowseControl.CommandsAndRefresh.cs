@@ -412,7 +412,7 @@ namespace BrowseControl
                 // called without an operator id.
                 if (objNode.checkRootOK() == true)
                 {
-                    if (comn.config.g_INTUSERROLE == 1)
+                    if (comn.config.g_INTUSERROLE == (int)cls.operations.USERROLE.SUPERVISOR)
                     {
                         objNode.getTreeDetails(ref comn.config.g_frmBC.tvwBC, blnSort, comn.config.g_INTOPERATOR);
                     }
@@ -728,7 +728,7 @@ namespace BrowseControl
                                     // operator must pass both allowOperation with code 6 and
                                     // UserExists. If either check fails, the method returns
                                     // without adding the node.
-                                    if (Convert.ToInt32(objGroupNode.Tag) == 1 && comn.config.g_INTUSERROLE == 1)
+                                    if (Convert.ToInt32(objGroupNode.Tag) == 1 && comn.config.g_INTUSERROLE == (int)cls.operations.USERROLE.SUPERVISOR)
                                     {
                                         objOps = new cls.operations();
 

@@ -30,7 +30,7 @@ namespace BrowseControl
 				if (e.KeyCode == Keys.Apps) {
 					if (tvwBC.SelectedNode == null) {
 						tvwBC.ContextMenuStrip = cmnuLvw;
-					}else if (comn.config.g_INTUSERROLE == 1 & tvwBC.SelectedNode == tvwBC.Nodes[0]) {
+					}else if (comn.config.g_INTUSERROLE == (int)cls.operations.USERROLE.SUPERVISOR & tvwBC.SelectedNode == tvwBC.Nodes[0]) {
 						tvwBC.ContextMenuStrip = null;
 						inactiveMenuToolbar();
 					} else {

@@ -53,7 +53,7 @@ namespace BrowseControl
 
                 if (objNode.checkRootOK())
                 {
-                    if (config.g_INTUSERROLE == 1)
+                    if (config.g_INTUSERROLE == (int)cls.operations.USERROLE.SUPERVISOR)
                         objNode.getTreeDetails(ref tvwBC, blnTreeSort, config.g_INTOPERATOR);
                     else
                         objNode.getTreeDetails(ref tvwBC, blnTreeSort);

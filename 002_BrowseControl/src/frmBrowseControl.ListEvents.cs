@@ -37,7 +37,7 @@ namespace BrowseControl
                 }
                 // Roles 0 and -1 skip the permission lookup, so they may always rename; any other
                 // role needs the modify operation allowed for g_INTOPERATOR.
-                if (comn.config.g_INTUSERROLE != 0 & comn.config.g_INTUSERROLE != -1)
+                if (comn.config.g_INTUSERROLE != (int)cls.operations.USERROLE.ADMINISTRAOR & comn.config.g_INTUSERROLE != -1)
                 {
                     // A new cls.operations is created for each check and dropped right after it.
                     var objOps = new cls.operations();
@@ -306,7 +306,7 @@ namespace BrowseControl
             {
                 // Select() gives the list focus as soon as a drag enters it.
                 lvwBC.Select();
-                if (comn.config.g_INTUSERROLE != 0 & comn.config.g_INTUSERROLE != -1)
+                if (comn.config.g_INTUSERROLE != (int)cls.operations.USERROLE.ADMINISTRAOR & comn.config.g_INTUSERROLE != -1)
                 {
                     var objOps = new cls.operations();
                     // On refusal this returns before objOps is dropped, leaving it for garbage
@@ -621,7 +621,7 @@ namespace BrowseControl
                     icon = null;
                     // Only role 1 needs the move operation here. Returning before DoDragDrop means
                     // no drag starts, though Cur2 has already been built.
-                    if (comn.config.g_INTUSERROLE == 1)
+                    if (comn.config.g_INTUSERROLE == (int)cls.operations.USERROLE.SUPERVISOR)
                     {
                         objOps = new cls.operations();
                         if (!objOps.allowOperation(comn.config.g_INTOPERATOR, cls.operations.g_BConsoleOps.isMove))

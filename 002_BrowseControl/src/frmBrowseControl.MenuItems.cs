@@ -73,7 +73,7 @@ namespace BrowseControl
             {
                 // For role 1, fetches the operator's operation list once per call. Every branch's
                 // permission checks reuse this list.
-                if (comn.config.g_INTUSERROLE == 1)
+                if (comn.config.g_INTUSERROLE == (int)cls.operations.USERROLE.SUPERVISOR)
                 {
                     objOp = new operations();
                     UserOperations = objOp.getUserOperations(comn.config.g_INTOPERATOR);
@@ -142,7 +142,7 @@ namespace BrowseControl
                                     // A role-1 operator without operation 6 has both ids reset to
                                     // zero for an index-0 node. The call then falls into the
                                     // branch that disables every File item.
-                                    if (tvwBC.SelectedNode.ImageIndex == 0 && comn.config.g_INTUSERROLE == 1)
+                                    if (tvwBC.SelectedNode.ImageIndex == 0 && comn.config.g_INTUSERROLE == (int)cls.operations.USERROLE.SUPERVISOR)
                                     {
                                         // allowOperation takes the operator id directly. It is a
                                         // different call from allowedOperation, which checks the
@@ -156,7 +156,7 @@ namespace BrowseControl
                                 }
                                 else
                                 {
-                                    if (comn.config.g_INTUSERROLE == 1)
+                                    if (comn.config.g_INTUSERROLE == (int)cls.operations.USERROLE.SUPERVISOR)
                                     {
                                         // For an index-1 teacher node, Delete follows operation 0
                                         // for role 1 and is always enabled for other roles. An
@@ -194,7 +194,7 @@ namespace BrowseControl
 
                         // Both items are tied to operation 0, the same number that controls Delete
                         // for an index-1 node above.
-                        if (comn.config.g_INTUSERROLE == 1)
+                        if (comn.config.g_INTUSERROLE == (int)cls.operations.USERROLE.SUPERVISOR)
                         {
 
                             mnuFileAddNew.Enabled = objOp.allowedOperation(ref UserOperations, 0);
@@ -233,7 +233,7 @@ namespace BrowseControl
                         }
                         else
                         {
-                            if (comn.config.g_INTUSERROLE == 1)
+                            if (comn.config.g_INTUSERROLE == (int)cls.operations.USERROLE.SUPERVISOR)
                             {
                                 mnuFileRename.Enabled = objOp.allowedOperation(ref UserOperations, 0);
                             }
@@ -302,7 +302,7 @@ namespace BrowseControl
                                 // The same operation-6 check as in the File menu. A denied index-0
                                 // node leaves both ids at zero, so the "nothing selected" branch
                                 // hides the teacher-only tools.
-                                if (tvwBC.SelectedNode.ImageIndex == 0 && comn.config.g_INTUSERROLE == 1)
+                                if (tvwBC.SelectedNode.ImageIndex == 0 && comn.config.g_INTUSERROLE == (int)cls.operations.USERROLE.SUPERVISOR)
                                 {
                                     if (!objOp.allowOperation(comn.config.g_INTOPERATOR, (int)cls.operations.OPERATIONS.OP_ALL))
                                     {
@@ -340,7 +340,7 @@ namespace BrowseControl
                         // The four internet items follow operation 3 for role 1. The permission
                         // pass at the end tests operation 3 again and also covers the schedule,
                         // Apply, Inherit and Clear items.
-                        if (comn.config.g_INTUSERROLE == 1)
+                        if (comn.config.g_INTUSERROLE == (int)cls.operations.USERROLE.SUPERVISOR)
                         {
                             mnuToolsInternet.Enabled = objOp.allowedOperation(ref UserOperations, 3);
                             mnuToolsInternetON.Enabled = objOp.allowedOperation(ref UserOperations, 3);
@@ -824,7 +824,7 @@ namespace BrowseControl
                     // what the branch enabled, and apart from Services it only ever disables. For
                     // example, an operator without operation 4 loses Shutdown, Restart and Boot
                     // even though the teacher branch had just enabled them.
-                    if (comn.config.g_INTUSERROLE == 1)
+                    if (comn.config.g_INTUSERROLE == (int)cls.operations.USERROLE.SUPERVISOR)
                     {
                         // Services is the one item set both ways by the pass: it is enabled
                         // exactly when operation 1 is allowed, whatever the branch did.
@@ -1170,7 +1170,7 @@ namespace BrowseControl
                         // For role 1, Add, Rename and Delete all follow operation 0. This
                         // overrides the Delete disable applied to an index-0 node during
                         // selection.
-                        if (comn.config.g_INTUSERROLE == 1)
+                        if (comn.config.g_INTUSERROLE == (int)cls.operations.USERROLE.SUPERVISOR)
                         {
                             mnuAdd.Enabled = objOp.allowedOperation(ref UserOperations, 0);
                             mnuRename.Enabled = objOp.allowedOperation(ref UserOperations, 0);
@@ -1429,7 +1429,7 @@ namespace BrowseControl
 
                     // Role-1 permission pass for the context menu. It uses the same operation
                     // numbers as the Tools pass, plus operation 0 for Rename.
-                    if (comn.config.g_INTUSERROLE == 1)
+                    if (comn.config.g_INTUSERROLE == (int)cls.operations.USERROLE.SUPERVISOR)
                     {
                         mnuServices.Enabled = objOp.allowedOperation(ref UserOperations, 1);
 
@@ -1529,7 +1529,7 @@ namespace BrowseControl
                     // Advanced menu: only role 1 changes anything. For other roles, the Users,
                     // Remote, Get Clients and Import items keep their state. The items are reached
                     // through comn.config.g_frmBC rather than through this instance.
-                    if (comn.config.g_INTUSERROLE == 1)
+                    if (comn.config.g_INTUSERROLE == (int)cls.operations.USERROLE.SUPERVISOR)
                     {
                         // The operation list is fetched again here, although it was already loaded
                         // at the start of the call.

@@ -725,7 +725,7 @@ namespace BrowseControl
                 //check to see if a user has operators role to perform administrative actions
                 //will be performed if node selected is a group or base group
                 //if role does not have permission the add menu will be disabled
-                if (comn.config.g_INTUSERROLE == 1)
+                if (comn.config.g_INTUSERROLE == (int)cls.operations.USERROLE.SUPERVISOR)
                 {
                     operations objOperator = new operations();
                     if (tvwBC.SelectedNode.ImageIndex == 0) //basegroup

@@ -42,7 +42,7 @@ namespace BrowseControl
             int intGroup = 0, intSystem = 0, intInternet = 0;
             bool blnChk = false;
             // objOpn is created only for role 1 users, so every use of it below sits behind a
-            // g_INTUSERROLE == 1 check that runs first.
+            // g_INTUSERROLE == (int)cls.operations.USERROLE.SUPERVISOR check that runs first.
             BrowseControl.cls.operations objOpn = null;
             string strOperations = "";
 
@@ -51,7 +51,7 @@ namespace BrowseControl
 
                 // The operator's operation list is fetched once here and passed by ref to every
                 // allowedOperation call below, so later checks need no second lookup.
-                if (comn.config.g_INTUSERROLE == 1)
+                if (comn.config.g_INTUSERROLE == (int)cls.operations.USERROLE.SUPERVISOR)
                 {
                     objOpn = new operations();
                     strOperations = objOpn.getUserOperations(comn.config.g_INTOPERATOR);
@@ -80,7 +80,7 @@ namespace BrowseControl
 
                                 // Role 1 users get Delete only if allowedOperation agrees. Every
                                 // other role always gets it for a group.
-                                if (comn.config.g_INTUSERROLE == 1)
+                                if (comn.config.g_INTUSERROLE == (int)cls.operations.USERROLE.SUPERVISOR)
                                     toolDelete.Enabled = objOpn.allowedOperation(ref strOperations, 0);
                                 else
                                     toolDelete.Enabled = true;
@@ -136,7 +136,7 @@ namespace BrowseControl
                                 // schedule lookup and the rights pass. The && order matters:
                                 // objOpn is null for other roles, and the role test stops the call
                                 // before it is reached.
-                                if (tvwBC.SelectedNode.ImageIndex.ToString() == "0" && comn.config.g_INTUSERROLE == 1 && !objOpn.allowOperation(comn.config.g_INTOPERATOR, (int)operations.operationList.opnBrowseControlAddGroup))
+                                if (tvwBC.SelectedNode.ImageIndex.ToString() == "0" && comn.config.g_INTUSERROLE == (int)cls.operations.USERROLE.SUPERVISOR && !objOpn.allowOperation(comn.config.g_INTOPERATOR, (int)operations.operationList.opnBrowseControlAddGroup))
                                 {
                                     inactiveMenuToolbar();
                                     return;
@@ -153,7 +153,7 @@ namespace BrowseControl
                                 }
                                 else
                                 {
-                                    if (comn.config.g_INTUSERROLE == 1)
+                                    if (comn.config.g_INTUSERROLE == (int)cls.operations.USERROLE.SUPERVISOR)
                                         toolDelete.Enabled = objOpn.allowedOperation(ref strOperations, 0);
                                     else
                                         toolDelete.Enabled = true;
@@ -198,7 +198,7 @@ namespace BrowseControl
                     // off the rest.
                     if (intGroup != 0)
                     {
-                        if (comn.config.g_INTUSERROLE == 1)
+                        if (comn.config.g_INTUSERROLE == (int)cls.operations.USERROLE.SUPERVISOR)
                         {
                             toolAddNew.Enabled = objOpn.allowedOperation(ref strOperations, 0);
                             toolRename.Enabled = objOpn.allowedOperation(ref strOperations, 0);
@@ -265,7 +265,7 @@ namespace BrowseControl
                         }
                         else
                         {
-                            if (comn.config.g_INTUSERROLE == 1)
+                            if (comn.config.g_INTUSERROLE == (int)cls.operations.USERROLE.SUPERVISOR)
                                 toolDelete.Enabled = !objOpn.allowedOperation(ref strOperations, 0);
                             else
                                 toolDelete.Enabled = true;
@@ -323,7 +323,7 @@ namespace BrowseControl
                 }
 
                 //user rights                    
-                if (comn.config.g_INTUSERROLE == 1)
+                if (comn.config.g_INTUSERROLE == (int)cls.operations.USERROLE.SUPERVISOR)
                 {
                     // This rights pass runs even when nothing was selected. It only ever disables,
                     // so a button turned off above stays off. One right, the internet scheduler,

@@ -188,7 +188,7 @@ namespace BrowseControl
                                     // Failing either check returns without adding the node.
                                     if (Convert.ToInt32(objTret.Tag) == 1)
                                     {
-                                        if (comn.config.g_INTUSERROLE != 0 && comn.config.g_INTUSERROLE != -1)
+                                        if (comn.config.g_INTUSERROLE != (int)cls.operations.USERROLE.ADMINISTRAOR && comn.config.g_INTUSERROLE != -1)
                                         {
                                             cls.operations objCheckOperation = new cls.operations();
                                             if (objCheckOperation.allowOperation(comn.config.g_INTOPERATOR, (int)cls.operations.OPERATIONS.OP_ALL) == false) { return; }

@@ -73,7 +73,7 @@ namespace BrowseControl
 
                 // Role 1 sees only the groups returned for the current operator; any other role
                 // sees every group.
-                if (comn.config.g_INTUSERROLE == 1)
+                if (comn.config.g_INTUSERROLE == (int)cls.operations.USERROLE.SUPERVISOR)
                 {
                     fillSourceAndDestinationOfUser(1);
                 }

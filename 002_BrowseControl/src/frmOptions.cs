@@ -88,7 +88,7 @@ namespace BrowseControl
 
                 // Role 1 gates General and Password on allowOperation for the current operator.
                 // Connection is added in every branch, so TabPages[0] below always exists.
-                if (config.g_INTUSERROLE == 1)
+                if (config.g_INTUSERROLE == (int)cls.operations.USERROLE.SUPERVISOR)
                 {
                     operations objOper = new operations();
                     if (objOper.allowOperation(config.g_INTOPERATOR, (int)cls.operations.UserOperation.GENERALSETTINGS) == true)
@@ -102,7 +102,7 @@ namespace BrowseControl
                     }
                     objOper = null;
                 }
-                else if (config.g_INTUSERROLE == 0)
+                else if (config.g_INTUSERROLE == (int)cls.operations.USERROLE.ADMINISTRAOR)
                 {
                     TabSettings.TabPages.Add(tabGeneral);
                     TabSettings.TabPages.Add(TabDBconnection);

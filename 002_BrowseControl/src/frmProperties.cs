@@ -64,7 +64,7 @@ namespace BrowseControl
 			// For role 1, operation 0 decides editing. If it is refused, both name boxes become
 			// read-only; if it is allowed, they are re-enabled only in mode 0, so mode 1 keeps the
 			// alias read-only.
-			if (comn.config.g_INTUSERROLE == 1)
+			if (comn.config.g_INTUSERROLE == (int)cls.operations.USERROLE.SUPERVISOR)
 			{ 
 				operations op = new operations();
 				if (!(op.allowOperation(comn.config.g_INTOPERATOR,(int)cls.operations.OPERATIONS.OP_MODIFY)))

@@ -900,7 +900,7 @@ namespace BrowseControl
 					// Only role 1 is restricted by per-operation permissions. Code 11 gates Add
 					// and the text box, 12 gates Remove, 13 both imports, 14 both exports, 15
 					// Manage and 25 Copy.
-					if (BrowseControl.comn.config.g_INTUSERROLE == 1) {
+					if (BrowseControl.comn.config.g_INTUSERROLE == (int)cls.operations.USERROLE.SUPERVISOR) {
 						BrowseControl.cls.operations objOperations = new BrowseControl.cls.operations();
 						string strOps = objOperations.getUserOperations(BrowseControl.comn.config.g_INTOPERATOR);
 
@@ -972,7 +972,7 @@ namespace BrowseControl
 			try {
 				// Enabled unconditionally first, then overwritten for role 1 by permission 11.
 				txtURL.Enabled = true;
-				if (comn.config.g_INTUSERROLE == 1) {
+				if (comn.config.g_INTUSERROLE == (int)cls.operations.USERROLE.SUPERVISOR) {
 					objOperations = new cls.operations();
 					strOps = objOperations.getUserOperations(comn.config.g_INTOPERATOR);
 					btnAdd.Enabled = objOperations.allowedOperation(ref strOps, 11);
@@ -1961,7 +1961,7 @@ namespace BrowseControl
 			try {
 				if ((e.KeyChar == '\r')) {
 					e.Handled = true;
-					if (BrowseControl.comn.config.g_INTUSERROLE != 0 & BrowseControl.comn.config.g_INTUSERROLE != -1) {
+					if (BrowseControl.comn.config.g_INTUSERROLE != (int)cls.operations.USERROLE.ADMINISTRAOR & BrowseControl.comn.config.g_INTUSERROLE != -1) {
 						BrowseControl.cls.operations objOperations = new BrowseControl.cls.operations();
 						if (!objOperations.allowOperation(BrowseControl.comn.config.g_INTOPERATOR, (int)cls.operations.UserOperation.URLLIST_ADD)) {
 							objOperations = null;
@@ -2180,7 +2180,7 @@ namespace BrowseControl
 		/// </summary>
 		private void txtURL_TextChanged(System.Object sender, System.EventArgs e)
 		{
-			if (BrowseControl.comn.config.g_INTUSERROLE != 0 & BrowseControl.comn.config.g_INTUSERROLE != -1) {
+			if (BrowseControl.comn.config.g_INTUSERROLE != (int)cls.operations.USERROLE.ADMINISTRAOR & BrowseControl.comn.config.g_INTUSERROLE != -1) {
 				BrowseControl.cls.operations objOperations = new BrowseControl.cls.operations();
 				if (!objOperations.allowOperation(BrowseControl.comn.config.g_INTOPERATOR, (int)cls.operations.UserOperation.URLLIST_ADD)) {
 					btnAdd.Enabled = false;
@@ -2343,7 +2343,7 @@ namespace BrowseControl
 						// After removal, Add is re-enabled for permitted roles and the text box is
 						// cleared, because the box may have held a removed URL copied in by a
 						// click.
-						if (BrowseControl.comn.config.g_INTUSERROLE != 0 & BrowseControl.comn.config.g_INTUSERROLE != -1) {
+						if (BrowseControl.comn.config.g_INTUSERROLE != (int)cls.operations.USERROLE.ADMINISTRAOR & BrowseControl.comn.config.g_INTUSERROLE != -1) {
 							BrowseControl.cls.operations objOperations = new BrowseControl.cls.operations();
 							if (!objOperations.allowOperation(BrowseControl.comn.config.g_INTOPERATOR, (int)cls.operations.UserOperation.URLLIST_ADD)) {
 								btnAdd.Enabled = false;

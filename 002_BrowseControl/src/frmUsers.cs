@@ -374,7 +374,7 @@ namespace BrowseControl
                 {
                     // Only when config.g_INTUSERROLE is 0 (the Administrator role value) does the
                     // code block deleting the row whose id equals config.g_INTOPERATOR.
-                    if (config.g_INTUSERROLE == 0)
+                    if (config.g_INTUSERROLE == (int)cls.operations.USERROLE.ADMINISTRAOR)
                     {
                         if (Convert.ToInt32(lvwUsers.SelectedItems[0].Tag) == config.g_INTOPERATOR)
                         {

@@ -569,7 +569,7 @@ namespace BrowseControl.cls
 
             try
             {
-                if (comn.config.g_INTUSERROLE != 0 & comn.config.g_INTUSERROLE != -1)
+                if (comn.config.g_INTUSERROLE != (int)cls.operations.USERROLE.ADMINISTRAOR & comn.config.g_INTUSERROLE != -1)
                 {
                     clsOprs = new operations();
                     clsOprs.allowOperation(comn.config.g_INTOPERATOR, (int)operations.OPERATIONS.OP_ALL);
@@ -734,7 +734,7 @@ namespace BrowseControl.cls
                 // left it open.
                 sqlDr.Close();
 
-                if ((Convert.ToInt32(nodMyNode.Tag) == 1 & comn.config.g_INTUSERROLE != 0 & comn.config.g_INTUSERROLE != -1))
+                if ((Convert.ToInt32(nodMyNode.Tag) == 1 & comn.config.g_INTUSERROLE != (int)cls.operations.USERROLE.ADMINISTRAOR & comn.config.g_INTUSERROLE != -1))
                 {
                     operations clsOprs = new operations();
                     if (clsOprs.allowOperation(comn.config.g_INTOPERATOR, (int)operations.OPERATIONS.OP_ALL))
@@ -819,7 +819,7 @@ namespace BrowseControl.cls
                     prmsorted.Value = 0;
                 }
                 //GETTING ALL COMPUTERS
-                if ((Convert.ToInt32(nodMyNode.Tag) == 1 & comn.config.g_INTUSERROLE != 0 & comn.config.g_INTUSERROLE != -1))
+                if ((Convert.ToInt32(nodMyNode.Tag) == 1 & comn.config.g_INTUSERROLE != (int)cls.operations.USERROLE.ADMINISTRAOR & comn.config.g_INTUSERROLE != -1))
                 {
                     operations clsOprs = new operations();
                     if (clsOprs.allowOperation(comn.config.g_INTOPERATOR, (int)operations.OPERATIONS.OP_ALL))
@@ -1031,7 +1031,7 @@ namespace BrowseControl.cls
                 }
                 sqlDr.Close();
 
-                if ((Convert.ToInt32(nodMyNode.Tag) == 1 & comn.config.g_INTUSERROLE == 1))
+                if ((Convert.ToInt32(nodMyNode.Tag) == 1 & comn.config.g_INTUSERROLE == (int)cls.operations.USERROLE.SUPERVISOR))
                 {
                     operations clsOprs = new operations();
                     if (clsOprs.allowOperation(comn.config.g_INTOPERATOR, (int)operations.OPERATIONS.OP_ALL))
@@ -1517,7 +1517,7 @@ namespace BrowseControl.cls
                 // sqlCmd lists subgroups. Role 1 with a nonzero operator gets the
                 // operator-specific procedures, and every role other than 1 gets
                 // SP_GET_GROUPSOFPARENT.
-                if (comn.config.g_INTUSERROLE == 1)
+                if (comn.config.g_INTUSERROLE == (int)cls.operations.USERROLE.SUPERVISOR)
                 {
                     if (comn.config.g_INTOPERATOR != 0)
                     {
@@ -1634,7 +1634,7 @@ namespace BrowseControl.cls
                 {
 
                     // Subgroup rows are listed only when the role is not 1.
-                    if (comn.config.g_INTUSERROLE != 1)
+                    if (comn.config.g_INTUSERROLE != (int)cls.operations.USERROLE.SUPERVISOR)
                     {
 
                         sqlDr = sqlCmd.ExecuteReader();
@@ -1669,7 +1669,7 @@ namespace BrowseControl.cls
                         // For the group with id 1, roles other than 0 and -1 see its leaves only
                         // when allowOperation(g_INTOPERATOR, OP_ALL) returns true. Otherwise the list
                         // holds just the subgroup rows.
-                        if (Convert.ToInt32(prmGroup.Value) == 1 & comn.config.g_INTUSERROLE != 0 & comn.config.g_INTUSERROLE != -1)
+                        if (Convert.ToInt32(prmGroup.Value) == 1 & comn.config.g_INTUSERROLE != (int)cls.operations.USERROLE.ADMINISTRAOR & comn.config.g_INTUSERROLE != -1)
                         {
                             operations clsOprs = new operations();
                             if (clsOprs.allowOperation(comn.config.g_INTOPERATOR, (int)operations.OPERATIONS.OP_ALL))
@@ -1952,7 +1952,7 @@ namespace BrowseControl.cls
 
                 prmGroup.Value = strGroupTag.Trim();
                 // Role 1 sends g_INTOPERATOR as OPERATOR_ID, and every other role sends 0.
-                if (comn.config.g_INTUSERROLE == 1)
+                if (comn.config.g_INTUSERROLE == (int)cls.operations.USERROLE.SUPERVISOR)
                 {
                     prmParent.Value = comn.config.g_INTOPERATOR;
                 }

@@ -1632,7 +1632,7 @@ namespace BrowseControl.comn
 
                 // Role 1 passes the current operator's ID, config.g_INTOPERATOR; every other role
                 // passes 0.
-                if (config.g_INTUSERROLE == 1)
+                if (config.g_INTUSERROLE == (int)cls.operations.USERROLE.SUPERVISOR)
                 {
                     prmOpID.Value = config.g_INTOPERATOR;
                 }
@@ -2088,7 +2088,7 @@ namespace BrowseControl.comn
                     // A role 1 operator gets each menu enabled or hidden according to a permission
                     // string; other roles keep every menu, and only the import item depends on the
                     // mode.
-                    if (config.g_INTUSERROLE == 1)
+                    if (config.g_INTUSERROLE == (int)cls.operations.USERROLE.SUPERVISOR)
                     {
                         optOperations = new operations();
                         
