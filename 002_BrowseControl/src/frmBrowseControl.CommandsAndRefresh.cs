@@ -490,7 +490,7 @@ namespace BrowseControl
                             // run one at a time.
                             lock (typeof(refreshDelegate))
                             {
-                                if (comn.config.g_INTBCMODE == 1)
+                                if (comn.config.g_INTBCMODE == (int)cls.dataProcess.bcMode.bcUserMode)
                                 {
                                     comn.config.g_frmBC.Invoke(delUpdateViewUser, intComputerId);
                                 }
@@ -508,7 +508,7 @@ namespace BrowseControl
                                 // returned by getComputerUsersDisconnected for this computer gets
                                 // its own Invoke of delUpdateViewUser. In other modes only the
                                 // computer id is refreshed.
-                                if (comn.config.g_INTBCMODE == 1)
+                                if (comn.config.g_INTBCMODE == (int)cls.dataProcess.bcMode.bcUserMode)
                                 {
                                     //get users from the computer and refresh each of them..
                                     objComputer = objNode.getComputerUsersDisconnected(intComputerId);
@@ -538,7 +538,7 @@ namespace BrowseControl
                     {
                         lock (typeof(refreshDelegate))
                         {
-                            if (comn.config.g_INTBCMODE == 1)
+                            if (comn.config.g_INTBCMODE == (int)cls.dataProcess.bcMode.bcUserMode)
                             {
                                 comn.config.g_frmBC.Invoke(delUpdateViewUser, intComputerId);
                             }

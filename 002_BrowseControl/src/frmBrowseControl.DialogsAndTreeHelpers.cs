@@ -723,7 +723,7 @@ namespace BrowseControl
                     // When config.g_INTBCMODE is 1, the record comes from GetOneUser, with
                     // different column names. In that case SystemTag is the passed tag itself;
                     // otherwise it is read from COMPUTER_ID.
-                    if (config.g_INTBCMODE == 1)
+                    if (config.g_INTBCMODE == (int)cls.dataProcess.bcMode.bcUserMode)
                     {
                         reader = objNode.GetOneUser(strTag);
                         // With several rows the last one's values win. With no rows the fields

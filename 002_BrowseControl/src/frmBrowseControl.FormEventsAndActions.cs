@@ -44,7 +44,7 @@ namespace BrowseControl
                 lvwBC.ListViewItemSorter = m_lvwColumnSorter;
 
                 // In user mode the leaves are users, drawn from the user image lists.
-                if (config.g_INTBCMODE == 1)
+                if (config.g_INTBCMODE == (int)cls.dataProcess.bcMode.bcUserMode)
                 {
                     tvwBC.ImageList = ilsUser;
                     lvwBC.SmallImageList = ilsUserSmall;
@@ -275,7 +275,7 @@ namespace BrowseControl
                 }
                 else
                 {
-                    bool blnDeleted = config.g_INTBCMODE == 1 ? objNode.deleteUser(strTag) : objNode.deleteSystem(strTag);
+                    bool blnDeleted = config.g_INTBCMODE == (int)cls.dataProcess.bcMode.bcUserMode ? objNode.deleteUser(strTag) : objNode.deleteSystem(strTag);
                     if (!blnDeleted)
                     {
                         MessageBox.Show("Cannot delete " + strName + "...!", config.g_cSTRMSGTITLE, MessageBoxButtons.OK, MessageBoxIcon.Asterisk);

@@ -27,7 +27,7 @@ namespace BrowseControl
                 var lvw = lvwBC.Items[e.Item];
                 // In mode 1, items with image index 3 or 4 can never be renamed, whatever the
                 // operator's role.
-                if (comn.config.g_INTBCMODE == 1)
+                if (comn.config.g_INTBCMODE == (int)cls.dataProcess.bcMode.bcUserMode)
                 {
                     if (lvw.ImageIndex == 3 | lvw.ImageIndex == 4)
                     {
@@ -602,12 +602,12 @@ namespace BrowseControl
                     // every other view.
                     if (lvwBC.View == System.Windows.Forms.View.LargeIcon)
                     {
-                        if (comn.config.g_INTBCMODE == 1)
+                        if (comn.config.g_INTBCMODE == (int)cls.dataProcess.bcMode.bcUserMode)
                             ils = ilsUserLarge;
                         else
                             ils = ilsLvwLarge;
                     }
-                    else if (comn.config.g_INTBCMODE == 1)
+                    else if (comn.config.g_INTBCMODE == (int)cls.dataProcess.bcMode.bcUserMode)
                         ils = ilsUserSmall;
                     else
                         ils = ilsLvwSmall;

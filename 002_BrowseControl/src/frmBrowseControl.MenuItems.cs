@@ -227,7 +227,7 @@ namespace BrowseControl
 
                         // When g_INTBCMODE is 1, group rename is off for everyone. Otherwise it
                         // follows operation 0 for role 1 and is on for other roles.
-                        if (comn.config.g_INTBCMODE == 1)
+                        if (comn.config.g_INTBCMODE == (int)cls.dataProcess.bcMode.bcUserMode)
                         {
                             mnuFileRename.Enabled = false;
                         }
@@ -518,7 +518,7 @@ namespace BrowseControl
                         // With g_INTBCMODE 1 the lookup goes through internetSettingUser, and
                         // otherwise through internetSetting. Both take the same ids, and both
                         // results are read the same way.
-                        if (comn.config.g_INTBCMODE == 1)
+                        if (comn.config.g_INTBCMODE == (int)cls.dataProcess.bcMode.bcUserMode)
                         {
                             mapGrp = objSHset.internetSettingUser(TeacherId, GroupId);
                         }
@@ -692,7 +692,7 @@ namespace BrowseControl
 
                         // Whatever case ran above, the schedule item ends disabled for a group.
                         mnuToolsInternetSch.Enabled = false;
-                        if (comn.config.g_INTBCMODE == 1)
+                        if (comn.config.g_INTBCMODE == (int)cls.dataProcess.bcMode.bcUserMode)
                         {
                             mapGrp = objSHset.internetSettingUser(TeacherId, GroupId);
                         }
@@ -743,7 +743,7 @@ namespace BrowseControl
                             // When g_INTBCMODE is 1, GSI is always visible but enabled only when
                             // getUserLoginCount returns exactly 1. For example, a count of 0 or 2
                             // shows it greyed out. In the other mode it is always enabled.
-                            if (comn.config.g_INTBCMODE == 1)
+                            if (comn.config.g_INTBCMODE == (int)cls.dataProcess.bcMode.bcUserMode)
                             {
                                 if (objNode.getUserLoginCount(GroupId) == 1)
                                 {
@@ -1141,7 +1141,7 @@ namespace BrowseControl
                         }
 
 
-                        if (comn.config.g_INTBCMODE == 1)
+                        if (comn.config.g_INTBCMODE == (int)cls.dataProcess.bcMode.bcUserMode)
                         {
                             mapGrp = objSHset.internetSettingUser(TeacherId, GroupId);
                         }
@@ -1329,7 +1329,7 @@ namespace BrowseControl
 
                         // The schedule item ends disabled for groups, whichever case ran above.
                         mnuInternetSCH.Enabled = false;
-                        if (comn.config.g_INTBCMODE == 1)
+                        if (comn.config.g_INTBCMODE == (int)cls.dataProcess.bcMode.bcUserMode)
                         {
                             mapGrp = objSHset.internetSettingUser(TeacherId, GroupId);
                         }
@@ -1381,7 +1381,7 @@ namespace BrowseControl
 
                             // The same GSI rule as the Tools menu: with g_INTBCMODE 1, it is
                             // enabled only when exactly one user login is counted.
-                            if (comn.config.g_INTBCMODE == 1)
+                            if (comn.config.g_INTBCMODE == (int)cls.dataProcess.bcMode.bcUserMode)
                             {
                                 if (objNode.getUserLoginCount(GroupId) == 1)
                                 {
@@ -1410,7 +1410,7 @@ namespace BrowseControl
 
                         // With g_INTBCMODE 1, group rename is off. For role 1, the permission pass
                         // below can still turn it off when the mode allows it.
-                        if (comn.config.g_INTBCMODE == 1)
+                        if (comn.config.g_INTBCMODE == (int)cls.dataProcess.bcMode.bcUserMode)
                         {
                             mnuRename.Enabled = false;
                         }
@@ -1614,7 +1614,7 @@ namespace BrowseControl
                         }
                         else
                         {
-                            if (comn.config.g_INTBCMODE == 1)
+                            if (comn.config.g_INTBCMODE == (int)cls.dataProcess.bcMode.bcUserMode)
                             {
                                 if (mnuExists)
                                 {

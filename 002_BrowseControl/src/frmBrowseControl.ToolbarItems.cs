@@ -259,7 +259,7 @@ namespace BrowseControl
                         // In mode 1 only Rename is disabled here. In other modes Delete is set
                         // from the rights check, but blnChk below overrides whichever value Delete
                         // got.
-                        if (comn.config.g_INTBCMODE == 1)
+                        if (comn.config.g_INTBCMODE == (int)cls.dataProcess.bcMode.bcUserMode)
                         {
                             toolRename.Enabled = false;
                         }
@@ -397,7 +397,7 @@ namespace BrowseControl
             try
             {
                 //get active settings 
-                if (comn.config.g_INTBCMODE == 1)
+                if (comn.config.g_INTBCMODE == (int)cls.dataProcess.bcMode.bcUserMode)
                     fbdrBC = objSHset.ActiveScheduleUser(intGroup, intSystem);
                 else
                     fbdrBC = objSHset.ActiveSchedule(intGroup, intSystem);

@@ -56,7 +56,7 @@ namespace BrowseControl
             {
                 // When g_INTBCMODE is 1 the label speaks of users, matching FillConnections, which
                 // reads ADDTOGROUP_USER in that mode instead of ADDTOGROUP.
-                if (config.g_INTBCMODE == 1)
+                if (config.g_INTBCMODE == (int)cls.dataProcess.bcMode.bcUserMode)
                 {
                     lblNewaddsystem.Text = "Put newly added USERS to the group:";
                 }
@@ -268,7 +268,7 @@ namespace BrowseControl
                 colGroups = config.g_objOptions.getConn();
                 while (colGroups.Read())
                 {
-                    if (config.g_INTBCMODE == 1)
+                    if (config.g_INTBCMODE == (int)cls.dataProcess.bcMode.bcUserMode)
                     {
                         m_intGroupID = Convert.ToInt32(colGroups["ADDTOGROUP_USER"]);
                     }

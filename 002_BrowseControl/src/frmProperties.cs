@@ -46,7 +46,7 @@ namespace BrowseControl
 			btnApply.Enabled = false;
 			// Mode 1 relabels the computer box for users and leaves the alias read-only as
 			// designed. Any other mode turns the alias into an editable, bordered white field.
-			if (comn.config.g_INTBCMODE == 1)
+			if (comn.config.g_INTBCMODE == (int)cls.dataProcess.bcMode.bcUserMode)
 			{
 				lblAlias.Text = "User";
 				lblSys.Text = "System(s)";

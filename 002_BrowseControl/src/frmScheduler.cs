@@ -205,7 +205,7 @@ namespace BrowseControl
                 {
                     // for internet scheduler
 
-					if (config.g_INTBCMODE == 1)
+					if (config.g_INTBCMODE == (int)cls.dataProcess.bcMode.bcUserMode)
 					{
 						dr = m_objSch.ActiveScheduleUser(m_intSchGroup, 0);
 					}

@@ -643,7 +643,7 @@ namespace BrowseControl
                     // config.g_INTBCMODE selects the procedure: mode 1 uses
                     // INSERT_USERGROUP_WHITELIST and any other value uses INSERT_GROUP_WHITELIST.
                     // Both get the same three parameters in the same order.
-                    if ((config.g_INTBCMODE == 1))
+                    if ((config.g_INTBCMODE == (int)cls.dataProcess.bcMode.bcUserMode))
                     {
                         objCommand = new FbCommand("INSERT_USERGROUP_WHITELIST", objConn);
                     }
@@ -745,7 +745,7 @@ namespace BrowseControl
                 {
                     objConn = new FbConnection(conn.bConnection.connectionString);
                     objConn.Open();
-                    if ((config.g_INTBCMODE == 1))
+                    if ((config.g_INTBCMODE == (int)cls.dataProcess.bcMode.bcUserMode))
                     {
                         objCommand = new FbCommand("INSERT_USERGROUP_BLACKLIST", objConn);
                     }

@@ -264,7 +264,7 @@ namespace BrowseControl.cls
                 // In user mode (1), the recursive UserExists walks every subgroup. A single user
                 // anywhere below blocks the delete, and the method returns before any connection
                 // is opened.
-                if ((comn.config.g_INTBCMODE == 1) & (UserExists(Convert.ToInt32(strGroupId))))
+                if ((comn.config.g_INTBCMODE == (int)cls.dataProcess.bcMode.bcUserMode) & (UserExists(Convert.ToInt32(strGroupId))))
                 {
                     MessageBox.Show("Cannot delete the group " + strGroup + ". It contains child users.", comn.config.g_cSTRMSGTITLE, MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
                     return false;
@@ -1500,7 +1500,7 @@ namespace BrowseControl.cls
                 // sqlCmd1 lists the group's leaves: GET_USERS in user mode (1) and GET_COMPUTERS
                 // otherwise. Its SORTED value is fixed at 0 below, so leaf order comes from the
                 // procedure and the column sorter, not from the tree's sort flag.
-                if (comn.config.g_INTBCMODE == 1)
+                if (comn.config.g_INTBCMODE == (int)cls.dataProcess.bcMode.bcUserMode)
                 {
                     sqlCmd1 = new FbCommand("GET_USERS", sqlConn);
                 }
@@ -1521,7 +1521,7 @@ namespace BrowseControl.cls
                 {
                     if (comn.config.g_INTOPERATOR != 0)
                     {
-                        if (comn.config.g_INTBCMODE == 1)
+                        if (comn.config.g_INTBCMODE == (int)cls.dataProcess.bcMode.bcUserMode)
                         {
                             sqlCmd = new FbCommand("SP_GET_GROUPSOFOPERATOR_USER", sqlConn);
                         }
@@ -1559,7 +1559,7 @@ namespace BrowseControl.cls
                 // what is listed.
                 if (strSysTag != "")
                 {
-                    if (comn.config.g_INTBCMODE == 1)
+                    if (comn.config.g_INTBCMODE == (int)cls.dataProcess.bcMode.bcUserMode)
                     {
                         // GetOneUser opens its own connection for this reader, separate from
                         // sqlConn.
@@ -1685,7 +1685,7 @@ namespace BrowseControl.cls
                                         // COMPUTER_NAMES, IPADDRESSES and LOGIN_DESCRIPTION, while
                                         // computer rows show COMPUTER_NAME, IP_ADDRESS and
                                         // CONNECTIONSTATUS.
-                                        if (comn.config.g_INTBCMODE == 1)
+                                        if (comn.config.g_INTBCMODE == (int)cls.dataProcess.bcMode.bcUserMode)
                                         {
                                             if (Convert.ToInt32(sqlDr1["LOGIN_COUNT"]) > 0)
                                             {
@@ -1758,7 +1758,7 @@ namespace BrowseControl.cls
                             {
                                 while (sqlDr1.Read())
                                 {
-                                    if (comn.config.g_INTBCMODE == 1)
+                                    if (comn.config.g_INTBCMODE == (int)cls.dataProcess.bcMode.bcUserMode)
                                     {
                                         if (Convert.ToInt32(sqlDr1["LOGIN_COUNT"]) > 0)
                                         {

@@ -29,7 +29,7 @@ namespace BrowseControl.cls
                 bcConFb.Open();
                 // In user mode the same intComputerIdVal argument is bound as @USER_ID rather than
                 // @COMPUTER_ID, so callers pass a user id in that mode.
-                if (comn.config.g_INTBCMODE == 1)
+                if (comn.config.g_INTBCMODE == (int)cls.dataProcess.bcMode.bcUserMode)
                 {
                     bcCmdFb = new FirebirdSql.Data.FirebirdClient.FbCommand("GET_LOCK_USER", bcConFb);
                     bcCmdFb.CommandType = System.Data.CommandType.StoredProcedure;
@@ -88,7 +88,7 @@ namespace BrowseControl.cls
             try
             {   bcConFb = new FirebirdSql.Data.FirebirdClient.FbConnection(conn.bConnection.connectionString);
                 bcConFb.Open();
-                if (comn.config.g_INTBCMODE == 1)
+                if (comn.config.g_INTBCMODE == (int)cls.dataProcess.bcMode.bcUserMode)
                 {
                     bcCmdFb = new FirebirdSql.Data.FirebirdClient.FbCommand("UPDATE_DEVICE_LOCK_USER", bcConFb);
                     bcCmdFb.CommandType = System.Data.CommandType.StoredProcedure;
@@ -143,7 +143,7 @@ namespace BrowseControl.cls
             try
             {   bcConFb = new FirebirdSql.Data.FirebirdClient.FbConnection(conn.bConnection.connectionString);
                 bcConFb.Open();
-                if (comn.config.g_INTBCMODE == 1)
+                if (comn.config.g_INTBCMODE == (int)cls.dataProcess.bcMode.bcUserMode)
                 {
                     bcCmdFb = new FirebirdSql.Data.FirebirdClient.FbCommand("GET_LOCK_GROUP_USERS", bcConFb);
                 }
@@ -194,7 +194,7 @@ namespace BrowseControl.cls
             {   bdrDataReader = getSubLocks(intGroupVal.ToString());
                 while (bdrDataReader.Read())
                 {   int intIteratedVal, intBlockVal;
-                    if (comn.config.g_INTBCMODE == 1)
+                    if (comn.config.g_INTBCMODE == (int)cls.dataProcess.bcMode.bcUserMode)
                     {   intIteratedVal = Convert.ToInt32(bdrDataReader["USER_ID"]);
                     }
                     else

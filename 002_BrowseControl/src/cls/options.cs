@@ -75,7 +75,7 @@ namespace BrowseControl.cls
                 // g_INTBCMODE chooses the procedure: a value of 1 runs SP_GET_GROUPS_OPERATOR_USER
                 // and any other value runs SP_GET_GROUPS_OPERATOR. Both are called with the same
                 // two parameters.
-                if (comn.config.g_INTBCMODE == 1) myCommand = new FbCommand("SP_GET_GROUPS_OPERATOR_USER", myConnection);
+                if (comn.config.g_INTBCMODE == (int)cls.dataProcess.bcMode.bcUserMode) myCommand = new FbCommand("SP_GET_GROUPS_OPERATOR_USER", myConnection);
                 else myCommand = new FbCommand("SP_GET_GROUPS_OPERATOR", myConnection);
                 myCommand.CommandType = System.Data.CommandType.StoredProcedure;
                 myCommand.Parameters.Add(parOpId);

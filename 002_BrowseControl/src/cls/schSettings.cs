@@ -303,7 +303,7 @@ namespace BrowseControl.cls
 				// Mode 1 treats intComputerIdVal as a user id, and any other mode value, including
 				// 0, treats it as a computer id. The second parameter is created in each branch so
 				// its name matches the chosen procedure.
-				if (comn.config.g_INTBCMODE == 1) 
+				if (comn.config.g_INTBCMODE == (int)cls.dataProcess.bcMode.bcUserMode) 
 				{
 					cmdSchedulerSel = new FbCommand("CLEAR_INTERNETSETTINGS_USER", connSchedulerSel);
 					prmIntCompId = new FbParameter("@USER_ID", FbDbType.Integer);
@@ -401,7 +401,7 @@ namespace BrowseControl.cls
 
 				cmdSchedulerSel = new FbCommand("INTERNET_ONOFF", connSchedulerSel);
 
-				if (comn.config.g_INTBCMODE == 1) 
+				if (comn.config.g_INTBCMODE == (int)cls.dataProcess.bcMode.bcUserMode) 
 				{
 					cmdSchedulerSel = new FbCommand("INTERNET_ONOFF_USER", connSchedulerSel);
 				}
@@ -416,7 +416,7 @@ namespace BrowseControl.cls
 				// Exactly one id parameter is attached, matching the chosen procedure.
 				// intSystemIdval is assigned to both, but only the attached one reaches the
 				// database.
-				if (comn.config.g_INTBCMODE == 1)
+				if (comn.config.g_INTBCMODE == (int)cls.dataProcess.bcMode.bcUserMode)
 				    cmdSchedulerSel.Parameters.Add(prmIntUserId);
 				else
 					cmdSchedulerSel.Parameters.Add(prmIntCompId);
@@ -693,7 +693,7 @@ namespace BrowseControl.cls
 				connSchSel = new FbConnection(bConnection.connectionString); 
 				connSchSel.Open();
 
-				if (comn.config.g_INTBCMODE == 1)
+				if (comn.config.g_INTBCMODE == (int)cls.dataProcess.bcMode.bcUserMode)
 				{
 					cmdSchSel = new FbCommand("GET_USERGROUP_SCHEDULER", connSchSel);
 				}
@@ -844,7 +844,7 @@ namespace BrowseControl.cls
 				connSchSel = new FbConnection(bConnection.connectionString); 
 				connSchSel.Open();
 
-				if (comn.config.g_INTBCMODE == 1)
+				if (comn.config.g_INTBCMODE == (int)cls.dataProcess.bcMode.bcUserMode)
 				{
 					cmdSchSel = new FbCommand("UPDATE_SCH_GROUP_USER", connSchSel);
 				}
@@ -939,7 +939,7 @@ namespace BrowseControl.cls
 				connSchSel = new FbConnection(bConnection.connectionString); 
 				connSchSel.Open();
 
-				if (comn.config.g_INTBCMODE == 1)
+				if (comn.config.g_INTBCMODE == (int)cls.dataProcess.bcMode.bcUserMode)
 				{
 					cmdSchSel = new FbCommand("DELETE_USERGROUP_SCHEDULER", connSchSel);
 				}
@@ -1019,7 +1019,7 @@ namespace BrowseControl.cls
 				connSchSel = new FbConnection(bConnection.connectionString); 
 				connSchSel.Open();
 
-				if (comn.config.g_INTBCMODE == 1)
+				if (comn.config.g_INTBCMODE == (int)cls.dataProcess.bcMode.bcUserMode)
 				{
 					cmdSchSel = new FbCommand("INSERT_USERGROUP_SCHEDULER", connSchSel);
 				}

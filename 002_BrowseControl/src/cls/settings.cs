@@ -596,7 +596,7 @@ namespace BrowseControl.cls
                 dbConn.Open();
                 // When comn.config.g_INTBCMODE is 1, the copy runs through COPY_SETTING_USER, and
                 // otherwise through COPY_SETTING. Both receive the same four parameters.
-                if (comn.config.g_INTBCMODE == 1)
+                if (comn.config.g_INTBCMODE == (int)cls.dataProcess.bcMode.bcUserMode)
                     dbCmd = new FbCommand("COPY_SETTING_USER", dbConn);
                 else
                     dbCmd = new FbCommand("COPY_SETTING", dbConn);

@@ -150,7 +150,7 @@ namespace BrowseControl.cls
                 // Mode 1 targets users. For example, with g_INTBCMODE 1 and intSystemIdVal 7 the
                 // call runs UPDATE_USER_TIMER with @USER_ID 7, while any other mode value runs
                 // UPDATE_TIMER with @COMPUTER_ID 7.
-                if (config.g_INTBCMODE == 1)
+                if (config.g_INTBCMODE == (int)cls.dataProcess.bcMode.bcUserMode)
                 {
                     cmd = new FbCommand("UPDATE_USER_TIMER", cnn);
                     param2 = new FbParameter("@USER_ID", FbDbType.Integer);

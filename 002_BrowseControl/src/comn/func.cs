@@ -2068,7 +2068,7 @@ namespace BrowseControl.comn
 
                     // Import is offered only in mode 1; for role 1 the gIMPORT permission decides
                     // it again further down.
-                    if (config.g_INTBCMODE == 1)
+                    if (config.g_INTBCMODE == (int)cls.dataProcess.bcMode.bcUserMode)
                     {
                         config.g_frmBC.mnuToolsImport.Enabled = true;
                         config.g_frmBC.mnuToolsImport.Visible = true;
@@ -2201,7 +2201,7 @@ namespace BrowseControl.comn
                             config.g_frmBC.mnuToolsImport.Visible = false;
                             config.g_frmBC.toolStripSeparator18.Visible = false;
                         }
-                        else if (config.g_INTBCMODE == 1)
+                        else if (config.g_INTBCMODE == (int)cls.dataProcess.bcMode.bcUserMode)
                         {
                             if (blnAdvMenuAvailable == true)
                             {
@@ -2238,7 +2238,7 @@ namespace BrowseControl.comn
                     {
                         // Without role 1, only the mode decides whether import and its separator
                         // are shown.
-                        if (config.g_INTBCMODE == 1)
+                        if (config.g_INTBCMODE == (int)cls.dataProcess.bcMode.bcUserMode)
                         {
                             config.g_frmBC.toolStripSeparator18.Visible = true;
                             config.g_frmBC.mnuToolsImport.Visible = true;
@@ -2320,7 +2320,7 @@ namespace BrowseControl.comn
                 config.g_frmBC.mnuAdvUsers.Visible = true;
                 config.g_frmBC.mnuAdvUsers.Enabled = true;
 
-                if (config.g_INTBCMODE == 1)
+                if (config.g_INTBCMODE == (int)cls.dataProcess.bcMode.bcUserMode)
                 {
                     config.g_frmBC.mnuToolsImport.Enabled = true;
                     config.g_frmBC.toolStripSeparator18.Visible = true;
