@@ -125,6 +125,19 @@ namespace BrowseControl.Tests
             return lstTexts;
         }
 
+        /// <summary>Opens strFile in the file dialog when it shows, shortly after this call.</summary>
+        public static void OpeningFile(FileDialog dlg, string strFile)
+        {
+            var tmr = new Timer { Interval = 300 };
+            tmr.Tick += (s, e) =>
+            {
+                tmr.Dispose();
+                ((ComboBox)typeof(FileDialog).GetField("fileNameComboBox", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(dlg)).Text = strFile;
+                typeof(FileDialog).GetMethod("OnClickOpenSaveButton", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(dlg, new object[] { null, EventArgs.Empty });
+            };
+            tmr.Start();
+        }
+
         /// <summary>Runs SQL with parameters p0, p1, ... on the console's database and returns the first value.</summary>
         public static object Sql(string strSql, params object[] aobjValues)
         {

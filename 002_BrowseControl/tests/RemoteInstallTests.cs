@@ -175,15 +175,7 @@ namespace BrowseControl.Tests
                 // An imported line that starts with a space gives its name, not an empty row.
                 string strList = Path.Combine(m_strDir, "pcs.txt");
                 File.WriteAllLines(strList, new[] { " pc05" });
-                var ofd = (OpenFileDialog)typeof(frmGetClients).GetField("OFD", Any).GetValue(frm);
-                var tmr = new System.Windows.Forms.Timer { Interval = 300 };
-                tmr.Tick += (s, e) =>
-                {
-                    tmr.Dispose();
-                    ((ComboBox)typeof(FileDialog).GetField("fileNameComboBox", Any).GetValue(ofd)).Text = strList;
-                    typeof(FileDialog).GetMethod("OnClickOpenSaveButton", Any).Invoke(ofd, new object[] { null, EventArgs.Empty });
-                };
-                tmr.Start();
+                ConsoleSession.OpeningFile((OpenFileDialog)typeof(frmGetClients).GetField("OFD", Any).GetValue(frm), strList);
                 Assert.Equal(new[] { "Successfully imported Computer List" }, ConsoleSession.Closing(() => typeof(frmGetClients).GetMethod("btnImport_Click", Any).Invoke(frm, new object[] { null, EventArgs.Empty })));
                 Assert.Equal(new[] { "PC02", "PC05" }, find<ListView>(frm, "lvwComputers").Items.Cast<ListViewItem>().Select(i => i.Text.ToUpper()).OrderBy(t => t));
                 Assert.Equal(new[] { "Please enter client password...!" }, ConsoleSession.Closing(find<Button>(frm, "btnOk").PerformClick));

@@ -310,15 +310,7 @@ namespace BrowseControl.Tests
         /// <summary>Clicks Browse and, in the file dialog that opens, opens the file.</summary>
         private static void Browse(frmSettings f, string strFile)
         {
-            OpenFileDialog ofd = Field<OpenFileDialog>(f, "OFD");
-            var tmr = new Timer { Interval = 300 };
-            tmr.Tick += (s, e) =>
-            {
-                tmr.Dispose();
-                Field<ComboBox>(ofd, "fileNameComboBox").Text = strFile;
-                typeof(FileDialog).GetMethod("OnClickOpenSaveButton", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(ofd, new object[] { null, EventArgs.Empty });
-            };
-            tmr.Start();
+            ConsoleSession.OpeningFile(Field<OpenFileDialog>(f, "OFD"), strFile);
             Click(f, "btnBrowse");
         }
 
