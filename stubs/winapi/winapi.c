@@ -18,6 +18,7 @@
 #include <dirent.h>
 #include <dlfcn.h>
 #include <errno.h>
+#include <stdarg.h>
 #include <stdint.h>
 #include <stdio.h>
 #include <string.h>
@@ -178,30 +179,47 @@ static int connect_share(const char *dir, const char *remote)
     return symlink(target, root) == 0 ? 0 : ERROR_BAD_NET_NAME;
 }
 
-int WNetAddConnection2A(NETRESOURCEA *lpNetResource, const char *lpPassword, const char *lpUserName, int dwFlags)
+/* The folder of this library, where remote-pc.log is kept ("." when it can't be found). */
+static void library_dir(char *dir, size_t size)
 {
     Dl_info info;
-    char path[4096] = "remote-pc.log";
-    char dir[4096] = ".";
     char *slash;
-    int ret;
-    time_t now = time(NULL);
+    if (dladdr((void *)library_dir, &info) && info.dli_fname && (slash = strrchr(info.dli_fname, '/')))
+        snprintf(dir, size, "%.*s", (int)(slash - info.dli_fname), info.dli_fname);
+    else
+        snprintf(dir, size, ".");
+}
+
+/* Appends one time-stamped line to remote-pc.log in dir. */
+static void remote_log(const char *dir, const char *format, ...)
+{
+    char path[4200];
     char stamp[32];
+    time_t now = time(NULL);
+    va_list args;
     FILE *log;
-    if (dladdr((void *)WNetAddConnection2A, &info) && info.dli_fname && (slash = strrchr(info.dli_fname, '/')))
-    {
-        snprintf(dir, sizeof dir, "%.*s", (int)(slash - info.dli_fname), info.dli_fname);
-        snprintf(path, sizeof path, "%s/remote-pc.log", dir);
-    }
+    snprintf(path, sizeof path, "%s/remote-pc.log", dir);
     strftime(stamp, sizeof stamp, "%Y-%m-%d %H:%M:%S", localtime(&now));
     if ((log = fopen(path, "a")))
     {
-        fprintf(log, "%s WNetAddConnection2 remote=%s local=%s user=%s password=%s flags=%d\n", stamp,
-                lpNetResource->lpRemoteName ? lpNetResource->lpRemoteName : "",
-                lpNetResource->lpLocalName ? lpNetResource->lpLocalName : "",
-                lpUserName ? lpUserName : "", lpPassword ? "(given)" : "(none)", dwFlags);
+        fprintf(log, "%s ", stamp);
+        va_start(args, format);
+        vfprintf(log, format, args);
+        va_end(args);
+        fputc('\n', log);
         fclose(log);
     }
+}
+
+int WNetAddConnection2A(NETRESOURCEA *lpNetResource, const char *lpPassword, const char *lpUserName, int dwFlags)
+{
+    char dir[4096];
+    int ret;
+    library_dir(dir, sizeof dir);
+    remote_log(dir, "WNetAddConnection2 remote=%s local=%s user=%s password=%s flags=%d",
+               lpNetResource->lpRemoteName ? lpNetResource->lpRemoteName : "",
+               lpNetResource->lpLocalName ? lpNetResource->lpLocalName : "",
+               lpUserName ? lpUserName : "", lpPassword ? "(given)" : "(none)", dwFlags);
     if ((ret = connect_share(dir, lpNetResource->lpRemoteName)) != 0)
         errno = ret;
     return ret;
@@ -209,21 +227,10 @@ int WNetAddConnection2A(NETRESOURCEA *lpNetResource, const char *lpPassword, con
 
 int WNetCancelConnection2A(const char *lpName, int dwFlags, int fForce)
 {
-    Dl_info info;
-    char path[4096] = "remote-pc.log";
+    char dir[4096];
     char name[256], root[300];
-    char *slash;
-    time_t now = time(NULL);
-    char stamp[32];
-    FILE *log;
-    if (dladdr((void *)WNetCancelConnection2A, &info) && info.dli_fname && (slash = strrchr(info.dli_fname, '/')))
-        snprintf(path, sizeof path, "%.*s/remote-pc.log", (int)(slash - info.dli_fname), info.dli_fname);
-    strftime(stamp, sizeof stamp, "%Y-%m-%d %H:%M:%S", localtime(&now));
-    if ((log = fopen(path, "a")))
-    {
-        fprintf(log, "%s WNetCancelConnection2 name=%s flags=%d force=%d\n", stamp, lpName ? lpName : "", dwFlags, fForce);
-        fclose(log);
-    }
+    library_dir(dir, sizeof dir);
+    remote_log(dir, "WNetCancelConnection2 name=%s flags=%d force=%d", lpName ? lpName : "", dwFlags, fForce);
     if (!lpName || sscanf(lpName, "\\\\%255[^\\]", name) != 1)
         return ERROR_BAD_NET_NAME;
     snprintf(root, sizeof root, "/%s", name);
