@@ -1,7 +1,7 @@
 /*
  * The console's calls into the Windows DLLs, served under Mono by the stand-in libwinapi.so
- * (stubs/winapi): message compression through ZLIB1.DLL, a message put on the server socket,
- * and the checksum that the app blocker takes of a program through imagehlp.
+ * (stubs/winapi): message compression through ZLIB1.DLL, a message put on the server socket and
+ * messages taken off it, and the checksum that the app blocker takes of a program through imagehlp.
  */
 using System;
 using System.IO;
@@ -9,6 +9,7 @@ using System.Net;
 using System.Net.Sockets;
 using System.Reflection;
 using System.Text;
+using System.Threading;
 using System.Windows.Forms;
 using BrowseControl;
 using BrowseControl.cls;
@@ -62,6 +63,64 @@ namespace BrowseControl.Tests
                 }
             }
             listener.Stop();
+        }
+
+        [Fact]
+        public void ReceivingJoinsAMessageSplitAcrossReadsAndGoesOnAfterOneFails()
+        {
+            var listener = new TcpListener(IPAddress.Loopback, 0);
+            listener.Start();
+            Socket console = config.g_sktConsole;
+            var client = new Socket(AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp);
+            client.Connect((IPEndPoint)listener.LocalEndpoint);
+            try
+            {
+                using (Socket server = listener.AcceptSocket())
+                {
+                    config.g_sktConsole = client;
+                    config.g_blnData = true;
+                    func.Receive();
+
+                    // A status message whose second half comes in a later read.
+                    byte[] frame = Frame("sta", "5", "On");
+                    server.Send(frame, 0, frame.Length / 2, SocketFlags.None);
+                    Thread.Sleep(300);
+                    server.Send(frame, frame.Length / 2, frame.Length - frame.Length / 2, SocketFlags.None);
+                    Assert.True(Handled("sta", "5", "On"));
+
+                    // The main window made but not yet shown cannot take a status: that message is dropped, the next one is read.
+                    config.g_frmBC = new frmBrowseControl();
+                    server.Send(Frame("sta", "5", "Off"));
+                    Assert.True(Handled("sta", "5", "Off"));
+                    Thread.Sleep(300);
+                    server.Send(Frame("CON", "", "5"));
+                    Assert.True(Handled("CON", "", "5"));
+                }
+            }
+            finally
+            {
+                config.g_frmBC = null;
+                config.g_sktConsole = console;
+                client.Close();
+                listener.Stop();
+            }
+        }
+
+        /// <summary>A message as the server frames it: the fields between separators, compressed, after an 8-digit hex count of characters.</summary>
+        private static byte[] Frame(params string[] fields)
+        {
+            string compressed = "";
+            Assert.True(compDecomp.ZCompressString(config.g_Chr + string.Join(config.g_Chr, fields) + config.g_Chr, ref compressed));
+            return Encoding.Unicode.GetBytes(compressed.Length.ToString("X8") + compressed);
+        }
+
+        /// <summary>Waits up to 5 s for the console to take the message in whole.</summary>
+        private static bool Handled(params string[] fields)
+        {
+            for (int i = 0; i < 50; i++, Thread.Sleep(100))
+                if (config.g_strResponse == config.g_Chr + string.Join(config.g_Chr, fields) + config.g_Chr)
+                    return true;
+            return false;
         }
 
         [Fact]

@@ -620,10 +620,16 @@ namespace BrowseControl.comn
                                 {
                                     //Update the state flag to make sure the next read is new and wait for other packet.
                                     config.g_blnData = false;
-                                    // The payload is shorter than its header says; the flag is
+                                    // The payload is shorter than its header says. getOrigData
+                                    // took the header off the builder, so it is put back in front,
+                                    // as for a partial message in the loop below; the flag is
                                     // cleared and another receive is posted for the rest.
+                                    strResponse = "";
+                                    state.m_SB.Insert(0, appendLengthWithData(ref strResponse, config.g_intdataLength.ToString()));
                                     state.m_sktServerSocket.BeginReceive(state.m_buffer, 0, state.m_cINTBUFFERSIZE,
                                         System.Net.Sockets.SocketFlags.None, new System.AsyncCallback(ReceiveCallback), state);
+                                    // As there, returning skips the reset at the end of the method.
+                                    return;
                                 }
                                 //Convert the Corrupt data into Proper one
                                 else if (config.g_strResponse.Length == config.g_intdataLength)
@@ -751,8 +757,18 @@ namespace BrowseControl.comn
             }
             catch (Exception err)
             {
-                // Other errors are logged and swallowed; no new receive is posted on this path.
+                // Other errors, a message that doData fails on among them, are logged and that
+                // message is dropped. Unless the socket has gone, the flags are reset and another
+                // receive is posted, as at the end of the try block, so receiving goes on.
                 clsLogToFile.WriteFile((Marshal.GetHRForException(err) + ": " + err.Message + Environment.NewLine + err.StackTrace), clsLogToFile.LOGTYPE.bcLogError, true);
+                state = (stateObject)ar.AsyncState;
+                if (!(err is ObjectDisposedException) && state.m_sktServerSocket.Connected)
+                {
+                    config.g_blnData = true;
+                    config.g_intdataLength = 0;
+                    state.m_sktServerSocket.BeginReceive(state.m_buffer, 0, state.m_cINTBUFFERSIZE,
+                        System.Net.Sockets.SocketFlags.None, new System.AsyncCallback(ReceiveCallback), state);
+                }
             }
             finally
             {
