@@ -163,12 +163,12 @@ namespace BrowseControl
                         }
                         else if ((this.lvwBC.FocusedItem.ImageIndex == 3) || (this.lvwBC.FocusedItem.ImageIndex == 4))
                         {
-                            // A computer row keeps the multi-selection. Only rows showing image 0
-                            // are unselected, so the list handed on below holds the remaining
-                            // selected rows.
+                            // A computer row keeps the multi-selection. Group rows (image 1)
+                            // are unselected, so the list handed on below holds only the
+                            // selected computers.
                             foreach (ListViewItem item in this.lvwBC.SelectedItems)
                             {
-                                if (item.ImageIndex == 0)
+                                if (item.ImageIndex == 1)
                                 {
                                     item.Selected = false;
                                 }

@@ -517,6 +517,27 @@ namespace BrowseControl.Tests
         }
 
         [Fact]
+        public void TimerFromTheListTakesTheSelectedComputersAndNotTheGroups()
+        {
+            Mode(0);
+            int intGroup = Group("mwTimer");
+            int intSub = Group("mwTimerSub", intGroup);
+            int intLeaf = Leaf("mwTimed", intGroup, true);
+            Open();
+            Select(Node(intGroup.ToString(), true));
+            ListViewItem itmSub = Row(intSub.ToString(), true);
+            Row(intLeaf.ToString());
+            itmSub.Selected = true;
+            var lstTimed = new List<string>();
+            ConsoleSession.Answering(() => Click("mnuToolsTimer_Click"), DialogResult.OK, dlg =>
+            {
+                lstTimed.AddRange(((frmTimer)dlg).m_computerCollection.Cast<ListViewItem>().Select(i => i.Tag.ToString()));
+                dlg.Close();
+            });
+            Assert.Equal(new[] { intLeaf.ToString() }, lstTimed);
+        }
+
+        [Fact]
         public void CommandsGivenWhileALabelEditorHasTheFocusActOnItsListOrTree()
         {
             Mode(0);
