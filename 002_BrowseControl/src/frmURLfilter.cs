@@ -22,7 +22,7 @@ namespace BrowseControl
 	/// <summary>
 	/// Before showing the form, set m_intURLGroup, or set blnCustom with m_intCustomSCHid, and fill
 	/// txtGroupName. Once Apply has run, blnChange holds whether any change was pending at that
-	/// moment.
+	/// moment; closing with changes pending sets it too.
 	/// </summary>
 	public class frmURLfilter : System.Windows.Forms.Form
 	{
@@ -826,7 +826,8 @@ namespace BrowseControl
 		/// </summary>
 		public bool blnCustom = false;
 		/// <summary>
-		/// Receives the value of m_blnRemove each time Apply runs, before the flag is cleared.
+		/// Receives the value of m_blnRemove each time Apply runs, before the flag is cleared, and
+		/// true when the form closes with changes pending.
 		/// </summary>
 		public bool blnChange = false;
 		/// <summary>
@@ -1070,15 +1071,18 @@ namespace BrowseControl
 			}
 		}
 		/// <summary>
-		/// If edits are still pending, sends the group's URL command (group id, "0", "URL") before
-		/// the form closes. This also runs in custom mode and after OK, because OK leaves the flag
-		/// set. A failure is shown, but closing goes ahead.
+		/// If edits are still pending, does what Apply does before the form closes: in group mode
+		/// it sends the group's URL command (group id, "0", "URL"), and in custom mode it records
+		/// the edits in blnChange. This also runs after OK, because OK leaves the flag set. A
+		/// failure is shown, but closing goes ahead.
 		/// </summary>
 		private void frmURLfilter_FormClosing(System.Object sender, System.Windows.Forms.FormClosingEventArgs e)
 		{
 			try {
 				if (m_blnRemove) {
-					comn.func.Send(comn.config.g_sktConsole, cls.dataProcess.getCommandData(this.m_intURLGroup.ToString(), "0", "URL"));
+					if (!blnCustom)
+						comn.func.Send(comn.config.g_sktConsole, cls.dataProcess.getCommandData(this.m_intURLGroup.ToString(), "0", "URL"));
+					blnChange = true;
 					m_blnRemove = false;
 				}
 			} catch (Exception ex) {

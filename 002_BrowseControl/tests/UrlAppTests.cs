@@ -161,7 +161,17 @@ namespace BrowseControl.Tests
                 form = Open(new frmURLfilter { m_intURLGroup = group, blnCustom = true, m_intCustomSCHid = schedule });
                 Assert.Equal(new[] { a, b }, Mine(form, "lvwWhite"));
                 Assert.Empty(Mine(form, "lvwURL"));
+                // Closed with an edit not applied: recorded for the scheduler as Apply does, and no command for the group.
+                Move(form, "lvwWhite", "tabWhite", "btnMoveBack_Click", b);
                 form.Close();
+                Assert.True(form.blnChange);
+                Thread.Sleep(300);
+                Assert.Equal(0, m_server.Available);
+
+                // Opened by the scheduler with its Apply on, and closed with nothing changed: Apply stays on.
+                bool blnApply = true;
+                ConsoleSession.Closing(() => func.showURLfilter(group.ToString(), "", true, schedule, ref blnApply), typeof(frmURLfilter));
+                Assert.True(blnApply);
             }
             finally
             {

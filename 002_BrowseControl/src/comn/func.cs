@@ -2558,8 +2558,9 @@ namespace BrowseControl.comn
 
                 config.g_frmURL.ShowDialog();
                 // ShowDialog blocks until the form closes, so blnChange is read afterwards to tell
-                // the caller whether anything changed.
-                blnChange = config.g_frmURL.blnChange;
+                // the caller whether anything changed. It can only turn the caller's flag on, so
+                // edits the caller already had pending stay pending.
+                blnChange = blnChange || config.g_frmURL.blnChange;
             }
             catch (Exception err)
             {
